@@ -1,0 +1,399 @@
+Imports SolidWorks.Interop.sldworks
+
+Namespace NestSw
+Partial Public Class FormNest01
+    Inherits Form
+
+    ''' <summary>
+    ''' Inserts a BOM table at the selected drawing view from named settings. It can delete existing
+    ''' BOMs first, anchor the table from formula settings, and link matching views.
+    ''' </summary>
+    Private Sub StueckListeEin(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
+        ActivatedDoc(lstNestSw)
+        ' Works only on a drawing, type 3 in ActDocTyp.
+        If Not ActDocTyp = 3 Then
+            MessageBox.Show("Nur für SLDDRW !!!")
+            Exit Sub
+        End If
+        Dim eut002anchorNew As String = ""
+        Dim eut002xNew As String = ""
+        Dim eut002yNew As String = ""
+        Dim eut002AnchorTypeNew As String = ""
+        Dim eut002BomTypeNew As String = ""
+        Dim eut002ConfigurationNew As String = ""
+        Dim eut002TblTemplateNew As String = ""
+        Dim eut002HiddenNew As String = ""
+        Dim eut002NumberingNew As String = ""
+        Dim eut002IndentedNew As String = ""
+        Dim eut002FollowAssyNew As String = ""
+        Dim eut002UnitAsOneNew As String = ""
+        Dim eut002DeleteExisTblNew As String = ""
+        Dim eut002SheetNew As String = ""
+        Dim eut002AnchorXNew As String = ""
+        Dim eut002AnchorYNew As String = ""
+        Dim eut002AllViewNew As String = ""
+        Try
+            ' Reset on both the normal path and the Catch path at the end.
+            If swApp.CommandInProgress = False Then swApp.CommandInProgress = True
+            For xi As Integer = 0 To ArrEnumName.GetUpperBound(0)
+                ' Names must match exactly and are case-sensitive. A missing name leaves "" and a
+                ' repeated name keeps the last value. ArrEnumWert is read at the same index as
+                ' ArrEnumName.
+                If ArrEnumName(xi) = "Ankerpunkt verwenden" Then eut002anchorNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Pos-X" Then eut002xNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Pos-Y" Then eut002yNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "AnchorType" Then eut002AnchorTypeNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Stückliste Type" Then eut002BomTypeNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Configuration" Then eut002ConfigurationNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "TableTemplate" Then eut002TblTemplateNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Hidden" Then eut002HiddenNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Nummerierung" Then eut002NumberingNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Detaillierte Schnittliste" Then eut002IndentedNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Baugruppenanordnung folgen" Then eut002FollowAssyNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Als eine Positionsnummer anzeigen" Then eut002UnitAsOneNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Vorhandene Stückliste löschen" Then eut002DeleteExisTblNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Alle Ansichte" Then eut002AllViewNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Bereich" Then eut002SheetNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "AnchorX" Then eut002AnchorXNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "AnchorY" Then eut002AnchorYNew = ArrEnumWert(xi)
+            Next xi
+            'SELECTION
+            Dim swSelMgr As ISelectionMgr = IswModel.SelectionManager
+            Dim SelTyp As Long
+            ' Only the first selected object decides; 12 is the drawing-view selection type.
+            ' Anything else stops here.
+            SelTyp = swSelMgr.GetSelectedObjectType3(1, -1)
+            lstNestSw.Items.Add("swSelMgr.iGetSelectedObjectCount2:  " & swSelMgr.GetSelectedObjectCount2(-1))
+            lstNestSw.Items.Add("SelTyp:  " & SelTyp)
+            ' Keeps the newest log line in view. The same pattern follows every log write.
+            lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+            Dim swView As IView
+            If SelTyp = 12 Then
+                swView = swSelMgr.GetSelectedObject(1)
+            Else
+                MessageBox.Show("Es muss ein Ansicht gewählt sein!!! ")
+                Exit Sub
+            End If
+
+            IswDrawing = IswModel
+            '_____________
+            Dim useAnchor As Boolean               'Anchor (True/False)
+            ' Any value other than "True" or "False" leaves these flags False. The all-views flag
+            ' is the exception and stays True.
+            If eut002anchorNew = "False" Then useAnchor = False
+            If eut002anchorNew = "True" Then useAnchor = True
+            Dim PositionX As Double
+            Dim PositionY As Double
+            ' The "." is turned into "," before the implicit conversion, which follows the current
+            ' culture and so expects a comma as the decimal mark. Text that is not a number throws
+            ' and ends up in the outer Catch.
+            PositionX = Replace(eut002xNew, ".", ",")
+            PositionY = Replace(eut002yNew, ".", ",")
+            Dim AnchorType As Integer
+            ' Implicit String to Integer conversion: an empty or missing setting throws here and
+            ' the table is not inserted.
+            AnchorType = eut002AnchorTypeNew
+            Dim bomType As Integer
+            bomType = eut002BomTypeNew
+
+            Dim tableTemplateString As String
+            tableTemplateString = eut002TblTemplateNew
+            ' The template file must exist on disk before anything is deleted or inserted.
+            If Not IO.File.Exists(tableTemplateString) Then
+                MessageBox.Show("StueckListeEin: Template existiert nicht!!!   " & tableTemplateString)
+                Exit Sub
+            End If
+            Dim hiddenDb As Boolean = False
+            If eut002HiddenNew = "False" Then hiddenDb = False
+            If eut002HiddenNew = "True" Then hiddenDb = True
+            Dim numberType As Integer
+            numberType = eut002NumberingNew
+            ' BOM type 3 always overrides the numbering setting with 3.
+            If bomType = 3 Then numberType = 3
+            Dim includeHiddenComp As Boolean
+            If eut002IndentedNew = "False" Then includeHiddenComp = False
+            If eut002IndentedNew = "True" Then includeHiddenComp = True
+            Dim varyAsSubassembliesCheck As Boolean
+            If eut002FollowAssyNew = "False" Then varyAsSubassembliesCheck = False
+            If eut002FollowAssyNew = "True" Then varyAsSubassembliesCheck = True
+            Dim existingTableCheck As Boolean
+            If eut002UnitAsOneNew = "False" Then existingTableCheck = False
+            If eut002UnitAsOneNew = "True" Then existingTableCheck = True
+            Dim deleteExisTblNew As Boolean
+            If eut002DeleteExisTblNew = "False" Then deleteExisTblNew = False
+            If eut002DeleteExisTblNew = "True" Then deleteExisTblNew = True
+            Dim stkAlleAnsichteNew As Boolean = True             ' Stückliste Alle Ansichte 
+            If eut002AllViewNew = "False" Then stkAlleAnsichteNew = False
+            If eut002AllViewNew = "True" Then stkAlleAnsichteNew = True
+
+
+            Dim sheetnameNew As Boolean
+            If eut002SheetNew = "Blatt" Then sheetnameNew = False
+            If eut002SheetNew = "Dokument" Then sheetnameNew = True
+            Dim swSheet As ISheet
+            swSheet = IswDrawing.GetCurrentSheet()
+            Dim sheetname1 As String = swSheet.GetName
+            ' Deletes every BOM feature in the whole drawing, not just those on the current sheet.
+            If deleteExisTblNew = True Then
+                Dim bomFeature As IBomFeature
+                Dim swFeature As IFeature
+                swFeature = IswModel.FirstFeature
+                While Not (swFeature Is Nothing)
+                    If "BomFeat" = swFeature.GetTypeName Then
+                        bomFeature = swFeature.GetSpecificFeature2
+                        lstNestSw.Items.Add(bomFeature.Name)
+                        IswModel.ClearSelection2(True)
+                        swFeature.Select2(True, 0)
+                        If IswModel.Extension.DeleteSelection2(2) Then
+                            lstNestSw.Items.Add("Stückliste gelöscht !!! " & swFeature.Name)
+                            lstNestSw.Items.Add("")
+                        Else
+                            lstNestSw.Items.Add("Stückliste nicht gelöscht !!! " & swFeature.Name)
+                            lstNestSw.Items.Add("")
+                        End If
+                        lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                        ' Restarts the walk from the first feature after a deletion, so the loop
+                        ' never steps on from a feature that has just been removed from the tree.
+                        swFeature = IswModel.FirstFeature
+                    End If
+                    swFeature = swFeature.GetNextFeature
+                End While
+            End If
+            Dim vView As Object
+            Dim views As Object
+            Dim RfgModelName As String
+            Dim compView As String
+            compView = swView.GetReferencedModelName
+            Dim viewConfigName As String = swView.ReferencedConfiguration
+            If eut002ConfigurationNew = "Ansicht" Then viewConfigName = swView.ReferencedConfiguration
+            '....................................
+            Dim SheetFormat As String
+            SheetFormat = swView.Sheet.GetSheetFormatName
+            Dim vBomTable As BomTableAnnotation
+            Dim swTableAnchor1 As TableAnchor
+            swTableAnchor1 = swView.Sheet(2)
+            Dim IPts As Object
+            IPts = swTableAnchor1.Position
+            Dim lsize As Integer
+            Dim sizeW As Double
+            Dim sizeH As Double
+            lsize = swView.Sheet.GetSize(sizeW, sizeH)
+            Dim Position(1) As Double
+            ' Default anchor point, used when the formulas are invalid: 0.01 in from the far
+            ' corner, so a 0.42 by 0.297 sheet gives 0.41, 0.287.
+            Position(0) = sizeW - 0.01
+            Position(1) = sizeH - 0.01
+            ' AnchorX / AnchorY auswerten
+            Dim anchorXOk As Boolean
+            Dim anchorYOk As Boolean
+            ' "÷" marks "no operator found" in opX and opY, so it must not appear in the settings.
+            ' This only warns; processing goes on.
+            If InStr(eut002AnchorXNew, "÷") > 0 Or InStr(eut002AnchorYNew, "÷") > 0 Then MessageBox.Show("AnchorX und AnchorY dürfen nicht '÷' enthalten!!!")
+            Dim anzOpX As Integer = 0
+            Dim anzOpY As Integer = 0
+            Dim opX As String = "÷"
+            Dim opY As String = "÷"
+            Dim teileX() As String
+            Dim teileY() As String
+            ' A part is valid only if exactly one of "-", "+" or "*" occurs exactly once, as in
+            ' "Width-0.19". An empty text, a text with no operator, or one mixing two operators
+            ' leaves the flag False and keeps the default corner position.
+            teileX = Split(eut002AnchorXNew, "-")
+            If teileX.GetUpperBound(0) = 1 Then
+                anzOpX += 1
+                opX = "-"
+                anchorXOk = True
+            End If
+            teileX = Split(eut002AnchorXNew, "+")
+            If teileX.GetUpperBound(0) = 1 Then
+                anzOpX += 1
+                opX = "+"
+                anchorXOk = True
+            End If
+            teileX = Split(eut002AnchorXNew, "*")
+            If teileX.GetUpperBound(0) = 1 Then
+                anzOpX += 1
+                opX = "*"
+                anchorXOk = True
+            End If
+            If Not anzOpX = 1 Then
+                MessageBox.Show("AnchorX und AnchorY dürfen nicht zwei Operatoren enthalten!!!")
+                anchorXOk = False
+            End If
+            teileY = Split(eut002AnchorYNew, "-")
+            If teileY.GetUpperBound(0) = 1 Then
+                anzOpY += 1
+                opY = "-"
+                anchorYOk = True
+            End If
+            teileY = Split(eut002AnchorYNew, "+")
+            If teileY.GetUpperBound(0) = 1 Then
+                anzOpY += 1
+                opY = "+"
+                anchorYOk = True
+            End If
+            teileY = Split(eut002AnchorYNew, "*")
+            If teileY.GetUpperBound(0) = 1 Then
+                anzOpY += 1
+                opY = "*"
+                anchorYOk = True
+            End If
+            If Not anzOpY = 1 Then
+                MessageBox.Show("AnchorX und AnchorY dürfen nicht zwei Operatoren enthalten!!!")
+                anchorYOk = False
+            End If
+            If anchorXOk And anchorYOk Then
+                Dim wertX1 As Double
+                Dim wertX2 As Double
+                Dim wertY1 As Double
+                Dim wertY2 As Double
+                teileX = Split(eut002AnchorXNew, opX)
+                ' "Width" as the first term stands for the sheet width: "Width-0.19" on a sheet
+                ' 0.42 wide gives 0.23.
+                If teileX(0) = "Width" Then
+                    wertX1 = sizeW
+                Else
+                    Try
+                        ' A bad number is reported and counts as 0, so the position is still
+                        ' computed, from 0 instead of the intended value.
+                        wertX1 = Replace(teileX(0), ".", ",")
+                    Catch exX1 As Exception
+                        MessageBox.Show("AnchorX 1 stimmt nicht!!!   " & vbCrLf & exX1.Message)
+                        wertX1 = 0
+                    End Try
+                End If
+                Try
+                    wertX2 = Replace(teileX(1), ".", ",")
+                Catch exX2 As Exception
+                    MessageBox.Show("AnchorX 2 stimmt nicht!!!   " & vbCrLf & exX2.Message)
+                    wertX2 = 0
+                End Try
+                If opX = "-" Then Position(0) = wertX1 - wertX2
+                If opX = "+" Then Position(0) = wertX1 + wertX2
+                If opX = "*" Then Position(0) = wertX1 * wertX2
+                teileY = Split(eut002AnchorYNew, opY)
+                ' "Height" works like "Width": "Height*0.5" on a sheet 0.297 high gives 0.1485.
+                If teileY(0) = "Height" Then
+                    wertY1 = sizeH
+                Else
+                    Try
+                        wertY1 = Replace(teileY(0), ".", ",")
+                    Catch exY1 As Exception
+                        MessageBox.Show("AnchorY 1 stimmt nicht!!!   " & vbCrLf & exY1.Message)
+                        wertY1 = 0
+                    End Try
+                End If
+                Try
+                    wertY2 = Replace(teileY(1), ".", ",")
+                Catch exY2 As Exception
+                    MessageBox.Show("AnchorY 2 stimmt nicht!!!   " & vbCrLf & exY2.Message)
+                    wertY2 = 0
+                End Try
+                If opY = "-" Then Position(1) = wertY1 - wertY2
+                If opY = "+" Then Position(1) = wertY1 + wertY2
+                If opY = "*" Then Position(1) = wertY1 * wertY2
+            End If
+            Dim bomFeat As IBomFeature
+            Dim BomNameString As String
+            If Not IsNothing(swView) Then
+                ' PositionX and PositionY are fractions of the sheet size, not distances: 0.5 on a
+                ' sheet 0.42 wide gives an x of 0.21.
+                vBomTable = swView.InsertBomTable4(useAnchor, (PositionX * sizeW), (PositionY * sizeH), AnchorType, bomType, viewConfigName, tableTemplateString, hiddenDb, numberType, includeHiddenComp)
+                If IsNothing(vBomTable) Then
+                    lstNestSw.Items.Add("Stückliste nicht eingefügt!")
+                    lstNestSw.Items.Add("")
+                    lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                    Exit Sub
+                End If
+                bomFeat = vBomTable.BomFeature
+                bomFeat.FollowAssemblyOrder2 = varyAsSubassembliesCheck
+                bomFeat.DisplayAsOneItem = existingTableCheck
+                BomNameString = bomFeat.Name
+                lstNestSw.Items.Add("Stückliste eingefügt:   " & BomNameString)
+                lstNestSw.Items.Add("")
+                lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                Dim boolstatus As Boolean
+                boolstatus = IswModel.EditRebuild3
+                ' Rebuilding can change the active sheet, so the starting sheet is activated
+                ' again.
+                boolstatus = IswModel.ActivateSheet(swSheet.GetName)
+            Else
+                lstNestSw.Items.Add("Kein view für Stückliste gefunden -  also Tschuss")
+                lstNestSw.Items.Add("Stückliste nicht eingefügt!")
+                lstNestSw.Items.Add("")
+                lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                Exit Sub
+            End If
+            If useAnchor = True Then
+                ' - Anchor
+                vBomTable.Anchored = False
+                vBomTable.AnchorType = AnchorType
+                vBomTable.Anchored = True
+                ' Only runs with the anchor in use; otherwise the table stays at the position
+                ' given to InsertBomTable4.
+                swTableAnchor1.Position = Position
+            End If
+            Dim sheetList As Array = IswDrawing.GetSheetNames
+            For frmanchor As Integer = 0 To sheetList.GetUpperBound(0)
+                ' "Dokument" processes every sheet. "Blatt", or any other value, processes only
+                ' the sheet that was active at the start.
+                If sheetnameNew Or sheetList(frmanchor) = sheetname1 Then
+                    lstNestSw.Items.Add("  SheetName[" & frmanchor & "] = " & sheetList(frmanchor))
+                    IswDrawing.ActivateSheet(sheetList(frmanchor))
+                    IswDrawing.ViewZoomtofit2()
+                    IswDrawing.EditRebuild3()
+                    swSheet = IswDrawing.GetCurrentSheet()
+                    'Stückliste Alle Ansichte Anfang
+                    If stkAlleAnsichteNew Then
+                        lstNestSw.Items.Add("views:")
+                        Dim eigView As IView
+                        views = swSheet.GetViews
+                        For Each vView In views
+                            eigView = vView
+                            RfgModelName = eigView.GetReferencedModelName
+                            Dim eigConfigName As String = eigView.ReferencedConfiguration
+                            Dim eigSheet As ISheet
+                            eigSheet = eigView.Sheet
+                            ' Views whose name starts with "*" are skipped.
+                            If "*" <> Strings.Left(eigView.Name, 1) Then
+                                lstNestSw.Items.Add("**************")
+                                lstNestSw.Items.Add("eigSheet.GetName     " & eigSheet.GetName)
+                                lstNestSw.Items.Add("    eigSheet.GetName     " & eigSheet.GetName & "    swView.Name     " & eigView.Name & "    swView.Typ     " & eigView.Type & "    Getname2     " & eigView.GetName2)
+                                lstNestSw.Items.Add("swView.GetReferencedModelName     " & RfgModelName)
+                                lstNestSw.Items.Add("wView.ReferencedConfiguration     " & eigConfigName)
+                                lstNestSw.Items.Add(eigView.GetDisplayMode2)
+                                lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                                ' Links only views that show the same model and the same
+                                ' configuration as the selected view.
+                                If RfgModelName = compView And eigConfigName = viewConfigName Then
+                                    If eigView.SetKeepLinkedToBOM(True, BomNameString) Then
+                                        lstNestSw.Items.Add("Tabelle:  '" & BomNameString & " verknüft zu Ansicht: " & eigView.Name)
+                                        lstNestSw.Items.Add("")
+                                        lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                                    Else
+                                        lstNestSw.Items.Add("Tabelle:  '" & BomNameString & " ***************** nicht verknüft zu Ansicht: ************ " & eigView.Name)
+                                        lstNestSw.Items.Add("")
+                                        lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                                    End If
+                                End If
+                            End If
+                        Next vView
+                    End If
+                    'Stückliste Alle Ansichte Ende
+                End If
+            Next frmanchor
+            ' The sheet loop leaves another sheet active, so the user is returned to the starting
+            ' sheet.
+            IswDrawing.ActivateSheet(sheetname1)
+            IswModel.EditRebuild3()
+            lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+            If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
+        Catch ex As Exception
+            If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
+            ' Errors are only logged to the list, not shown in a message box.
+            lstNestSw.Items.Add("StueckListeEin: ::::::::::::::::::::::::::::::  " & ex.Message)
+        End Try
+    End Sub
+
+End Class
+End Namespace
