@@ -241,6 +241,5 @@ Partial Public Class FormNest01
         End Try
     End Sub
 
-    Dim strBlattAkt As String
     End Class
 End Namespace

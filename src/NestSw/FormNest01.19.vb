@@ -171,7 +171,7 @@ Partial Public Class FormNest01
             SheetFormat = swView.Sheet.GetSheetFormatName
             Dim vBomTable As BomTableAnnotation
             Dim swTableAnchor1 As TableAnchor
-            swTableAnchor1 = swView.Sheet(2)
+            swTableAnchor1 = swView.Sheet.TableAnchor(2)
             Dim IPts As Object
             IPts = swTableAnchor1.Position
             Dim lsize As Integer

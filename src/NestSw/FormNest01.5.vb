@@ -2,8 +2,6 @@ Namespace NestSw
 Partial Public Class FormNest01
     Inherits System.Windows.Forms.Form
 
-    Private ReadOnly PcName As String
-
     Private Sub TreViewMakroKette_AfterSelect(sender As Object, e As TreeViewEventArgs)
         lstNestSw.Items.Clear()
         Cursor = Cursors.WaitCursor
