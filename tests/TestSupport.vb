@@ -17,6 +17,11 @@ Public Module TestSupport
         GetType(FormNest01).Assembly.GetType("My.MyApplication").GetMethod("CreateDatabase", Flags).Invoke(Nothing, Nothing)
     End Sub
 
+    ''' <summary>A new settings object of the program (late-bound: the class is Friend), as after a restart.</summary>
+    Public Function NewSettings() As Object
+        Return Activator.CreateInstance(GetType(FormNest01).Assembly.GetType("My.MySettings"), True)
+    End Function
+
     Public Function Sql(query As String, ParamArray values() As Object) As List(Of Object())
         Dim rows As New List(Of Object())
         Using connection As New SQLiteConnection("Data Source=NestSwData.db;Version=3"), command As New SQLiteCommand(query, connection)

@@ -593,6 +593,7 @@ Partial Public Class FormNest01
         Me.MainMenuStrip = Me.MenuStripMakroKette
         Me.Margin = New System.Windows.Forms.Padding(4)
         Me.Name = "FormNest01"
+        Me.KeyPreview = True
         Me.Text = "Nest01"
         Me.MenuStripMakroKette.ResumeLayout(False)
         Me.MenuStripMakroKette.PerformLayout()
