@@ -105,9 +105,9 @@ Namespace NestSw
                         lstNestSw.Items.Clear()
                         ' Dependent rows go first: enum rows, then commands, then the chain
                         ' itself.
-                        lstNestSw.Items.Add("Gelöscht from tblMakroKetteCommandEnum :  " & DeleteFromTableLike("tblMakroKetteCommandEnum", "MaccComm", MakroKetteName, ConnString))
+                        lstNestSw.Items.Add("Gelöscht from tblMakroKetteCommandEnum :  " & DeleteFromTableLike("tblMakroKetteCommandEnum", "MaccComm", MakroKetteName & "÷", ConnString))
                         lstNestSw.Items.Add("Gelöscht from tblMakroKetteCommand :  " & DeleteFromTable("tblMakroKetteCommand", "MakroKetteName", MakroKetteName, ConnString))
-                        lstNestSw.Items.Add("Gelöscht from tblMakroKette :  " & DeleteFromTableLike("tblMakroKette", "MakroKetteName", MakroKetteName, ConnString))
+                        lstNestSw.Items.Add("Gelöscht from tblMakroKette :  " & DeleteFromTable("tblMakroKette", "MakroKetteName", MakroKetteName, ConnString))
                         lstNestSw.Items.Add("  ")
                         lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
 
