@@ -1,6 +1,7 @@
 Imports System.Data.SQLite
 Imports System.Reflection
 Imports NestSw
+Imports SolidWorks.Interop.sldworks
 
 ''' <summary>
 ''' What the tests share: a fresh working directory with the database the program's start makes,
@@ -57,6 +58,52 @@ Public Module TestSupport
             Sql("INSERT INTO tblMakroKetteCommandEnum (MaccComm, Enum, EnumWert, EnumBool) VALUES (@p0, @p1, @p2, @p3)", macCom, parts(0), parts(1), parts(2))
         Next
         Return macCom
+    End Function
+
+    ''' <summary>Makes doc the one open and active document of the CAD stand-in.</summary>
+    Public Sub Activate(doc As IModelDoc2)
+        ISldWorks.Documents.Clear()
+        Dim app As New SldWorks With {.ActiveDoc = doc}
+    End Sub
+
+    ''' <summary>
+    ''' Runs one command as NeuMakroKette_Code does behind its expiry check: the command and its
+    ''' options stored in the database, ActivatedDoc, for drawing commands GetViewsArray with the
+    ''' command's Bereich ("" without one), then the command's Sub with the option arrays read by
+    ''' ArrayFillAlles. Returns the log.
+    ''' </summary>
+    Public Function RunCommand(form As FormNest01, doc As IModelDoc2, subName As String, command As String, ParamArray options() As String) As List(Of String)
+        Activate(doc)
+        Dim macCom = AddCommand(AddChain(command, "Yes", "Yes", "Yes"), command, 5, options)
+        Dim log = CType(GetField(form, "lstNestSw"), ListBox)
+        CallPrivate(form, "ActivatedDoc", log)
+        Dim read = Function(column As String) CallPrivate(form, "ArrayFillAlles", "Data Source=NestSwData.db;Version=3", "tblMakroKetteCommandEnum", column, "MaccComm", macCom, "-x-", "-x-", "ID")
+        Dim names = read("Enum"), values = read("EnumWert"), thirds = read("EnumBool")
+        If doc.GetType = 3 AndAlso Not {"Eigenschaften", "EigenschaftenAusTabelle", "StueckListeEin"}.Contains(subName) Then
+            Dim bereich = options.Select(Function(o) o.Split("÷"c)).Where(Function(o) o(0) = "Bereich").Select(Function(o) o(1)).FirstOrDefault
+            CallPrivate(form, "GetViewsArray", If(bereich, ""))
+        End If
+        CallPrivate(form, subName, names, values, thirds)
+        Return log.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToList
+    End Function
+
+    ''' <summary>
+    ''' A drawing of the part Welle (configuration "Standard"): sheet Blatt1 (A3, 1:10, current)
+    ''' with the views Ansicht1, Ansicht2 and the hidden Ansicht3, and sheet Blatt2 with Ansicht4.
+    ''' </summary>
+    Public Function NewDrawing() As IDrawingDoc
+        Dim part As New ModelDoc2("C:\Konstruktion\Welle.SLDPRT", 1)
+        Dim config As New Configuration(part, "Standard")
+        Dim drawing As New IDrawingDoc("C:\Konstruktion\Welle.SLDDRW")
+        Dim sheet1 As New ISheet(drawing, "Blatt1")
+        sheet1.SetProperties2(8, 8, 1, 10, True, 0, 0, True)
+        Dim sheet2 As New ISheet(drawing, "Blatt2")
+        For Each view In {New IView(sheet1, "Ansicht1"), New IView(sheet1, "Ansicht2"), New IView(sheet1, "Ansicht3") With {.Visible = False}, New IView(sheet2, "Ansicht4")}
+            view.ReferencedDocument = part
+            view.ReferencedConfiguration = "Standard"
+            view.ScaleRatio = New Double() {1, 10}
+        Next
+        Return drawing
     End Function
 
     Public Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object

@@ -329,7 +329,7 @@ Partial Public Class FormNest01
                 DataInTable(0) = BenutzerName
                 DataInTable(1) = strName
                 DataInTable(2) = Now.Year
-                DataInTable(3) = ArrCommand(Ix)
+                DataInTable(3) = ArrCommand(Ix - 1)
                 ' The date becomes year-MM-dd with zero padding, for example month 3 gives "-03"
                 ' and month 11 gives "-11".
                 If Now.Month < 10 Then DataInTable(2) &= "-0" & Now.Month Else DataInTable(2) &= "-" & Now.Month
@@ -472,7 +472,7 @@ Partial Public Class FormNest01
                         Else
                             If Mittellinie = "Ungebundene" Then
 
-                                If swCenterMark.IsDetached(0) = True Then
+                                If swCenterLine.IsDetached(0) = True Then
                                     If swAnn.Select3(blnSelect, IswSelData) = True Then blnSelect = True
                                 End If
                             End If

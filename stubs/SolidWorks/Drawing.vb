@@ -98,13 +98,11 @@ Namespace SolidWorks.Interop.sldworks
         End Function
 
         Public Sub SetProperties2(PaperSz As Integer, Templ As Integer, Scale1 As Double, Scale2 As Double, FirstAngle As Boolean, Width As Double, Height As Double, SameCustomProp As Boolean)
-            PaperSize = PaperSz
+            SetSize(PaperSz, Width, Height)
             TemplateSize = Templ
             Me.Scale1 = Scale1
             Me.Scale2 = Scale2
             Me.FirstAngle = FirstAngle
-            Me.Width = Width
-            Me.Height = Height
         End Sub
 
         Public Function GetTemplateName() As String
@@ -115,10 +113,14 @@ Namespace SolidWorks.Interop.sldworks
             Return TemplateName.Substring(TemplateName.LastIndexOf("\"c) + 1)
         End Function
 
+        ''' <summary>A paper code of a standard size (6 to 11) brings its own width and height;
+        ''' the given ones count for a user-defined size.</summary>
         Public Function SetSize(PaperSz As Integer, Width As Double, Height As Double) As Boolean
+            Dim sizes As New Dictionary(Of Integer, Double()) From {{6, {0.297, 0.21}}, {7, {0.21, 0.297}}, {8, {0.42, 0.297}},
+                {9, {0.594, 0.42}}, {10, {0.841, 0.594}}, {11, {1.189, 0.841}}}
             PaperSize = PaperSz
-            Me.Width = Width
-            Me.Height = Height
+            Me.Width = If(sizes.ContainsKey(PaperSz), sizes(PaperSz)(0), Width)
+            Me.Height = If(sizes.ContainsKey(PaperSz), sizes(PaperSz)(1), Height)
             Return True
         End Function
 
@@ -144,7 +146,16 @@ Namespace SolidWorks.Interop.sldworks
     End Class
 
     Public Class TableAnchor
-        Public Property Position As Object = New Double() {0, 0}
+        Private Place As Double() = {0, 0}
+
+        Public Property Position As Object
+            Get
+                Return Place.Clone
+            End Get
+            Set(value As Object)
+                Place = CType(value, Double()).Clone
+            End Set
+        End Property
     End Class
 
     ''' <summary>A drawing view: its model and configuration, scale and position, dimensions,
@@ -157,8 +168,8 @@ Namespace SolidWorks.Interop.sldworks
         Public ReadOnly CenterMarks As New List(Of ICenterMark)
         Public ReadOnly CenterLines As New List(Of ICenterLine)
         Public TangentEdges As Integer
-        Public Property ScaleRatio As Object = New Double() {1, 1}
-        Public Property Position As Object = New Double() {0.1, 0.1}
+        Private Ratio As Double() = {1, 1}
+        Private Place As Double() = {0.1, 0.1}
         Public UseSheetScale As Integer
         Public UseParentScale As Boolean
         Public UniqueName As String
@@ -181,6 +192,26 @@ Namespace SolidWorks.Interop.sldworks
             Return Name
         End Function
 
+        ''' <summary>Numerator and denominator; given and taken as copies, as arrays cross the API.</summary>
+        Public Property ScaleRatio As Object
+            Get
+                Return Ratio.Clone
+            End Get
+            Set(value As Object)
+                Ratio = CType(value, Double()).Clone
+            End Set
+        End Property
+
+        ''' <summary>x and y on the sheet in metres, as copies.</summary>
+        Public Property Position As Object
+            Get
+                Return Place.Clone
+            End Get
+            Set(value As Object)
+                Place = CType(value, Double()).Clone
+            End Set
+        End Property
+
         Public Function GetUniqueName() As String
             Return UniqueName
         End Function
@@ -191,7 +222,7 @@ Namespace SolidWorks.Interop.sldworks
 
         Public ReadOnly Property ScaleDecimal As Double
             Get
-                Return ScaleRatio(0) / ScaleRatio(1)
+                Return Ratio(0) / Ratio(1)
             End Get
         End Property
 
