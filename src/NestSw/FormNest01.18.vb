@@ -319,9 +319,9 @@ Partial Public Class FormNest01
                 If Strings.Left(ArEigSeT_0(i4), 3) = "SW-" Then
                     val = """" & ArEigSeT_0(i4) & "@" & ArrConfNames(i2) & "@" & ActDocNameExt & """"
                 End If
-                ' OnlyIfNew leaves an existing property of this name unchanged. Any non-zero
+                ' DeleteAndAdd replaces an existing property of this name. Any non-zero
                 ' result is logged together with the value.
-                intRes = custPropMgrX.Add3(ArEigNam_0(i4), ArEigWer_0(i4), val, CInt(swCustomPropertyAddOption_e.swCustomPropertyOnlyIfNew))
+                intRes = custPropMgrX.Add3(ArEigNam_0(i4), ArEigWer_0(i4), val, CInt(swCustomPropertyAddOption_e.swCustomPropertyDeleteAndAdd))
 
                 If intRes <> 0 Then
                     lstNestSw.Items.Add("intRes  = " & intRes & "         " & val)

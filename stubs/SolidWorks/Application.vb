@@ -125,7 +125,11 @@ Namespace SolidWorks.Interop.sldworks
         End Function
 
         Public Function GetActiveConfiguration() As Object
-            Return GetConfigurationByName(ActiveConfigurationName)
+            Return ActiveConfiguration()
+        End Function
+
+        Friend Function ActiveConfiguration() As Configuration
+            Return Configurations.FirstOrDefault(Function(c) c.Name = ActiveConfigurationName)
         End Function
 
         Public Function ShowConfiguration2(Name As String) As Boolean
@@ -164,7 +168,7 @@ Namespace SolidWorks.Interop.sldworks
         End Function
 
         Private Sub SetSelectedComponents(Hidden As Boolean)
-            Dim state = GetActiveConfiguration()?.ActiveDisplayState
+            Dim state = ActiveConfiguration()?.ActiveDisplayState
             For Each item In SelectionManager.Items
                 Dim comp = TryCast(item.Item, Component2)
                 If comp Is Nothing Then Continue For
@@ -273,7 +277,7 @@ Namespace SolidWorks.Interop.sldworks
         Public Function SelectByID2(Name As String, Type As String, X As Double, Y As Double, Z As Double, Append As Boolean, Mark As Integer, Callout As Object, Options As Integer) As Boolean
             Dim found As Object = Nothing
             If Type = "COMPONENT" Then
-                Dim root = Doc.GetActiveConfiguration()?.RootComponent
+                Dim root = Doc.ActiveConfiguration()?.RootComponent
                 If root IsNot Nothing Then found = root.AllChildren.FirstOrDefault(Function(c) c.GetSelectByIDString = Name)
             Else
                 found = Doc.Features.FirstOrDefault(Function(f) f.Name = Name)

@@ -1,0 +1,208 @@
+Imports NestSw
+Imports SolidWorks.Interop.sldworks
+
+''' <summary>Document commands: Einblenden Alles, ausblenden einblenden, Anzeigestatus Normteile,
+''' ExcludeFromCutList, Eigenschaften, Eigenschaften aus Tabelle (J19 to J21, J24 to J26).</summary>
+Public Class DocumentTests
+    ''' <summary>The part Welle with the configurations Standard (active), Lang (derived) and Kurz.</summary>
+    Private Shared Function NewPart() As ModelDoc2
+        Dim part As New ModelDoc2("C:\Konstruktion\Welle.SLDPRT", 1)
+        Dim standard As New Configuration(part, "Standard")
+        Dim lang As New Configuration(part, "Lang", True)
+        Dim kurz As New Configuration(part, "Kurz")
+        Return part
+    End Function
+
+    Private Shared Function Props(doc As IModelDoc2, config As String) As Dictionary(Of String, String)
+        Return doc.Extension.CustomPropertyManager(config).Values
+    End Function
+
+    ' J20: "Einblenden Alles" sets toggle 198 (to the negation of the option, as coded) and rebuilds.
+    <Fact>
+    Public Sub DisplayAllTypesSetsToggle()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = NewPart()
+        RunCommand(form, part, "DisplayAllTypes", "Dokument Einblenden Alles", "Einblenden Alles÷False÷ .")
+        Assert.True(part.Toggles(198))
+        Assert.Equal(1, part.RebuildCount)
+        form.Dispose()
+    End Sub
+
+    ' J21: each row sets the toggle named by its third field; "0~0" leaves one as it is.
+    <Fact>
+    Public Sub SetDisplaySetsTogglesFromRows()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = NewPart()
+        part.Toggles(7) = True
+        RunCommand(form, part, "SetDisplay", "Dokument ausblenden einblenden", "Ebenen÷True÷575", "Skizzen÷False÷197", "Achsen÷0~0÷7")
+        Assert.Equal({"197=False", "198=False", "575=True", "7=True"}, part.Toggles.Select(Function(t) t.Key & "=" & t.Value).OrderBy(Function(t) t))
+        form.Dispose()
+    End Sub
+
+    ' J19: three display states replace the old ones: all components shown, patterned standard
+    ' parts hidden, all standard parts (toolbox or IsFastener "1") hidden; the sub-assembly
+    ' follows, and the chosen state is applied.
+    <Fact>
+    Public Sub DisplayStatesForStandardParts()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim asm As New IAssemblyDoc("C:\Konstruktion\Getriebe.SLDASM")
+        Dim config As New Configuration(asm, "Standard") With {.ActiveDisplayState = "Alt"}
+        config.DisplayStates.AddRange({"Alt", "Anzeigestatus-1"})
+        config.RootComponent = New Component2(Nothing, "Getriebe", asm)
+        Dim part = Function(name As String, toolbox As Integer)
+                       Dim doc As New ModelDoc2("C:\Konstruktion\" & name & ".SLDPRT", 1)
+                       doc.Extension.ToolboxPartType = toolbox
+                       Return doc
+                   End Function
+        Dim welle As New Component2(config.RootComponent, "Welle-1", part("Welle", 0))
+        welle.HiddenIn.Add("Alle")
+        Dim muster As New Component2(config.RootComponent, "Schraube-1", part("Schraube", 1)) With {.IsPatternInstance = True}
+        Dim schraube As New Component2(config.RootComponent, "Mutter-1", part("Mutter", 2))
+        Dim stift As New Component2(config.RootComponent, "Stift-1", part("Stift", 0))
+        stift.ModelDoc.DocumentProperties.Add3("IsFastener", 30, "1", 0)
+        Dim lager As New Component2(config.RootComponent, "Lager-1", New IAssemblyDoc("C:\Konstruktion\Lager.SLDASM"))
+        Dim deckel As New Component2(config.RootComponent, "Deckel-1", part("Deckel", 1)) With {.Suppressed = True}
+        RunCommand(form, asm, "AnzeigestatusNormteile", "Dokument Anzeigestatus Normteile", "Andere Anzeigestatus löschen÷True÷ .", "Unterbaugruppe bearbeiten÷False÷ .",
+                   "IsFastener÷True÷ .", "Anzeigestatus 1÷Alle÷ .", "Anzeigestatus 2÷Ohne Muster÷ .", "Anzeigestatus 3÷Ohne Normteile÷ .", "Anzeigestatus Aktiv÷2÷ .")
+        Assert.Equal({"Alle", "Ohne Muster", "Ohne Normteile"}, config.DisplayStates)
+        Assert.Equal("Ohne Muster", config.ActiveDisplayState)
+        Assert.Empty(welle.HiddenIn)
+        Assert.Equal({"Ohne Muster", "Ohne Normteile"}, muster.HiddenIn.OrderBy(Function(s) s))
+        Assert.Equal({"Ohne Normteile"}, schraube.HiddenIn)
+        Assert.Equal({"Ohne Normteile"}, stift.HiddenIn)
+        Assert.Empty(lager.HiddenIn)
+        Assert.Equal("Ohne Normteile", lager.ReferencedDisplayState2)
+        Assert.Empty(deckel.HiddenIn)
+        form.Dispose()
+    End Sub
+
+    ' J24: the cut-list folders with bodies are excluded, and the part is rebuilt.
+    <Fact>
+    Public Sub CutListFoldersExcluded()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = NewPart()
+        Dim extrude As New Feature(part, "Linear austragen1", "Extrusion")
+        Dim folder1 As New Feature(part, "Schnittliste1", "CutListFolder") With {.SpecificFeature = New BodyFolder With {.BodyCount = 2}}
+        Dim folder2 As New Feature(part, "Schnittliste2", "CutListFolder") With {.SpecificFeature = New BodyFolder With {.BodyCount = 1}}
+        RunCommand(form, part, "ExcludeFromCutListe", "Dokument ExcludeFromCutList", "Keine÷0~0÷ .")
+        Assert.Equal({False, True, True}, part.Features.Select(Function(f) f.ExcludeFromCutList))
+        Assert.Equal(1, part.RebuildCount)
+        form.Dispose()
+    End Sub
+
+    ' J24: a cut-list folder without bodies ends the command: later folders stay, no rebuild.
+    <Fact>
+    Public Sub EmptyCutListFolderEndsTheCommand()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = NewPart()
+        Dim empty As New Feature(part, "Schnittliste1", "CutListFolder") With {.SpecificFeature = New BodyFolder}
+        Dim full As New Feature(part, "Schnittliste2", "CutListFolder") With {.SpecificFeature = New BodyFolder With {.BodyCount = 3}}
+        RunCommand(form, part, "ExcludeFromCutListe", "Dokument ExcludeFromCutList", "Keine÷0~0÷ .")
+        Assert.False(full.ExcludeFromCutList)
+        Assert.Equal(0, part.RebuildCount)
+        form.Dispose()
+    End Sub
+
+    Private Shared ReadOnly NoTexts As String() = {"Text2÷0~0÷ .", "Wert2÷0~0÷ .", "Text3÷0~0÷ .", "Wert3÷0~0÷ .", "Text4÷0~0÷ .", "Wert4÷0~0÷ ."}
+
+    ' J25: one property from its text and value parts into the standard and derived configurations.
+    <Fact>
+    Public Sub PropertyIntoChosenConfigurations()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = NewPart()
+        RunCommand(form, part, "Eigenschaften", "Dokument Eigenschaften", {"Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷True÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
+                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Eigenschaften Name÷Bezeichnung÷ .",
+                   "DataTyp÷30÷ .", "Text1÷Welle aus ÷ .", "Wert1÷SW-Material÷ ."}.Concat(NoTexts).ToArray)
+        Dim expected = "Welle aus ""SW-Material@Standard@Welle.SLDPRT"""
+        Assert.Equal(expected, Props(part, "Standard")("Bezeichnung"))
+        Assert.Equal(expected, Props(part, "Lang")("Bezeichnung"))
+        Assert.Empty(Props(part, "Kurz"))
+        Assert.Empty(Props(part, ""))
+        form.Dispose()
+    End Sub
+
+    ' J25: "AktKonf" takes the active configuration alone; named ones and "Benutzerdefiniert"
+    ' (the document's own properties) add up; a drawing writes to the document.
+    <Fact>
+    Public Sub PropertyConfigurationChoices()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = NewPart()
+        Dim run = Sub(doc As IModelDoc2, konfig As String, user As String, name As String)
+                      RunCommand(form, doc, "Eigenschaften", "Dokument Eigenschaften", {"Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷False÷ .", "Konfiguration-Benutzerdefiniert÷" & user & "÷ .",
+                                 "Konfiguration-Standard÷False÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷" & konfig & "÷ .", "Eigenschaften Name÷" & name & "÷ .",
+                                 "DataTyp÷30÷ .", "Text1÷T÷ .", "Wert1÷0~0÷ ."}.Concat(NoTexts).ToArray)
+                  End Sub
+        part.ActiveConfigurationName = "Kurz"
+        run(part, "AktKonf", "False", "A")
+        Assert.Equal({"Kurz"}, part.Configurations.Where(Function(c) c.Properties.Values.ContainsKey("A")).Select(Function(c) c.Name))
+        run(part, "Lang;Standard", "True", "B")
+        Assert.Equal({"Standard", "Lang"}, part.Configurations.Where(Function(c) c.Properties.Values.ContainsKey("B")).Select(Function(c) c.Name))
+        Assert.Equal("T", Props(part, "")("B"))
+        Dim drawing = NewDrawing()
+        run(drawing, "0~0", "False", "C")
+        Assert.Equal("T", Props(drawing, "")("C"))
+        form.Dispose()
+    End Sub
+
+    Private Shared Function TablePart(form As FormNest01) As ModelDoc2
+        Dim settings = GetField(form, "setTing")
+        settings.EigTblC_0 = "Bezeichnung÷30÷Welle"
+        settings.EigTblC_1 = "Gewicht÷30÷SW-Mass"
+        settings.EigTblC_2 = "÷30÷"
+        Dim part = NewPart()
+        Dim standard = Props(part, "Standard")
+        standard("Bezeichnung") = "Alt"
+        standard("Zusatz") = "x"
+        Return part
+    End Function
+
+    ' J26: table C into the standard configuration, keeping existing values and other properties.
+    <Fact>
+    Public Sub TablePropertiesKeepExistingValues()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = TablePart(form)
+        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷False÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
+                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ .", "Werte überschreiben÷False÷ .", "Andere Eigenschaften löschen÷False÷ .")
+        Dim standard = Props(part, "Standard")
+        Assert.Equal({"Alt", "x", """SW-Mass@Standard@Welle.SLDPRT"""}, {standard("Bezeichnung"), standard("Zusatz"), standard("Gewicht")})
+        Assert.Equal(3, standard.Count)
+        Assert.Empty(Props(part, "Lang"))
+        form.Dispose()
+    End Sub
+
+    ' J26: "Werte überschreiben" replaces existing values; "Andere Eigenschaften löschen" removes
+    ' the properties that the table does not name.
+    <Fact>
+    Public Sub TablePropertiesOverwriteAndDeleteOthers()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = TablePart(form)
+        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷False÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
+                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ .", "Werte überschreiben÷True÷ .", "Andere Eigenschaften löschen÷True÷ .")
+        Dim standard = Props(part, "Standard")
+        Assert.Equal({"Bezeichnung=Welle", "Gewicht=""SW-Mass@Standard@Welle.SLDPRT"""}, standard.Select(Function(p) p.Key & "=" & p.Value).OrderBy(Function(p) p))
+        form.Dispose()
+    End Sub
+
+    ' J26 refuses drawings with its message.
+    <Fact>
+    Public Sub TablePropertiesRefuseDrawings()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim drawing = NewDrawing()
+        Using answers As New ModalAnswers
+            RunCommand(form, drawing, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Tabellenname÷Tabelle A÷ .")
+            Assert.Equal({"Nicht für SLDDRW !!!"}, answers.Texts)
+        End Using
+        Assert.Empty(Props(drawing, "").Keys)
+        form.Dispose()
+    End Sub
+End Class
