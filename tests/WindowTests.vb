@@ -14,7 +14,7 @@ Public Class WindowTests
     End Sub
 
     ' J5: a sheet template edited on its page is saved when the box is left, and a new settings
-    ' object (as after a restart) reads it back.
+    ' object (as after a restart) reads it back, with the other settings as they were.
     <Fact>
     Public Sub SettingsPageSavesAnEditedBoxOnLeave()
         NewWorkDir()
@@ -25,7 +25,9 @@ Public Class WindowTests
         Dim template = "C:\Vorlagen\a3-" & Guid.NewGuid.ToString("N") & ".slddrt"
         box.Text = template
         Raise(box, "OnLeave")
-        Assert.Equal(template, NewSettings().VorlageA3)
+        Dim restarted = NewSettings()
+        Assert.Equal(template, restarted.VorlageA3)
+        Assert.Equal(restarted.Properties("VorlageA0").DefaultValue, restarted.VorlageA0)
         Assert.Contains("Einstellung: VorlageA3 ist geändert zu:" & template, CType(GetField(form, "lstNestSw"), ListBox).Items.Cast(Of String))
         form.Dispose()
     End Sub
