@@ -163,14 +163,20 @@ Public Class DocumentTests
         Return part
     End Function
 
+    ''' <summary>Table C into the standard configuration; "Werte überschreiben" and "Andere Eigenschaften löschen" both as given.</summary>
+    Private Shared Sub RunTable(form As FormNest01, part As ModelDoc2, overwriteAndDelete As String)
+        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷False÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
+                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ .",
+                   "Werte überschreiben÷" & overwriteAndDelete & "÷ .", "Andere Eigenschaften löschen÷" & overwriteAndDelete & "÷ .")
+    End Sub
+
     ' J26: table C into the standard configuration, keeping existing values and other properties.
     <Fact>
     Public Sub TablePropertiesKeepExistingValues()
         NewWorkDir()
         Dim form = ShowForm()
         Dim part = TablePart(form)
-        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷False÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
-                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ .", "Werte überschreiben÷False÷ .", "Andere Eigenschaften löschen÷False÷ .")
+        RunTable(form, part, "False")
         Dim standard = Props(part, "Standard")
         Assert.Equal({"Alt", "x", """SW-Mass@Standard@Welle.SLDPRT"""}, {standard("Bezeichnung"), standard("Zusatz"), standard("Gewicht")})
         Assert.Equal(3, standard.Count)
@@ -185,8 +191,7 @@ Public Class DocumentTests
         NewWorkDir()
         Dim form = ShowForm()
         Dim part = TablePart(form)
-        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷False÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
-                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ .", "Werte überschreiben÷True÷ .", "Andere Eigenschaften löschen÷True÷ .")
+        RunTable(form, part, "True")
         Dim standard = Props(part, "Standard")
         Assert.Equal({"Bezeichnung=Welle", "Gewicht=""SW-Mass@Standard@Welle.SLDPRT"""}, standard.Select(Function(p) p.Key & "=" & p.Value).OrderBy(Function(p) p))
         form.Dispose()

@@ -1,6 +1,8 @@
 ' Stand-in for the CAD program's API (not the real one): drawings, their sheets and views, the
 ' dimensions and annotations in a view, and bills of materials. Kept in memory; only the members
 ' the program calls, plus public constructors and collections to build input drawings.
+Imports System.Collections
+
 Namespace SolidWorks.Interop.sldworks
 
     Public Class IDrawingDoc
@@ -372,69 +374,61 @@ Namespace SolidWorks.Interop.sldworks
     ''' <summary>The annotation of a centre mark or line: selecting it selects that item in the drawing.</summary>
     Public Class IAnnotation
         Implements IDeletable
-        Private ReadOnly Owner As Object
-        Private ReadOnly View As IView
+        Private ReadOnly Owner As CentreItem
 
-        Friend Sub New(Owner As Object, View As IView)
+        Friend Sub New(Owner As CentreItem)
             Me.Owner = Owner
-            Me.View = View
         End Sub
 
         Public Function Select3(Append As Boolean, Data As SelectData) As Boolean
-            View.Sheet.Drawing.SelectionManager.Add(0, Me, Append, If(Data?.Mark, 0))
+            Owner.View.Sheet.Drawing.SelectionManager.Add(0, Me, Append, If(Data?.Mark, 0))
             Return True
         End Function
 
         Private Sub Delete() Implements IDeletable.Delete
-            View.CenterMarks.Remove(TryCast(Owner, ICenterMark))
-            View.CenterLines.Remove(TryCast(Owner, ICenterLine))
+            Owner.Siblings.Remove(Owner)
         End Sub
+    End Class
+
+    ''' <summary>A centre mark or line in its view's list, detached or not.</summary>
+    Public MustInherit Class CentreItem
+        Public Detached As Boolean
+        Friend ReadOnly View As IView
+        Friend ReadOnly Siblings As IList
+
+        Friend Sub New(View As IView, Detached As Boolean, Siblings As IList)
+            Me.View = View
+            Me.Detached = Detached
+            Me.Siblings = Siblings
+            Siblings.Add(Me)
+        End Sub
+
+        Public Function GetAnnotation() As Object
+            Return New IAnnotation(Me)
+        End Function
+
+        Public Function IsDetached(Index As Integer) As Boolean
+            Return Detached
+        End Function
+
+        Public Function GetNext() As Object
+            Dim index = Siblings.IndexOf(Me) + 1
+            Return If(index < Siblings.Count, Siblings(index), Nothing)
+        End Function
     End Class
 
     Public Class ICenterMark
-        Public Detached As Boolean
-        Private ReadOnly View As IView
-
+        Inherits CentreItem
         Public Sub New(View As IView, Detached As Boolean)
-            Me.View = View
-            Me.Detached = Detached
-            View.CenterMarks.Add(Me)
+            MyBase.New(View, Detached, View.CenterMarks)
         End Sub
-
-        Public Function GetAnnotation() As Object
-            Return New IAnnotation(Me, View)
-        End Function
-
-        Public Function IsDetached(Index As Integer) As Boolean
-            Return Detached
-        End Function
-
-        Public Function GetNext() As Object
-            Return View.CenterMarks.ElementAtOrDefault(View.CenterMarks.IndexOf(Me) + 1)
-        End Function
     End Class
 
     Public Class ICenterLine
-        Public Detached As Boolean
-        Private ReadOnly View As IView
-
+        Inherits CentreItem
         Public Sub New(View As IView, Detached As Boolean)
-            Me.View = View
-            Me.Detached = Detached
-            View.CenterLines.Add(Me)
+            MyBase.New(View, Detached, View.CenterLines)
         End Sub
-
-        Public Function GetAnnotation() As Object
-            Return New IAnnotation(Me, View)
-        End Function
-
-        Public Function IsDetached(Index As Integer) As Boolean
-            Return Detached
-        End Function
-
-        Public Function GetNext() As Object
-            Return View.CenterLines.ElementAtOrDefault(View.CenterLines.IndexOf(Me) + 1)
-        End Function
     End Class
 
     Public Class IBomFeature
