@@ -2,11 +2,6 @@ Imports NestSw
 
 ''' <summary>Chain lists by document type, the built-in set, duplicate and delete (J2, J4, J9).</summary>
 Public Class ChainTests
-    Private Shared Function ChainMenu(form As FormNest01, chain As String, item As String) As Object
-        SetField(form, "MakroKetteNamePub", chain)
-        Return CallPrivate(form, "ContextMenuMakroKette_ItemClicked", Nothing, New ToolStripItemClickedEventArgs(New ToolStripMenuItem(item)))
-    End Function
-
     ' J2: "SldDrw" lists exactly the chains marked Yes for drawings, in MakroSort order (the text).
     <Fact>
     Public Sub DrawingListShowsOnlyDrawingChains()

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports NestSw
 
 ''' <summary>The chain editor: tree, node panels, saving on leave and the tree menu (J10).</summary>
@@ -14,8 +13,7 @@ Public Class EditorTests
         Text1 = AddCommand(Chain, "Bemaßung Text", 5, "Prefix÷<MOD-DIAM>÷ .", "Suffix÷0~0÷ .")
         Tol = AddCommand(Chain, "Bemaßung Toleranz", 10, "Toleranz Typ÷2÷ .")
         Dim form = ShowForm()
-        SetField(form, "MakroKetteNamePub", Chain)
-        CallPrivate(form, "ContextMenuMakroKette_ItemClicked", Nothing, New ToolStripItemClickedEventArgs(New ToolStripMenuItem("Makro anpassen")))
+        ChainMenu(form, Chain, "Makro anpassen")
         Return form
     End Function
 
@@ -26,10 +24,6 @@ Public Class EditorTests
     Private Shared Function Box(form As FormNest01, name As String) As Control
         Return CType(GetField(form, "flpNestSw"), FlowLayoutPanel).Controls.Find(name, True).Single
     End Function
-
-    Private Shared Sub Raise(control As Control, handler As String)
-        GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
-    End Sub
 
     Private Shared Sub TreeMenu(form As FormNest01, item As String)
         CallPrivate(form, "ContextMenuStripTree_ItemClicked", Nothing, New ToolStripItemClickedEventArgs(New ToolStripMenuItem(item)))

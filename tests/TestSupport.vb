@@ -106,6 +106,17 @@ Public Module TestSupport
         Return drawing
     End Function
 
+    ''' <summary>Raises a control's event through its protected On... method, as a user's action does.</summary>
+    Public Sub Raise(control As Control, handler As String)
+        GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>An item of a chain button's menu, clicked for that chain (as the right click sets it).</summary>
+    Public Sub ChainMenu(form As FormNest01, chain As String, item As String)
+        SetField(form, "MakroKetteNamePub", chain)
+        CallPrivate(form, "ContextMenuMakroKette_ItemClicked", Nothing, New ToolStripItemClickedEventArgs(New ToolStripMenuItem(item)))
+    End Sub
+
     Public Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, Flags).Invoke(target, args)
     End Function

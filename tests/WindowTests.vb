@@ -9,10 +9,6 @@ Public Class WindowTests
         Return CType(GetField(form, "flpNestSw"), FlowLayoutPanel).Controls.OfType(Of FlowLayoutPanel).Single
     End Function
 
-    Private Shared Sub Raise(control As Control, handler As String)
-        GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
-    End Sub
-
     ' J5: a sheet template edited on its page is saved when the box is left, and a new settings
     ' object (as after a restart) reads it back, with the other settings as they were.
     <Fact>
