@@ -78,6 +78,8 @@ Namespace SolidWorks.Interop.sldworks
         Public CustomPropertyView As String = ""
         Public TemplateReloads As Integer
         Private ReadOnly Anchors As New Dictionary(Of Integer, TableAnchor)
+        Private Shared ReadOnly PaperSizes As New Dictionary(Of Integer, Double()) From {{6, {0.297, 0.21}}, {7, {0.21, 0.297}}, {8, {0.42, 0.297}},
+            {9, {0.594, 0.42}}, {10, {0.841, 0.594}}, {11, {1.189, 0.841}}}
 
         Public Sub New(Drawing As IDrawingDoc, Name As String)
             Me.Drawing = Drawing
@@ -118,11 +120,9 @@ Namespace SolidWorks.Interop.sldworks
         ''' <summary>A paper code of a standard size (6 to 11) brings its own width and height;
         ''' the given ones count for a user-defined size.</summary>
         Public Function SetSize(PaperSz As Integer, Width As Double, Height As Double) As Boolean
-            Dim sizes As New Dictionary(Of Integer, Double()) From {{6, {0.297, 0.21}}, {7, {0.21, 0.297}}, {8, {0.42, 0.297}},
-                {9, {0.594, 0.42}}, {10, {0.841, 0.594}}, {11, {1.189, 0.841}}}
             PaperSize = PaperSz
-            Me.Width = If(sizes.ContainsKey(PaperSz), sizes(PaperSz)(0), Width)
-            Me.Height = If(sizes.ContainsKey(PaperSz), sizes(PaperSz)(1), Height)
+            Me.Width = If(PaperSizes.ContainsKey(PaperSz), PaperSizes(PaperSz)(0), Width)
+            Me.Height = If(PaperSizes.ContainsKey(PaperSz), PaperSizes(PaperSz)(1), Height)
             Return True
         End Function
 
