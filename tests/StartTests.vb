@@ -2,7 +2,8 @@ Imports NestSw
 
 Public Class StartTests
     ' J1: the window opens after the expiry notice and lists the chains from the database, each
-    ' in the group of its SldPrt/SldAsm/SldDrw mix, with its command options as tooltip.
+    ' in the group of its SldPrt/SldAsm/SldDrw mix, with its command options as tooltip (chain 1's
+    ' tooltip does not take chain 10's).
     <Fact>
     Public Sub LoadListsChainsInTheirGroups()
         NewWorkDir()
@@ -11,6 +12,7 @@ Public Class StartTests
         Dim all = AddChain("Alle Dokumente", "Yes", "Yes", "Yes")
         Dim prtDrw = AddChain("Teil und Zeichnung", "Yes", "No", "Yes")
         AddCommand(prt, "Dokument Eigenschaften", 5, "Eigenschaften Name÷Material÷ .")
+        AddCommand(prt & "0", "Bemaßung Text", 5, "Prefix÷P10÷ ")
         Dim answers As New ModalAnswers
         Dim form = ShowForm(answers)
         answers.Dispose()

@@ -350,22 +350,20 @@ Partial Public Class FormNest01
                 swApp = Nothing
             End If
 
-            If Not IsNothing(strBereichPub) Then strBereichPub = Nothing
+            strBereichPub = "-x-"
             If Not IsNothing(ArrViews) Then ArrViews = Nothing
             If Not IsNothing(strBlatt) Then strBlatt = Nothing
             If Not IsNothing(strBlattAkt) Then strBlattAkt = Nothing
-            If Not IsNothing(strBomName) Then strBomName = Nothing
-            If Not IsNothing(CommandNameArr) Then CommandNameArr = Nothing
+            strBomName = "-x-"
 
         Catch ex As Exception
             ' The failure path clears the same state as the normal path but writes no usage count
             ' and no tblNutzung row.
-            If Not IsNothing(strBereichPub) Then strBereichPub = Nothing
+            strBereichPub = "-x-"
             If Not IsNothing(ArrViews) Then ArrViews = Nothing
             If Not IsNothing(strBlatt) Then strBlatt = Nothing
             If Not IsNothing(strBlattAkt) Then strBlattAkt = Nothing
-            If Not IsNothing(strBomName) Then strBomName = Nothing
-            If Not IsNothing(CommandNameArr) Then CommandNameArr = Nothing
+            strBomName = "-x-"
 
             If Not IsNothing(swApp) Then
                 If swApp.CommandInProgress = True Then swApp.CommandInProgress = False

@@ -548,10 +548,11 @@ Partial Public Class FormNest01
 			Dim myconn As New SQLiteConnection(ConnString)
 			myconn.Open()
 			Dim mycomm As SQLiteCommand = myconn.CreateCommand()
-			' The name is a prefix match, so chain "A1" also collects the commands of "A10". A %
-			' or _ in the name acts as a wildcard, even though the value is bound as a parameter.
+			' The name and its "÷" separator are a prefix match, so chain "A1" does not collect the
+			' commands of "A10". A % or _ in the name acts as a wildcard, even though the value is
+			' bound as a parameter.
 			mycomm.CommandText = "SELECT * FROM tblMakroKetteCommandEnum WHERE MaccComm LIKE @Name || '%' ORDER By ID;"
-			mycomm.Parameters.AddWithValue("@Name", Name)
+			mycomm.Parameters.AddWithValue("@Name", Name & "÷")
 			Dim strEnumName(0) As String
 			Dim u As Integer = 0
 			' If the command query fails, a message is shown and the button is still added. Its
