@@ -64,7 +64,8 @@ Public Class DimensionTests
 
     ' J14, "5": linear dimensions shorter on paper than the threshold get OutIn, the rest Auto.
     ' Threshold on A3: 0.00001 * 1400 * (1 + 50/1000) = 0.0147 m; at 1:10, 146 mm is below and
-    ' 148 mm above. "50.0" is read with the decimal comma.
+    ' 148 mm above. "50.0" is read with the decimal comma. Blatt2's paper size sets no
+    ' adjustment, so each of its views has the threshold 0.003 * 1400 = 4.2, not the one before.
     <Fact>
     Public Sub ArrowSideByThreshold()
         Dim form = Start()
@@ -74,6 +75,12 @@ Public Class DimensionTests
         Next
         RunCommand(form, Drawing, "BemaßungPfeilseiteEinstellen", "Bemaßung Pfeilseite", "Pfeilseite÷5÷ .", "Anpassung A0÷0÷ .", "Anpassung A1÷0÷ .", "Anpassung A2÷0÷ .", "Anpassung A3÷50.0÷ .", "Anpassung A4÷0÷ .", "Bereich÷Blatt÷ .")
         Assert.Equal({1, 1, 0, 0}, {D1, D2, D3, Radial}.Select(Function(d) d.ArrowSide))
+        Drawing.DoublePreferences(26) = 0.003
+        Drawing.CurrentSheet = Drawing.Sheets(1)
+        Dim same = {New IDisplayDimension(Drawing.Sheets(1).Views(0), "D2@Skizze2", 42.1, 2),
+                    New IDisplayDimension(New IView(Drawing.Sheets(1), "Ansicht5") With {.ScaleRatio = New Double() {1, 10}}, "D1@Skizze3", 42.1, 2)}
+        RunCommand(form, Drawing, "BemaßungPfeilseiteEinstellen", "Bemaßung Pfeilseite", "Pfeilseite÷5÷ .", "Anpassung A0÷0÷ .", "Anpassung A1÷0÷ .", "Anpassung A2÷0÷ .", "Anpassung A3÷50.0÷ .", "Anpassung A4÷0÷ .", "Bereich÷Blatt÷ .")
+        Assert.Equal({0, 0}, same.Select(Function(d) d.ArrowSide))
         form.Dispose()
     End Sub
 

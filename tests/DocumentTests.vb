@@ -110,7 +110,8 @@ Public Class DocumentTests
 
     Private Shared ReadOnly NoTexts As String() = {"Text2÷0~0÷ .", "Wert2÷0~0÷ .", "Text3÷0~0÷ .", "Wert3÷0~0÷ .", "Text4÷0~0÷ .", "Wert4÷0~0÷ ."}
 
-    ' J25: one property from its text and value parts into the standard and derived configurations.
+    ' J25: one property from its text and value parts into the standard and derived configurations,
+    ' each linked to its own configuration.
     <Fact>
     Public Sub PropertyIntoChosenConfigurations()
         NewWorkDir()
@@ -119,9 +120,8 @@ Public Class DocumentTests
         RunCommand(form, part, "Eigenschaften", "Dokument Eigenschaften", {"Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷True÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
                    "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Eigenschaften Name÷Bezeichnung÷ .",
                    "DataTyp÷30÷ .", "Text1÷Welle aus ÷ .", "Wert1÷SW-Material÷ ."}.Concat(NoTexts).ToArray)
-        Dim expected = "Welle aus ""SW-Material@Standard@Welle.SLDPRT"""
-        Assert.Equal(expected, Props(part, "Standard")("Bezeichnung"))
-        Assert.Equal(expected, Props(part, "Lang")("Bezeichnung"))
+        Assert.Equal("Welle aus ""SW-Material@Standard@Welle.SLDPRT""", Props(part, "Standard")("Bezeichnung"))
+        Assert.Equal("Welle aus ""SW-Material@Lang@Welle.SLDPRT""", Props(part, "Lang")("Bezeichnung"))
         Assert.Empty(Props(part, "Kurz"))
         Assert.Empty(Props(part, ""))
         form.Dispose()
@@ -163,14 +163,15 @@ Public Class DocumentTests
         Return part
     End Function
 
-    ''' <summary>Table C into the standard configuration; "Werte überschreiben" and "Andere Eigenschaften löschen" both as given.</summary>
+    ''' <summary>Table C into the standard and the derived configuration; "Werte überschreiben" and "Andere Eigenschaften löschen" both as given.</summary>
     Private Shared Sub RunTable(form As FormNest01, part As ModelDoc2, overwriteAndDelete As String)
-        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷False÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
+        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷True÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
                    "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ .",
                    "Werte überschreiben÷" & overwriteAndDelete & "÷ .", "Andere Eigenschaften löschen÷" & overwriteAndDelete & "÷ .")
     End Sub
 
-    ' J26: table C into the standard configuration, keeping existing values and other properties.
+    ' J26: table C into the standard configuration, keeping existing values and other properties;
+    ' the derived one, which has none, gets all, linked to itself.
     <Fact>
     Public Sub TablePropertiesKeepExistingValues()
         NewWorkDir()
@@ -180,7 +181,7 @@ Public Class DocumentTests
         Dim standard = Props(part, "Standard")
         Assert.Equal({"Alt", "x", """SW-Mass@Standard@Welle.SLDPRT"""}, {standard("Bezeichnung"), standard("Zusatz"), standard("Gewicht")})
         Assert.Equal(3, standard.Count)
-        Assert.Empty(Props(part, "Lang"))
+        Assert.Equal({"Bezeichnung=Welle", "Gewicht=""SW-Mass@Lang@Welle.SLDPRT"""}, Props(part, "Lang").Select(Function(p) p.Key & "=" & p.Value).OrderBy(Function(p) p))
         form.Dispose()
     End Sub
 
@@ -194,6 +195,7 @@ Public Class DocumentTests
         RunTable(form, part, "True")
         Dim standard = Props(part, "Standard")
         Assert.Equal({"Bezeichnung=Welle", "Gewicht=""SW-Mass@Standard@Welle.SLDPRT"""}, standard.Select(Function(p) p.Key & "=" & p.Value).OrderBy(Function(p) p))
+        Assert.Equal({"Bezeichnung=Welle", "Gewicht=""SW-Mass@Lang@Welle.SLDPRT"""}, Props(part, "Lang").Select(Function(p) p.Key & "=" & p.Value).OrderBy(Function(p) p))
         form.Dispose()
     End Sub
 

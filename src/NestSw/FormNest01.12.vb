@@ -330,8 +330,9 @@ Partial Public Class FormNest01
                     oProp = oSheet.GetProperties2
                     iPapier = oProp(0)
 
-                    ' Only A0 to A3 and the vertical A4 size assign an adjustment here; no other
-                    ' paper size sets ArrowZiel in these lines.
+                    ' Each view starts with no adjustment; only A0 to A3 and the vertical A4 size
+                    ' assign one here.
+                    ArrowZiel = 0
                     If iPapier = swDwgPaperSizes_e.swDwgPaperA0size Then ArrowZiel = Blattdoppelt 'A0
                     If iPapier = swDwgPaperSizes_e.swDwgPaperA1size Then ArrowZiel = AnpassungA1 'A1
                     If iPapier = swDwgPaperSizes_e.swDwgPaperA2size Then ArrowZiel = AnpassungA2 'A2

@@ -244,13 +244,13 @@ Partial Public Class FormNest01
                     ' Each unset ("0~0") text or value part is skipped. The rest is joined in the
                     ' order Text1, Wert1 to Text4, Wert4.
                     If Not EigText1 = "0~0" Then ewN = EigText1
-                    If Not EigWert1 = "0~0" Then ewN = ewN & """" & EigWert1 & "@" & ArrConfigShReturn(0) & "@" & ActDocNameExt & """"
+                    If Not EigWert1 = "0~0" Then ewN = ewN & """" & EigWert1 & "@" & ArrConfigShReturn(i) & "@" & ActDocNameExt & """"
                     If Not EigText2 = "0~0" Then ewN = ewN & EigText2
-                    If Not EigWert2 = "0~0" Then ewN = ewN & """" & EigWert2 & "@" & ArrConfigShReturn(0) & "@" & ActDocNameExt & """"
+                    If Not EigWert2 = "0~0" Then ewN = ewN & """" & EigWert2 & "@" & ArrConfigShReturn(i) & "@" & ActDocNameExt & """"
                     If Not EigText3 = "0~0" Then ewN = ewN & EigText3
-                    If Not EigWert3 = "0~0" Then ewN = ewN & """" & EigWert3 & "@" & ArrConfigShReturn(0) & "@" & ActDocNameExt & """"
+                    If Not EigWert3 = "0~0" Then ewN = ewN & """" & EigWert3 & "@" & ArrConfigShReturn(i) & "@" & ActDocNameExt & """"
                     If Not EigText4 = "0~0" Then ewN = ewN & EigText4
-                    If Not EigWert4 = "0~0" Then ewN = ewN & """" & EigWert4 & "@" & ArrConfigShReturn(0) & "@" & ActDocNameExt & """"
+                    If Not EigWert4 = "0~0" Then ewN = ewN & """" & EigWert4 & "@" & ArrConfigShReturn(i) & "@" & ActDocNameExt & """"
                     lstNestSw.Items.Add("Konfiguration zu aktualisieren: " & ArrConfigShReturn(i))
                     ' CInt throws if DataTyp is missing (left at "") or not numeric. The Catch
                     ' logs it, and the remaining configurations are skipped.

@@ -329,10 +329,10 @@ Partial Public Class FormNest01
 
                 valCustomR = ""
 
-                ' Get2 writes the stored value back into ArEigSeT_0(i4), so the following
-                ' configurations use this read-back text instead of the table text.
-                custPropMgrX.Get2(ArEigNam_0(i4), ArEigSeT_0(i4), valCustomR)
-                lstNestSw.Items.Add("Name: " & ArEigNam_0(i4) & "    Value: " & ArEigSeT_0(i4) & "    Resolved value: " & valCustomR)
+                ' Get2 reads the stored value back into valCustom for the log; the following
+                ' configurations keep the table text.
+                custPropMgrX.Get2(ArEigNam_0(i4), valCustom, valCustomR)
+                lstNestSw.Items.Add("Name: " & ArEigNam_0(i4) & "    Value: " & valCustom & "    Resolved value: " & valCustomR)
             Else
                 logCustom = False
                     ' Only table names that do not exist yet in this configuration are written in
@@ -360,8 +360,8 @@ Partial Public Class FormNest01
                     End If
 
                     valCustomR = ""
-                    custPropMgrX.Get2(ArEigNam_0(i4), ArEigSeT_0(i4), valCustomR)
-                    lstNestSw.Items.Add("Name: " & ArEigNam_0(i4) & "    Value: " & ArEigSeT_0(i4) & "    Resolved value: " & valCustomR)
+                    custPropMgrX.Get2(ArEigNam_0(i4), valCustom, valCustomR)
+                    lstNestSw.Items.Add("Name: " & ArEigNam_0(i4) & "    Value: " & valCustom & "    Resolved value: " & valCustomR)
                 End If
             End If
 
