@@ -76,6 +76,19 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
+    ' J27: a BOM that cannot be deleted is logged and stepped over; the new one is still inserted.
+    <Fact>
+    Public Sub InsertBomStepsOverUndeletableOne()
+        Dim form = Start()
+        Drawing.Features.Last.Deletable = False
+        Drawing.SelectionManager.Add(12, Views()(0))
+        Dim log = RunCommand(form, Drawing, "StueckListeEin", "Stückliste Einfügen", Options("False", "True"))
+        Assert.Single(Drawing.Sheet("Blatt2").Tables)
+        Assert.Single(Drawing.Sheet("Blatt1").Tables)
+        Assert.Single(log.Where(Function(l) l.StartsWith("Stückliste nicht gelöscht")))
+        form.Dispose()
+    End Sub
+
     ' J27 needs a selected view: without one it says so and inserts nothing.
     <Fact>
     Public Sub InsertBomNeedsASelectedView()
@@ -84,6 +97,7 @@ Public Class BomTests
             RunCommand(form, Drawing, "StueckListeEin", "Stückliste Einfügen", Options("False", "True"))
             Assert.Equal({"Es muss ein Ansicht gewählt sein!!! "}, answers.Texts)
         End Using
+        Assert.False(New SldWorks().CommandInProgress)
         Assert.Empty(Drawing.Sheet("Blatt1").Tables)
         Assert.Single(Drawing.Sheet("Blatt2").Tables)
         form.Dispose()

@@ -145,6 +145,17 @@ Public Class DimensionTests
         Assert.Equal(2, tolerance.FitDisplayStyle)
         Assert.True(tolerance.ShowParenthesis)
         Assert.Equal(0, D1.Dimension.Tolerance.Type)
+        ' Under a culture with the decimal point, "0.05" is read as 0.05 all the same.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            SelectDimensions(D1)
+            RunCommand(form, Drawing, "BemassungToleranz", "Bemaßung Toleranz", "Toleranz Typ÷2÷ .", "Min Wert÷0.05÷ .", "Max Wert÷0.1÷ .", "Anpassen der Anzeigeart÷2÷ .", "Klammern anzeigen÷True÷ .")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(0.00005, D1.Dimension.Tolerance.MinValue, 10)
+        Assert.Equal(0.0001, D1.Dimension.Tolerance.MaxValue, 10)
         form.Dispose()
     End Sub
 

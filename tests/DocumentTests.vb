@@ -79,32 +79,53 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J24: the cut-list folders with bodies are excluded, and the part is rebuilt.
+    ' J19: slot 1 at "0~0" is not filled: the current state keeps its hidden parts, and the
+    ' sub-assembly gets slot 2's state.
+    <Fact>
+    Public Sub DisplayStateSlotLeftOut()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim asm As New IAssemblyDoc("C:\Konstruktion\Getriebe.SLDASM")
+        Dim config As New Configuration(asm, "Standard") With {.ActiveDisplayState = "Alt"}
+        config.DisplayStates.Add("Alt")
+        config.RootComponent = New Component2(Nothing, "Getriebe", asm)
+        Dim welle As New Component2(config.RootComponent, "Welle-1", New ModelDoc2("C:\Konstruktion\Welle.SLDPRT", 1))
+        welle.HiddenIn.Add("Alt")
+        Dim lager As New Component2(config.RootComponent, "Lager-1", New IAssemblyDoc("C:\Konstruktion\Lager.SLDASM"))
+        RunCommand(form, asm, "AnzeigestatusNormteile", "Dokument Anzeigestatus Normteile", "Andere Anzeigestatus löschen÷False÷ .", "Unterbaugruppe bearbeiten÷False÷ .",
+                   "IsFastener÷False÷ .", "Anzeigestatus 1÷0~0÷ .", "Anzeigestatus 2÷Ohne Muster÷ .", "Anzeigestatus 3÷0~0÷ .", "Anzeigestatus Aktiv÷2÷ .")
+        Assert.Equal({"Alt", "Ohne Muster"}, config.DisplayStates)
+        Assert.Equal({"Alt"}, welle.HiddenIn)
+        Assert.Equal("Ohne Muster", lager.ReferencedDisplayState2)
+        form.Dispose()
+    End Sub
+
+    ' J19 on a part: its display states are replaced by one.
+    <Fact>
+    Public Sub DisplayStatesOfAPart()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim part = NewPart()
+        part.Configurations(0).DisplayStates.AddRange({"Alt", "Zwei"})
+        RunCommand(form, part, "AnzeigestatusNormteile", "Dokument Anzeigestatus Normteile", "Anzeigestatus 1÷Alle÷ .", "Anzeigestatus 2÷0~0÷ .", "Anzeigestatus 3÷0~0÷ .")
+        Assert.Equal({"Anzeigestatus1"}, part.Configurations(0).DisplayStates)
+        form.Dispose()
+    End Sub
+
+    ' J24: the cut-list folders with bodies are excluded, one without bodies is skipped, and the
+    ' part is rebuilt.
     <Fact>
     Public Sub CutListFoldersExcluded()
         NewWorkDir()
         Dim form = ShowForm()
         Dim part = NewPart()
         Dim extrude As New Feature(part, "Linear austragen1", "Extrusion")
+        Dim empty As New Feature(part, "Schnittliste0", "CutListFolder") With {.SpecificFeature = New BodyFolder}
         Dim folder1 As New Feature(part, "Schnittliste1", "CutListFolder") With {.SpecificFeature = New BodyFolder With {.BodyCount = 2}}
         Dim folder2 As New Feature(part, "Schnittliste2", "CutListFolder") With {.SpecificFeature = New BodyFolder With {.BodyCount = 1}}
         RunCommand(form, part, "ExcludeFromCutListe", "Dokument ExcludeFromCutList", "Keine÷0~0÷ .")
-        Assert.Equal({False, True, True}, part.Features.Select(Function(f) f.ExcludeFromCutList))
+        Assert.Equal({False, False, True, True}, part.Features.Select(Function(f) f.ExcludeFromCutList))
         Assert.Equal(1, part.RebuildCount)
-        form.Dispose()
-    End Sub
-
-    ' J24: a cut-list folder without bodies ends the command: later folders stay, no rebuild.
-    <Fact>
-    Public Sub EmptyCutListFolderEndsTheCommand()
-        NewWorkDir()
-        Dim form = ShowForm()
-        Dim part = NewPart()
-        Dim empty As New Feature(part, "Schnittliste1", "CutListFolder") With {.SpecificFeature = New BodyFolder}
-        Dim full As New Feature(part, "Schnittliste2", "CutListFolder") With {.SpecificFeature = New BodyFolder With {.BodyCount = 3}}
-        RunCommand(form, part, "ExcludeFromCutListe", "Dokument ExcludeFromCutList", "Keine÷0~0÷ .")
-        Assert.False(full.ExcludeFromCutList)
-        Assert.Equal(0, part.RebuildCount)
         form.Dispose()
     End Sub
 
@@ -163,21 +184,23 @@ Public Class DocumentTests
         Return part
     End Function
 
-    ''' <summary>Table C into the standard and the derived configuration; "Werte überschreiben" and "Andere Eigenschaften löschen" both as given.</summary>
+    ''' <summary>Table C into the standard and the derived configuration; "Werte überschreiben" and
+    ''' "Andere Eigenschaften löschen" both as given, or both left out for Nothing.</summary>
     Private Shared Sub RunTable(form As FormNest01, part As ModelDoc2, overwriteAndDelete As String)
-        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", "Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷True÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
-                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ .",
-                   "Werte überschreiben÷" & overwriteAndDelete & "÷ .", "Andere Eigenschaften löschen÷" & overwriteAndDelete & "÷ .")
+        Dim options = {"Konfiguration-Alle÷False÷ .", "Konfiguration-abgeleitete÷True÷ .", "Konfiguration-Benutzerdefiniert÷False÷ .",
+                   "Konfiguration-Standard÷True÷ .", "Abgeleitete-StandardSM-FLAT-PATTERN÷False÷ .", "Konfigurationen÷0~0÷ .", "Tabellenname÷Tabelle C÷ ."}
+        If overwriteAndDelete IsNot Nothing Then options = options.Concat({"Werte überschreiben÷" & overwriteAndDelete & "÷ .", "Andere Eigenschaften löschen÷" & overwriteAndDelete & "÷ ."}).ToArray
+        RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", options)
     End Sub
 
-    ' J26: table C into the standard configuration, keeping existing values and other properties;
-    ' the derived one, which has none, gets all, linked to itself.
+    ' J26: table C into the standard configuration, keeping existing values and other properties
+    ' (options left out count as False); the derived one, which has none, gets all, linked to itself.
     <Fact>
     Public Sub TablePropertiesKeepExistingValues()
         NewWorkDir()
         Dim form = ShowForm()
         Dim part = TablePart(form)
-        RunTable(form, part, "False")
+        RunTable(form, part, Nothing)
         Dim standard = Props(part, "Standard")
         Assert.Equal({"Alt", "x", """SW-Mass@Standard@Welle.SLDPRT"""}, {standard("Bezeichnung"), standard("Zusatz"), standard("Gewicht")})
         Assert.Equal(3, standard.Count)

@@ -121,6 +121,25 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
+    ' J23: "100" keeps a user-defined paper with its size; scales of 500 and more step from the
+    ' last entry of the table, each view from its own scale.
+    <Fact>
+    Public Sub SheetSetupKeepsUserSizeAndStepsLargeScales()
+        NewWorkDir()
+        Dim form = ShowForm()
+        Dim drawing = NewDrawing()
+        drawing.Sheet("Blatt1").SetProperties2(12, 12, 1, 500, True, 0.5, 0.3, True)
+        View(drawing, "Ansicht2").ScaleRatio = New Double() {1, 500}
+        drawing.SelectionManager.Add(12, View(drawing, "Ansicht1"))
+        drawing.SelectionManager.Add(12, View(drawing, "Ansicht2"))
+        RunCommand(form, drawing, "SheetSetup", "Dokument Blatt einstellen", "Blattname÷0~0÷ .", "Blatt Grosse÷100÷ .", "Vorlage Grosse÷100÷ .",
+                   "Blatt Vorlage÷0~0÷ .", "Blattmaßstab anpassen÷Vergr÷ .", "Ansichtmaßstab anpassen÷Verkl÷ .", "Bereich÷Ansicht÷ .")
+        Assert.Equal({12.0, 12, 1, 200, 1, 0.5, 0.3, 1}, CType(drawing.Sheet("Blatt1").GetProperties2, Double()))
+        Assert.Equal({1.0, 20}, CType(View(drawing, "Ansicht1").ScaleRatio, Double()))
+        Assert.Equal({1.0, 500}, CType(View(drawing, "Ansicht2").ScaleRatio, Double()))
+        form.Dispose()
+    End Sub
+
     ' J23: a template path that does not exist stops the command with its message; the sheet stays.
     <Fact>
     Public Sub SheetSetupRefusesMissingTemplate()

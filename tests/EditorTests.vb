@@ -54,6 +54,7 @@ Public Class EditorTests
         Assert.Equal(id & "÷" & Chain & "÷Bemaßen neu÷Yes÷No÷Yes÷4", root.Text)
 
         Tree(form).SelectedNode = root.Nodes(1)
+        Assert.True(text.IsDisposed)
         Dim sort = Box(form, "Sort")
         sort.Text = "1"
         Raise(sort, "OnLeave")

@@ -427,9 +427,10 @@ Partial Public Class FormNest01
                 ' Each view is activated on its own sheet, taken from the parallel strBlatt entry.
                 IswDrawing.ActivateSheet(strBlatt(ViewIx))
 
-                ' The first Select3 with Append False replaces any earlier selection; every later
-                ' one appends, so the per-view delete removes only what was picked in this view.
+                ' The selection is cleared first, and the first Select3 with Append False replaces
+                ' it anyway; so the per-view delete removes only what was picked in this view.
                 blnSelect = False
+                IswModel.ClearSelection2(True)
                 If IswDrawing.ActivateView(ArrViews(ViewIx).GetName2) = True Then
                     Dim IswDrawingView As IView
                     IswDrawingView = IswDrawing.ActiveDrawingView

@@ -238,26 +238,25 @@ Partial Public Class FormNest01
                 End If
 
                 If ArrEnumName(i) = "Anpassung A0" Then
-                    ' CDbl parses with the current culture, so the dot is swapped for a comma.
-                    ' This assumes a culture whose decimal separator is the comma, where "12.5"
-                    ' becomes "12,5" and reads as 12.5.
-                    PunktA0 = Replace(ArrEnumWert(i), ".", ",")
+                    ' CDbl parses with the current culture, so the dot is swapped for that
+                    ' culture's decimal separator, and "12.5" reads as 12.5 under any culture.
+                    PunktA0 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
 
                 If ArrEnumName(i) = "Anpassung A1" Then
-                    PunktA1 = Replace(ArrEnumWert(i), ".", ",")
+                    PunktA1 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
 
                 If ArrEnumName(i) = "Anpassung A2" Then
-                    PunktA2 = Replace(ArrEnumWert(i), ".", ",")
+                    PunktA2 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
 
                 If ArrEnumName(i) = "Anpassung A3" Then
-                    PunktA3 = Replace(ArrEnumWert(i), ".", ",")
+                    PunktA3 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
 
                 If ArrEnumName(i) = "Anpassung A4" Then
-                    PunktA4 = Replace(ArrEnumWert(i), ".", ",")
+                    PunktA4 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
 
 

@@ -292,11 +292,10 @@ Partial Public Class FormNest01
                 If ArrEnumName(i) = "Toleranz Typ" Then strToleranzTyp = ArrEnumWert(i)
                 If ArrEnumName(i) = "Bohrung" Then strBohrung = ArrEnumWert(i)
                 If ArrEnumName(i) = "Welle" Then strWelle = ArrEnumWert(i)
-                ' The decimal point is swapped for a comma before the implicit conversion to
-                ' Double below. "0.05" becomes "0,05", which reads as 0.05 only under a culture
-                ' with a comma separator.
-                If ArrEnumName(i) = "Min Wert" Then strMinWert = Replace(ArrEnumWert(i), ".", ",")
-                If ArrEnumName(i) = "Max Wert" Then strMaxWert = Replace(ArrEnumWert(i), ".", ",")
+                ' The decimal point is swapped for the culture's decimal separator before the
+                ' implicit conversion to Double below, so "0.05" reads as 0.05 under any culture.
+                If ArrEnumName(i) = "Min Wert" Then strMinWert = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
+                If ArrEnumName(i) = "Max Wert" Then strMaxWert = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 If ArrEnumName(i) = "Anpassen der Anzeigeart" Then strAnzeigeart = ArrEnumWert(i)
                 If ArrEnumName(i) = "Klammern anzeigen" Then strKlammer = ArrEnumWert(i)
             Next i

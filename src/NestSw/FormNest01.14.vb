@@ -137,11 +137,11 @@ Partial Public Class FormNest01
 
         Dim BaugruppeComp As Component2
         ' vComponents holds only the direct children of the root. It is read once, and that same
-        ' list is used for every state below.
+        ' list is used for every state below. A part has no root component and no children.
         BaugruppeComp = Baugruppe.GetRootComponent3(True)
 
         Dim vComponents As Object
-        vComponents = BaugruppeComp.GetChildren()
+        If Not BaugruppeComp Is Nothing Then vComponents = BaugruppeComp.GetChildren()
 
         Dim nConfigName As String
         nConfigName = Baugruppe.Name
@@ -368,6 +368,8 @@ Partial Public Class FormNest01
                 Dim zaehlerSel As Integer = 0
                 ' Every unsuppressed child is added to one selection. The append flag True keeps
                 ' the earlier picks, and ShowComponent2 then makes them all visible in state 1.
+                ' A slot 1 at "0~0" is not filled.
+                If TrueAnz1 Then
                 For i = 0 To intStOhneNt
 
                     zaehlerSel = zaehlerSel + 1
@@ -401,6 +403,7 @@ Partial Public Class FormNest01
                     Next
 
                 Next
+                End If
 
                 IswModel.ClearSelection2(True)
                 TrueAnzAkt = IswModel.EditRebuild3
@@ -528,6 +531,7 @@ Partial Public Class FormNest01
             If swApp.CommandInProgress = True Then
                 swApp.CommandInProgress = False
             End If
+            lstNestSw.Items.Add("AnzeigestatusNormteile: ::::::::::::::::::::::::::::::  " & ex.Message)
         End Try
 
     End Sub

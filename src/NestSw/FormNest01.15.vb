@@ -61,7 +61,7 @@ Partial Public Class FormNest01
         Dim selMgr As ISelectionMgr = IswModel.SelectionManager
         Dim iarrIndex As Integer = -1
         ' The first visible view fills slot 0. With none visible, one empty line is still listed.
-        Dim arrSt(0) As String
+        Dim arrSt() As String = {""}
         Try
             If swApp.CommandInProgress = False Then swApp.CommandInProgress = True
             IswDrawing = IswModel

@@ -75,8 +75,8 @@ Partial Public Class FormNest01
             End If
             ' Each block tests the value left by the blocks above it. Inputs 0 to 5 are rewritten
             ' to codes 6 to 11, which no later test matches, so only one block ever fires.
-            ' Example: input 0 gives 1.189 x 0.841 m and code 11. Any other input, such as 100,
-            ' keeps its code and leaves width and height at 0.
+            ' Example: input 0 gives 1.189 x 0.841 m and code 11. Any other input keeps its code
+            ' and leaves width and height at 0; 100 takes the old ones below.
             If intSheetSize = 0 Then
                 dblBreite = 1.189
                 dblHoehe = 0.841
@@ -156,9 +156,9 @@ Partial Public Class FormNest01
             intScale1 = intScale1alt
             intScale2neu = intScale2alt
 
-            ' 100 means "keep the current size". It is tested after the 0 to 5 mapping, so it
-            ' survives that mapping.
-            If intSheetSize = 100 Then intSheetSize = intBlattGrosseAlt
+            ' 100 means "keep the current size", with its width and height. It is tested after the
+            ' 0 to 5 mapping, so it survives that mapping.
+            If intSheetSize = 100 Then intSheetSize = intBlattGrosseAlt : dblBreite = dblWidthAlt : dblHoehe = dblHeightAlt
             If strVorlGrosse = 100 Then strVorlGrosse = intVorlGrosseAlt
             ' Nine scale denominators. Comparisons against these strings convert them to numbers.
             Dim dblScaleArr As Array = {"1", "2", "5", "10", "20", "50", "100", "200", "500"}
@@ -169,8 +169,9 @@ Partial Public Class FormNest01
             Dim zaehler As Integer = intBlattGrosseAlt - intSheetSize
 
             ' Picks i with table(i) <= denominator < table(i+1), so values between steps round
-            ' down (25 gives index 4). A denominator below 1 or at least 500 matches nothing and
-            ' leaves i1 unchanged.
+            ' down (25 gives index 4). A denominator of at least 500 gives the last index, one
+            ' below 1 the first.
+            If intScale2alt >= dblScaleArr(8) Then i1 = 8
             For i = 0 To 7
                 If intScale2alt >= dblScaleArr(i) And intScale2alt < dblScaleArr(i + 1) Then
                     i1 = i
@@ -354,6 +355,7 @@ Partial Public Class FormNest01
                     For v = 0 To ArrViews.GetUpperBound(0)
                         lstNestSw.Items.Add("View.GetName2  " & ArrViews(v).GetName2)
                         dblScaleArr1 = ArrViews(v).ScaleRatio
+                        If dblScaleArr1(1) >= dblScaleArr(8) Then i1 = 8 Else i1 = 0
                         For iScale As Integer = 0 To 7
                             ' ScaleRatio is numerator, denominator. Only the denominator is
                             ' stepped.
@@ -388,6 +390,7 @@ Partial Public Class FormNest01
                                 ' Reuses intScale2alt for this view's recorded denominator,
                                 ' converted to Integer.
                                 intScale2alt = dblScale2Old(iView)
+                                If intScale2alt >= dblScaleArr(8) Then i1 = 8 Else i1 = 0
                                 For iScale As Integer = 0 To 7
                                     If intScale2alt >= dblScaleArr(iScale) And intScale2alt < dblScaleArr(iScale + 1) Then
                                         i1 = iScale

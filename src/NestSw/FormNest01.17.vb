@@ -40,12 +40,10 @@ Partial Public Class FormNest01
                 If FeatureCutL.GetTypeName2 = "CutListFolder" Then
                     CutLFolder = FeatureCutL.GetSpecificFeature2
                     countBody = CutLFolder.GetBodyCount
-                    ' A folder with no bodies ends the whole pass. Folders after it are not
-                    ' visited, and the rebuild below does not run for the ones already flagged.
+                    ' A folder with no bodies is skipped; the pass goes on with the next feature.
                     If countBody < 1 Then
-                        Cursor = Cursors.Default
-                        If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
-                        Exit Sub
+                        FeatureCutL = FeatureCutL.GetNextFeature
+                        Continue Do
                     End If
                     lstNestSw.Items.Add("Feature name: " & FeatureCutL.Name)
                     lstNestSw.Items.Add("  Feature type: " & FeatureCutL.GetTypeName2)

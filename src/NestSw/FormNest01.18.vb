@@ -293,7 +293,7 @@ Partial Public Class FormNest01
             End If
 
             ' alle Eigenschaften löschen, die nicht in der Tabelle stehen
-            If TblEigLoeschen Then
+            If TblEigLoeschen = "True" Then
                 ' A configuration property is deleted when its name matches no table name. The
                 ' comparison is exact and case-sensitive.
                 For i4 As Integer = 0 To nch
@@ -314,7 +314,7 @@ Partial Public Class FormNest01
                 val = Nothing
 
                 '              nur  vorhandene Eigenschaften überschreiben oder einfügen, dann weiter                        
-            If TblCustomProperty2 Or nch < 0 Then
+            If TblCustomProperty2 = "True" Or nch < 0 Then
                 val = ArEigSeT_0(i4)
                 If Strings.Left(ArEigSeT_0(i4), 3) = "SW-" Then
                     val = """" & ArEigSeT_0(i4) & "@" & ArrConfNames(i2) & "@" & ActDocNameExt & """"

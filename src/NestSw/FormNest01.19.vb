@@ -72,6 +72,7 @@ Partial Public Class FormNest01
                 swView = swSelMgr.GetSelectedObject(1)
             Else
                 MessageBox.Show("Es muss ein Ansicht gewählt sein!!! ")
+                If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
                 Exit Sub
             End If
 
@@ -84,11 +85,11 @@ Partial Public Class FormNest01
             If eut002anchorNew = "True" Then useAnchor = True
             Dim PositionX As Double
             Dim PositionY As Double
-            ' The "." is turned into "," before the implicit conversion, which follows the current
-            ' culture and so expects a comma as the decimal mark. Text that is not a number throws
-            ' and ends up in the outer Catch.
-            PositionX = Replace(eut002xNew, ".", ",")
-            PositionY = Replace(eut002yNew, ".", ",")
+            ' The "." is turned into the current culture's decimal mark before the implicit
+            ' conversion, which follows that culture. Text that is not a number throws and ends up
+            ' in the outer Catch.
+            PositionX = Replace(eut002xNew, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
+            PositionY = Replace(eut002yNew, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
             Dim AnchorType As Integer
             ' Implicit String to Integer conversion: an empty or missing setting throws here and
             ' the table is not inserted.
@@ -101,6 +102,7 @@ Partial Public Class FormNest01
             ' The template file must exist on disk before anything is deleted or inserted.
             If Not IO.File.Exists(tableTemplateString) Then
                 MessageBox.Show("StueckListeEin: Template existiert nicht!!!   " & tableTemplateString)
+                If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
                 Exit Sub
             End If
             Dim hiddenDb As Boolean = False
@@ -147,14 +149,15 @@ Partial Public Class FormNest01
                         If IswModel.Extension.DeleteSelection2(2) Then
                             lstNestSw.Items.Add("Stückliste gelöscht !!! " & swFeature.Name)
                             lstNestSw.Items.Add("")
+                            ' Restarts the walk from the first feature after a deletion, so the
+                            ' loop never steps on from a feature that has just been removed from
+                            ' the tree. A table that was not deleted is stepped over.
+                            swFeature = IswModel.FirstFeature
                         Else
                             lstNestSw.Items.Add("Stückliste nicht gelöscht !!! " & swFeature.Name)
                             lstNestSw.Items.Add("")
                         End If
                         lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
-                        ' Restarts the walk from the first feature after a deletion, so the loop
-                        ' never steps on from a feature that has just been removed from the tree.
-                        swFeature = IswModel.FirstFeature
                     End If
                     swFeature = swFeature.GetNextFeature
                 End While
@@ -164,7 +167,7 @@ Partial Public Class FormNest01
             Dim RfgModelName As String
             Dim compView As String
             compView = swView.GetReferencedModelName
-            Dim viewConfigName As String = swView.ReferencedConfiguration
+            Dim viewConfigName As String = eut002ConfigurationNew
             If eut002ConfigurationNew = "Ansicht" Then viewConfigName = swView.ReferencedConfiguration
             '....................................
             Dim SheetFormat As String
@@ -256,14 +259,14 @@ Partial Public Class FormNest01
                     Try
                         ' A bad number is reported and counts as 0, so the position is still
                         ' computed, from 0 instead of the intended value.
-                        wertX1 = Replace(teileX(0), ".", ",")
+                        wertX1 = Replace(teileX(0), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                     Catch exX1 As Exception
                         MessageBox.Show("AnchorX 1 stimmt nicht!!!   " & vbCrLf & exX1.Message)
                         wertX1 = 0
                     End Try
                 End If
                 Try
-                    wertX2 = Replace(teileX(1), ".", ",")
+                    wertX2 = Replace(teileX(1), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 Catch exX2 As Exception
                     MessageBox.Show("AnchorX 2 stimmt nicht!!!   " & vbCrLf & exX2.Message)
                     wertX2 = 0
@@ -277,14 +280,14 @@ Partial Public Class FormNest01
                     wertY1 = sizeH
                 Else
                     Try
-                        wertY1 = Replace(teileY(0), ".", ",")
+                        wertY1 = Replace(teileY(0), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                     Catch exY1 As Exception
                         MessageBox.Show("AnchorY 1 stimmt nicht!!!   " & vbCrLf & exY1.Message)
                         wertY1 = 0
                     End Try
                 End If
                 Try
-                    wertY2 = Replace(teileY(1), ".", ",")
+                    wertY2 = Replace(teileY(1), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 Catch exY2 As Exception
                     MessageBox.Show("AnchorY 2 stimmt nicht!!!   " & vbCrLf & exY2.Message)
                     wertY2 = 0
@@ -303,6 +306,7 @@ Partial Public Class FormNest01
                     lstNestSw.Items.Add("Stückliste nicht eingefügt!")
                     lstNestSw.Items.Add("")
                     lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
+                    If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
                     Exit Sub
                 End If
                 bomFeat = vBomTable.BomFeature

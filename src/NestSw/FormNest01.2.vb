@@ -350,8 +350,8 @@ Partial Public Class FormNest01
 
     ''' <summary>
     ''' Each double-click toggles the text between "Name" and "Nutzung"; any other text, empty
-    ''' included, becomes "Name". The result is written to the settings and saved at once, on every
-    ''' double-click.
+    ''' included, becomes "Name". The result is written to the setting named like the box and saved
+    ''' at once, on every double-click.
     ''' </summary>
     Private Sub NameNutzung(sender As Object, e As EventArgs)
         Try
@@ -366,7 +366,7 @@ Partial Public Class FormNest01
                 Case Else
                     txt200.Text = "Name"
             End Select
-            setTing.VorlageA0 = txt200.Text
+            setTing(name) = txt200.Text
             setTing.Save()
         Catch ex As Exception
             MessageBox.Show("NameNutzung: " & ex.Message)

@@ -30,12 +30,14 @@ Partial Public Class FormNest01
             ' Both must be filled before this runs.
             If IsNothing(strBlatt) Or IsNothing(ArrViews) Or IsNothing(ArrEnumName) Or IsNothing(ArrEnumWert) Or IsNothing(ArrEnumbol) Then
                 lstNestSw.Items.Add("strBlat or ArrViews ist nothing !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
+                If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
                 Return
             End If
 
             If ArrEnumName.GetUpperBound(0) < 0 Then
                 MessageBox.Show("Keine Enumeration !!!")
                 Me.Cursor = Cursors.Default
+                If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
                 Return
             End If
 
@@ -66,6 +68,7 @@ Partial Public Class FormNest01
                         If strBomName <> "-x-" Then
                             MessageBox.Show("Mehr als eine Stückliste gewählt!!!")
                             Me.Cursor = Cursors.Default
+                            If swApp.CommandInProgress = True Then swApp.CommandInProgress = False
                             Return
                         End If
                         strBomName = swBomFeat.Name
@@ -190,7 +193,7 @@ Partial Public Class FormNest01
             For nn As Integer = 1 To tasArry.GetUpperBound(0) - 1
                 strPfadDraw = strPfadDraw & "\" & tasArry(nn)
             Next
-            strPfadDraw = strPfadDraw & ActDocName & "." & ActDocExt
+            strPfadDraw = strPfadDraw & "\" & ActDocName & "." & ActDocExt
         ElseIf strSpeichernIn = "Im zuletzt verwendeten Ordner" Then
             strPfadDraw = setTing.SpAlsOrd
             ' The stored folder may or may not end with a backslash, so one is added when it is
@@ -203,7 +206,7 @@ Partial Public Class FormNest01
 
         Dim error0 As Integer
         Dim warning1 As Integer
-        retVal = IswModel.Save3(swSaveAsOptions_e.swSaveAsOptions_CopyAndOpen, error0, warning1)
+        retVal = IswModel.SaveAs(strPfadDraw)
         If retVal = False Then
             lstNestSw.Items.Add("Dokument ist nicht gespeichert !    " & ActDocPath)
             lstNestSw.Items.Add("  **********************   Abgebrochen !!!   *****************************  ")
@@ -307,8 +310,8 @@ Partial Public Class FormNest01
             Dim KompIswModel As ModelDoc2 = selKomp.GetModelDoc2()
             strDRW = KompIswModel.GetTitle
             ' Removing the last 7 characters drops ".SLDPRT" or ".SLDASM" from the title, so
-            ' "Bracket.SLDPRT" gives "Bracket". This relies on the title showing its extension.
-            strDRW = Strings.Left(strDRW, Len(strDRW) - 7)
+            ' "Bracket.SLDPRT" gives "Bracket". A title shown without its extension is kept.
+            If UCase(Strings.Right(strDRW, 7)) Like ".SLD???" Then strDRW = Strings.Left(strDRW, Len(strDRW) - 7)
             lstNestSw.Items.Add("selKomp.GetModelDoc2  " & KompIswModel.GetTitle)
             lstNestSw.Items.Add("selKomp.GetModelDoc2  " & KompIswModel.GetType)
             lstNestSw.Items.Add("selKomp.GetModelDoc2  " & KompIswModel.GetPathName)
@@ -373,7 +376,7 @@ Partial Public Class FormNest01
             ' The new title without its extension is the replacement text for the feature renames
             ' below.
             strSLD = IswModel.GetTitle()
-            strSLD = Strings.Left(strSLD, Len(strSLD) - 7)
+            If UCase(Strings.Right(strSLD, 7)) Like ".SLD???" Then strSLD = Strings.Left(strSLD, Len(strSLD) - 7)
 
             If bOpenDrw = False Then
                 lstNestSw.Items.Add("Keine Zeichnung für :   " & strFileName)

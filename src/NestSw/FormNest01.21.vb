@@ -35,6 +35,7 @@ Partial Public Class FormNest01
                 End If
             End If
         Catch ex As Exception
+            myConn.Close()
             MessageBox.Show("WertUpdateStr", ex.Message)
         End Try
     End Function
@@ -88,7 +89,7 @@ Partial Public Class FormNest01
         If FieldB = "-x-" And FieldC = "-x-" Then
             myCommand.CommandText = "SELECT * FROM " & Tabele & " WHERE " & FieldA & " = @FilterA;"
         End If
-        If FieldC = "-x-" Then
+        If FieldC = "-x-" And FieldB <> "-x-" Then
             myCommand.CommandText = "SELECT * FROM " & Tabele & " WHERE " & FieldA & " = @FilterA And " & FieldB & " = @FilterB;"
         End If
         myCommand.Parameters.AddWithValue("@FilterA", If(FieldFilterA, ""))
@@ -212,7 +213,7 @@ Partial Public Class FormNest01
             ' This is a prefix match: "A" deletes every row whose column starts with "A". An empty
             ' strToDelete becomes "%" and matches every non-null value.
             sqlCommand.Parameters.AddWithValue("@ToDelete", strToDelete & "%")
-            sqlCommand.ExecuteNonQuery()
+            Deleted = sqlCommand.ExecuteNonQuery()
             sqlConnectionSQLite.Close()
             If sqlConnectionSQLite IsNot Nothing Then
                 If sqlConnectionSQLite.State = ConnectionState.Open Then

@@ -522,6 +522,7 @@ Partial Public Class FormNest01
 		Catch ex As Exception
 			'NACHRICHT schreiben...
 			Me.Cursor = Cursors.Default
+			myConnection.Close()
 			MessageBox.Show("MakroKetteEin: " & ex.Message)
 		End Try
 	End Sub
@@ -580,7 +581,7 @@ Partial Public Class FormNest01
 					End If
 				End If
 			Catch ex As Exception
-
+				myconn.Close()
 				'NACHRICHT schreiben...
 				MessageBox.Show("MakroKetteEin: " & ex.Message)
 

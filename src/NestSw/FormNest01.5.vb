@@ -23,7 +23,8 @@ Partial Public Class FormNest01
             ' an empty array and the index throws into the outer catch.
             Dim flpMK As FlowLayoutPanel = flpNestSw.Controls.Find("FlpMakroKette", True)(0)
             ' Cleared before the checks below, so any early Exit Sub leaves the detail panel empty
-            ' rather than showing the previous node.
+            ' rather than showing the previous node. The removed controls are disposed.
+            For Each ctl As Control In flpMK.Controls.Cast(Of Control).ToArray : ctl.Dispose() : Next
             flpMK.Controls.Clear()
 
             Select Case To_Do
@@ -176,6 +177,7 @@ Partial Public Class FormNest01
 
             Cursor = Cursors.Default
         Catch ex As Exception
+            Cursor = Cursors.Default
             MessageBox.Show("TreViewMakroKette_AfterSelect:  " & ex.Message)
         End Try
     End Sub
@@ -320,9 +322,7 @@ Partial Public Class FormNest01
             lstNestSw.Items.Add("  ")
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1     'ListBoxizeigen
 
-            ' With no chains loaded the tree has no nodes, TopNode is Nothing and this call throws
-            ' into the catch below.
-            TreeViewMKPub.TopNode.ExpandAll()      'TreeView ganz aufklappen
+            TreeViewMKPub.ExpandAll()      'TreeView ganz aufklappen
         Catch ex As Exception
             MessageBox.Show("MakroKetteTreeView:  " & ex.Message)
         End Try

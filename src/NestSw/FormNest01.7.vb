@@ -281,6 +281,7 @@ Partial Public Class FormNest01
             BefehlInsert(MakroKetteNamePub, "Stückliste mit Ansichten verbinden", ArrWerte, ArrKopp, ArrWert2)
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             MessageBox.Show("BasicMakrosErstellen: " & ex.Message)
         End Try
     End Sub
@@ -321,6 +322,8 @@ Partial Public Class FormNest01
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             MessageBox.Show("MakroKetteSave: " & ex.Message)
+            ' The caller stops too, so no command is filed under the previous chain.
+            Throw
         End Try
     End Sub
 

@@ -129,7 +129,7 @@ Namespace NestSw
 
         End Sub
         Private Sub MakroKetteCopy(strMakroKetteNameAlt As String, Id As Long)
-
+            Dim dbAddNewB As SQLiteConnection = Nothing
             Try
                 Me.Cursor = Cursors.WaitCursor
                 Dim MakroKetteText As String
@@ -167,7 +167,6 @@ Namespace NestSw
                 ArMacCom = ArrayFillAlles(ConnString, "tblMakroKetteCommand", "MacCom", "MakroKetteName", strMakroKetteNameAlt, "-x-", "-x-", "ID")
                 Dim ArSort As Array
                 ArSort = ArrayFillAlles(ConnString, "tblMakroKetteCommand", "Sort", "MakroKetteName", strMakroKetteNameAlt, "-x-", "-x-", "ID")
-                Dim dbAddNewB As SQLiteConnection
                 Dim dbAddNewCommandB2 As SQLiteCommand
                 dbAddNewB = New SQLiteConnection(ConnString)
                 dbAddNewB.Open()
@@ -221,6 +220,7 @@ Namespace NestSw
                 MakroKetteEin("TsmMakro")
                 Me.Cursor = Cursors.Default
             Catch ex As Exception
+                If dbAddNewB IsNot Nothing Then dbAddNewB.Close()
                 Me.Cursor = Cursors.Default
                 MessageBox.Show("MakroKetteCopy: " & ex.Message)
             End Try
@@ -308,8 +308,8 @@ Namespace NestSw
                     Case "MakroKette duplizieren"
                         Dim MakroKetteName As String = strArr(1)
                         Dim MakroInt As Integer
-                        MakroInt = WertLongAuslesen(ConnString, "tblMakroKette", "MakroKetteName", MakroKetteNamePub, "-x-", "-x-", "ID")
-                        MakroKetteCopy(MakroKetteNamePub, MakroInt)
+                        MakroInt = WertLongAuslesen(ConnString, "tblMakroKette", "MakroKetteName", MakroKetteName, "-x-", "-x-", "ID")
+                        MakroKetteCopy(MakroKetteName, MakroInt)
                     Case "MakroKette löschen"
                         Dim MakroKetteName As String = strArr(1)
                         Dim MakroInt As Integer

@@ -417,7 +417,7 @@ Partial Public Class FormNest01
                     arr02(11) = "5÷0~0÷ nicht aktualisieren"
                     arr02(12) = "6÷1÷ Anzeigestatus 1 Aktiv"
                     arr02(13) = "6÷2÷ Anzeigestatus 2 Aktiv"
-                    arr02(14) = "6÷2÷ Anzeigestatus 2 Aktiv"
+                    arr02(14) = "6÷3÷ Anzeigestatus 3 Aktiv"
 
                 Case "Dokument Zeichnung Struktur"
                     '-----------------------------------------------------------------------------------------------
@@ -697,7 +697,7 @@ Partial Public Class FormNest01
                     '-----------------------------------------------------------------------------------------------
                     arr03 = {"Yes", "Yes", "No"}
                     ReDim Preserve arr01(1) 'Spalte1 Arrary mit Labels Bereich
-                    arr01(0) = "Eigenschaften -x-÷ ."
+                    arr01(0) = "Eigenschaften÷-x-÷ ."
                     arr01(1) = "Eigenschaften Blechdicke÷-x-÷ ."
 
                 Case "Stückliste mit Ansichten verbinden"

@@ -173,21 +173,21 @@ Partial Public Class MakroBox01
                 End If
 
                 If ArrEnumName(i) = "Anpassung A0" Then
-                    ' The point is swapped for a comma so that the implicit String to Double
-                    ' conversion below parses it under a comma-decimal culture.
-                    StrAnpassungA0 = Replace(ArrEnumWert(i), ".", ",")
+                    ' The point is swapped for the culture's decimal separator so that the
+                    ' implicit String to Double conversion below parses it under any culture.
+                    StrAnpassungA0 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
                 If ArrEnumName(i) = "Anpassung A1" Then
-                    StrAnpassungA1 = Replace(ArrEnumWert(i), ".", ",")
+                    StrAnpassungA1 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
                 If ArrEnumName(i) = "Anpassung A2" Then
-                    StrAnpassungA2 = Replace(ArrEnumWert(i), ".", ",")
+                    StrAnpassungA2 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
                 If ArrEnumName(i) = "Anpassung A3" Then
-                    StrAnpassungA3 = Replace(ArrEnumWert(i), ".", ",")
+                    StrAnpassungA3 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
                 If ArrEnumName(i) = "Anpassung A4" Then
-                    StrAnpassungA4 = Replace(ArrEnumWert(i), ".", ",")
+                    StrAnpassungA4 = Replace(ArrEnumWert(i), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 End If
 
             Next

@@ -48,10 +48,10 @@ Partial Public Class MakroBox01
                 If ArrEnumName(z) = "Toleranz Typ" Then strTolTyp = ArrEnumWert(z)
                 If ArrEnumName(z) = "Bohrung" Then strHole = ArrEnumWert(z)
                 If ArrEnumName(z) = "Welle" Then strShaft = ArrEnumWert(z)
-                ' The dot is swapped for a comma so the implicit Double conversion reads it under
-                ' a comma-decimal culture, e.g. "0.05" becomes "0,05", which is 0.05.
-                If ArrEnumName(z) = "Min Wert" Then strMinWert = Replace(ArrEnumWert(z), ".", ",")
-                If ArrEnumName(z) = "Max Wert" Then strMaxWert = Replace(ArrEnumWert(z), ".", ",")
+                ' The dot is swapped for the culture's decimal separator so the implicit Double
+                ' conversion reads it under any culture, e.g. "0.05" is 0.05.
+                If ArrEnumName(z) = "Min Wert" Then strMinWert = Replace(ArrEnumWert(z), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
+                If ArrEnumName(z) = "Max Wert" Then strMaxWert = Replace(ArrEnumWert(z), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
                 If ArrEnumName(z) = "Anpassen der Anzeigeart" Then ModeAnpassen = ArrEnumWert(z)
                 If ArrEnumName(z) = "Klammern anzeigen" Then Parentheses = ArrEnumWert(z)
             Next

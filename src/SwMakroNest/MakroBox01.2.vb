@@ -348,7 +348,7 @@ Partial Public Class MakroBox01
 
     ''' <summary>
     ''' A double click toggles the text between "Name" and "Nutzung". Any other text, including an
-    ''' empty one, becomes "Name". The result is saved at once.
+    ''' empty one, becomes "Name". The result is saved at once in the setting named like the box.
     ''' </summary>
     Private Sub NameNutzung(sender As Object, e As EventArgs)
         Try
@@ -362,7 +362,7 @@ Partial Public Class MakroBox01
                 Case Else
                     txtBox.Text = "Name"
             End Select
-            setTing.VorlageA0 = txtBox.Text
+            setTing(MenuName) = txtBox.Text
             ' Save writes the user settings immediately, so the value is kept even if the form is
             ' closed right after the click.
             setTing.Save()

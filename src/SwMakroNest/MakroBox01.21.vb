@@ -91,11 +91,11 @@ Partial Public Class MakroBox01
             If AnchorPointUse = "False" Then AnchorPointUseBool = False
             If AnchorPointUse = "True" Then AnchorPointUseBool = True
 
-            ' The point is turned into a comma before CDbl, which parses using the current
-            ' culture. The values are fractions of the sheet size. For example, 0.5 on a 0.42 m
+            ' The point is turned into the current culture's decimal separator before CDbl, which
+            ' parses using that culture. The values are fractions of the sheet size. For example, 0.5 on a 0.42 m
             ' wide sheet places the table at 0.21 m.
-            Dim dDX As Double = CDbl(Replace(pX, ".", ","))
-            Dim dDY As Double = CDbl(Replace(pY, ".", ","))
+            Dim dDX As Double = CDbl(Replace(pX, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
+            Dim dDY As Double = CDbl(Replace(pY, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
             Dim iAnchorT As Integer = CInt(AnchorTyp)
             Dim iStueckTyp As Integer = CInt(StueckTyp)
             Dim VariantPosBom As Boolean
@@ -280,14 +280,14 @@ Partial Public Class MakroBox01
                     dXstr1 = sheetWidth
                 Else
                     Try
-                        dXstr1 = CDbl(Replace(AnchStr(0), ".", ","))
+                        dXstr1 = CDbl(Replace(AnchStr(0), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
                     Catch ex As Exception
                         MessageBox.Show("AnchorX 1 stimmt nicht!!!   " & vbCrLf & ex.Message)
                         dXstr1 = 0
                     End Try
                 End If
                 Try
-                    dXstr2 = CDbl(Replace(AnchStr(1), ".", ","))
+                    dXstr2 = CDbl(Replace(AnchStr(1), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
                 Catch ex As Exception
                     MessageBox.Show("AnchorX 2 stimmt nicht!!!   " & vbCrLf & ex.Message)
                     dXstr2 = 0
@@ -302,14 +302,14 @@ Partial Public Class MakroBox01
                     dYstr1 = sheetHeight
                 Else
                     Try
-                        dYstr1 = CDbl(Replace(AnchStr(0), ".", ","))
+                        dYstr1 = CDbl(Replace(AnchStr(0), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
                     Catch ex As Exception
                         MessageBox.Show("AnchorY 1 stimmt nicht!!!   " & vbCrLf & ex.Message)
                         dYstr1 = 0
                     End Try
                 End If
                 Try
-                    dYstr2 = CDbl(Replace(AnchStr(1), ".", ","))
+                    dYstr2 = CDbl(Replace(AnchStr(1), ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator))
                 Catch ex As Exception
                     MessageBox.Show("AnchorY 2 stimmt nicht!!!   " & vbCrLf & ex.Message)
                     dYstr2 = 0

@@ -151,10 +151,11 @@ Namespace SolidWorks.Interop.sldworks
             SelectionManager.Items.Clear()
         End Sub
 
-        ''' <summary>Deletes what is selected and clears the selection.</summary>
+        ''' <summary>Deletes what is selected (but a feature that is not deletable) and clears the selection.</summary>
         Public Function EditDelete() As Boolean
             Dim deleted = False
             For Each item In SelectionManager.Items
+                If TypeOf item.Item Is IFeature AndAlso Not CType(item.Item, IFeature).Deletable Then Continue For
                 Dim part = TryCast(item.Item, IDeletable)
                 If part IsNot Nothing Then part.Delete() : deleted = True
             Next
@@ -482,6 +483,7 @@ Namespace SolidWorks.Interop.sldworks
         Public Definition As Object
         Public SpecificFeature As Object
         Public ExcludeFromCutList As Boolean
+        Public Deletable As Boolean = True
         Private ReadOnly Owner As IModelDoc2
         Private ReadOnly Siblings As List(Of IFeature)
 
