@@ -103,7 +103,8 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
-    ' J28: the views collected by Bereich are linked to the selected BOM; the sheet is restored.
+    ' J28: the views collected by Bereich are linked to the selected BOM, picked as feature or as
+    ' table, and the picked table stays; the sheet is restored.
     <Fact>
     Public Sub LinkViewsToSelectedBom()
         Dim form = Start()
@@ -112,6 +113,10 @@ Public Class BomTests
         RunCommand(form, Drawing, "AnsichteAnStueckliste", "Stückliste mit Ansichten verbinden", "Bereich÷Dokument÷ .")
         Assert.Equal({bom.Name, bom.Name, "", bom.Name}, Views.Select(Function(v) v.KeepLinkedToBOMName))
         Assert.Equal("Blatt1", Drawing.CurrentSheet.Name)
+        SetField(form, "strBomName", "-x-")
+        Drawing.SelectionManager.Add(98, bom.Table)
+        RunCommand(form, Drawing, "AnsichteAnStueckliste", "Stückliste mit Ansichten verbinden", "Bereich÷Dokument÷ .")
+        Assert.Same(bom, Drawing.Sheet("Blatt2").Tables.Single.BomFeature)
         form.Dispose()
     End Sub
 

@@ -43,7 +43,8 @@ Public Class DocumentTests
 
     ' J19: three display states replace the old ones: all components shown, patterned standard
     ' parts hidden, all standard parts (toolbox or IsFastener "1") hidden; the sub-assembly
-    ' follows, and the chosen state is applied.
+    ' follows, a component without a loaded model counts as a plain part, and the chosen state is
+    ' applied.
     <Fact>
     Public Sub DisplayStatesForStandardParts()
         NewWorkDir()
@@ -65,6 +66,8 @@ Public Class DocumentTests
         stift.ModelDoc.DocumentProperties.Add3("IsFastener", 30, "1", 0)
         Dim lager As New Component2(config.RootComponent, "Lager-1", New IAssemblyDoc("C:\Konstruktion\Lager.SLDASM"))
         Dim deckel As New Component2(config.RootComponent, "Deckel-1", part("Deckel", 1)) With {.Suppressed = True}
+        Dim leicht As New Component2(config.RootComponent, "Leicht-1", Nothing)
+        leicht.HiddenIn.Add("Alle")
         RunCommand(form, asm, "AnzeigestatusNormteile", "Dokument Anzeigestatus Normteile", "Andere Anzeigestatus löschen÷True÷ .", "Unterbaugruppe bearbeiten÷False÷ .",
                    "IsFastener÷True÷ .", "Anzeigestatus 1÷Alle÷ .", "Anzeigestatus 2÷Ohne Muster÷ .", "Anzeigestatus 3÷Ohne Normteile÷ .", "Anzeigestatus Aktiv÷2÷ .")
         Assert.Equal({"Alle", "Ohne Muster", "Ohne Normteile"}, config.DisplayStates)
@@ -76,6 +79,7 @@ Public Class DocumentTests
         Assert.Empty(lager.HiddenIn)
         Assert.Equal("Ohne Normteile", lager.ReferencedDisplayState2)
         Assert.Empty(deckel.HiddenIn)
+        Assert.Empty(leicht.HiddenIn)
         form.Dispose()
     End Sub
 

@@ -9,12 +9,16 @@ Public Class DrawingTests
     End Function
 
     ' GetViewsArray: "Ansicht" takes the selected views, "Blatt" the visible views of the current
-    ' sheet, "Dokument" the visible views of every sheet, each with its sheet's name.
+    ' sheet, "Dokument" the visible views of every sheet, each with its sheet's name, past a
+    ' sheet without views.
     <Fact>
     Public Sub ViewsCollectedByBereich()
         NewWorkDir()
         Dim form = ShowForm()
         Dim drawing = NewDrawing()
+        Dim empty As New ISheet(drawing, "Leer")
+        drawing.Sheets.Remove(empty)
+        drawing.Sheets.Insert(1, empty)
         Activate(drawing)
         CallPrivate(form, "ActivatedDoc", GetField(form, "lstNestSw"))
         Dim collected = Function(bereich As String)

@@ -201,6 +201,8 @@ Partial Public Class FormNest01
                         Exit Sub
                     End If
                     Dim vSheetViews As Object = swSheet.GetViews
+                    ' A sheet without views gives Nothing.
+                    If vSheetViews Is Nothing Then vSheetViews = New Object() {}
                     Dim iSheetViewIdx As Integer = -1
                     For Each vView As Object In vSheetViews
                         swView = vView
@@ -223,6 +225,7 @@ Partial Public Class FormNest01
                         IswDrawing.ActivateSheet(CStr(vSheetNames(iSheet)))
                         swSheet = IswDrawing.Sheet(CStr(vSheetNames(iSheet)))
                         vDocViews = swSheet.GetViews
+                        If vDocViews Is Nothing Then vDocViews = New Object() {}
                         For Each vView As Object In vDocViews
                             swView = vView
                             If swView.GetVisible Then

@@ -284,7 +284,9 @@ Partial Public Class FormNest01
                         swModeldoc = nnComponent.IGetModelDoc()
                         bolIsKompFastener = False
 
-                        If bolFastErzeugenUBg Then
+                        ' A component whose model is not loaded (lightweight) counts as a plain
+                        ' part.
+                        If bolFastErzeugenUBg And Not swModeldoc Is Nothing Then
 
                             Dim mathCustomPropMgrEX As ICustomPropertyManager
                             mathCustomPropMgrEX = swModeldoc.Extension.CustomPropertyManager("")
@@ -311,9 +313,9 @@ Partial Public Class FormNest01
                         Dim vPartisPat As Boolean
                         Dim docType As Integer
 
-                        vPartType = swModeldoc.Extension.ToolboxPartType ' Normteil= 1, Toolbox = 2, False = 0
+                        vPartType = If(swModeldoc Is Nothing, 0, swModeldoc.Extension.ToolboxPartType) ' Normteil= 1, Toolbox = 2, False = 0
                         vPartisPat = nnComponent.IsPatternInstance 'Muster true/False
-                        docType = swModeldoc.GetType() '1 = Bauteil   2 = Baugruppe
+                        docType = If(swModeldoc Is Nothing, 0, swModeldoc.GetType()) '1 = Bauteil   2 = Baugruppe
 
                         lstNestSw.Items.Add(nnComponent.Name2 & " <" & nnComponent.ReferencedConfiguration & ">  Name for Selection:" & nnComponent.GetSelectByIDString())
                         lstNestSw.Items.Add("ToolboxPartType = " & vPartType)

@@ -204,6 +204,8 @@ Partial Public Class FormNest01
             Dim ViewX As IView
 
             vSheetViews = swSheet.GetViews
+            ' A sheet without views gives Nothing.
+            If vSheetViews Is Nothing Then vSheetViews = New Object() {}
             Dim strViewName() As String            'View Name
             Dim strViewIdenitifier(0) As String            'View Name
             Dim iDimType(0) As Integer

@@ -352,6 +352,8 @@ Partial Public Class FormNest01
                         lstNestSw.Items.Add("views:")
                         Dim eigView As IView
                         views = swSheet.GetViews
+                        ' A sheet without views gives Nothing.
+                        If views Is Nothing Then views = New Object() {}
                         For Each vView In views
                             eigView = vView
                             RfgModelName = eigView.GetReferencedModelName

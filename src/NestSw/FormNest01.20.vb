@@ -118,7 +118,7 @@ Partial Public Class FormNest01
             Next
             lstNestSw.Items.Add("")
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
-            IswModel.EditDelete()
+            IswModel.ClearSelection2(True)
             IswDrawing.EditRebuild3()
             ' Returns to the sheet that was active before the loop changed sheets.
             IswDrawing.ActivateSheet(strBlattAkt)

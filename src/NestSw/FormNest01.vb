@@ -221,7 +221,7 @@ Partial Public Class FormNest01
                 ' Splits the path on backslashes. The last element is the file name with
                 ' extension.
                 Dim arrDocPath() As String = ActDocPath.Split("\")
-                Dim intDocPath = arrDocPath.GetUpperBound(0) - 0
+                Dim intDocPath = arrDocPath.GetUpperBound(0) - 1
                 ActDocOrdner = arrDocPath(0)
                 For ai As Integer = 1 To intDocPath
                     ActDocOrdner += "\" & arrDocPath(ai)
@@ -232,9 +232,9 @@ Partial Public Class FormNest01
                 ' "SLDPRT".
                 ActDocExt = Strings.Right(ActDocNameExt, 6)             'Document Ext
                 ' Drops the dot and the six-character extension, so 12 - 7 = 5 gives "Welle". A
-                ' name shorter than seven characters makes the length negative, Strings.Left
-                ' throws and the Catch shows the message.
-                ActDocName = Strings.Left(ActDocNameExt, Len(ActDocNameExt) - 7)  'Document Name
+                ' name shorter than seven characters, such as the empty path of an unsaved
+                ' document, gives "".
+                ActDocName = Strings.Left(ActDocNameExt, Math.Max(Len(ActDocNameExt) - 7, 0))  'Document Name
 
                 ' Holds the swDocumentTypes_e value: 1 part, 2 assembly, 3 drawing.
                 ActDocTyp = IswModel.GetType            'Document Typ: Part Assy Drw

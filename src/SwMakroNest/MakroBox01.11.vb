@@ -306,6 +306,8 @@ Partial Public Class MakroBox01
                         Exit Sub
                     End If
                     objBuff = AktBlatt.GetViews
+                    ' A sheet without views gives Nothing.
+                    If objBuff Is Nothing Then objBuff = New Object() {}
                     nCount = -1
 
                     For Each objBuff1 In objBuff
@@ -336,6 +338,7 @@ Partial Public Class MakroBox01
                         AktBlatt = IswDrawing.Sheet(ArrSheets(SheetNum))
 
                         objBuff = AktBlatt.GetViews
+                        If objBuff Is Nothing Then objBuff = New Object() {}
 
                         For Each objBuff1 In objBuff
                             objView = objBuff1

@@ -109,6 +109,7 @@ Partial Public Class MakroBox01
             End If
         Catch ex As Exception
             ' A failure while loading the steps ends the run without touching the document.
+            connection2.Close()
             MessageBox.Show(" NeuMakroKette_Code firstTry:   " & vbCrLf & ex.Message)
             Exit Sub
         End Try
@@ -327,7 +328,7 @@ Partial Public Class MakroBox01
                 arr(1) = StrKetteName
                 arr(2) = DateAndTime.Now.Year
 
-                arr(3) = CommandNameArrLok(i)
+                arr(3) = CommandNameArrLok(i - 1)
                 ' Month and day are zero-padded to build a year-month-day string. Month 3 and day
                 ' 7 become "-03-07".
                 If DateAndTime.Now.Month < 10 Then arr(2) += "-0" & DateAndTime.Now.Month Else arr(2) += "-" & DateAndTime.Now.Month
@@ -460,7 +461,7 @@ Partial Public Class MakroBox01
                                     booSuccess = True
                                 End If
                             Case "Ungebundene"
-                                If swCenterMark.IsDetached(0) Then
+                                If swCenterLine.IsDetached(0) Then
                                     If swAnn2.Select3(booSuccess, selData) Then
                                         booSuccess = True
                                     End If

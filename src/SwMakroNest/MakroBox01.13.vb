@@ -244,8 +244,9 @@ Partial Public Class MakroBox01
                     SldSheet = SldView.Sheet
                     proparray = SldSheet.GetProperties2
                     ' The first sheet property selects the adjustment, with 11 down to 7 mapping
-                    ' to A0 down to A4. Any other value keeps iPfeil from the previous view.
+                    ' to A0 down to A4. Any other value gives no adjustment.
                     propvalue = proparray(0)
+                    iPfeil = 0
                     If propvalue = 11 Then
                         iPfeil = AnpassungA0
                     End If

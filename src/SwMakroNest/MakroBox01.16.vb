@@ -165,7 +165,7 @@ Partial Public Class MakroBox01
         ' varChild holds only the top-level children of the root component. Components inside
         ' subassemblies are not visited by the loops below.
         RootComp = PartConfigs.GetRootComponent3(True)
-        varChild = RootComp.GetChildren
+        If Not RootComp Is Nothing Then varChild = RootComp.GetChildren
         strName = PartConfigs.Name
         Try
             If IswModel.GetType = "1" Then
@@ -290,7 +290,9 @@ Partial Public Class MakroBox01
                         ' Reset for each component, so the flag from one component does not carry
                         ' over to the next.
                         bolIsKompFastener = False
-                        If bolIsPartNT = True Then
+                        ' A component whose model is not loaded (lightweight) counts as a plain
+                        ' part.
+                        If bolIsPartNT = True And Not modeldoc Is Nothing Then
                             ' An empty configuration name reads the file-level custom properties.
                             ' Only the value "1" of IsFastener marks the component as a standard
                             ' part.
@@ -309,9 +311,9 @@ Partial Public Class MakroBox01
                             End Try
                         End If
 
-                        IntToolboxPartType = modeldoc.Extension.ToolboxPartType
+                        IntToolboxPartType = If(modeldoc Is Nothing, 0, modeldoc.Extension.ToolboxPartType)
                         ComponentPattern = swComp.IsPatternInstance
-                        lngVal = modeldoc.GetType
+                        lngVal = If(modeldoc Is Nothing, 0, modeldoc.GetType)
                         lstNestSw.Items.Add(swComp.Name2 & " <" & swComp.ReferencedConfiguration & ">  Name for Selection:" & swComp.GetSelectByIDString)
                         lstNestSw.Items.Add("ToolboxPartType = " & IntToolboxPartType)
                         lstNestSw.Items.Add("IsPatternInstance = " & ComponentPattern)
@@ -358,6 +360,8 @@ Partial Public Class MakroBox01
                 lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
                 IswModel.ClearSelection2(True)
 
+                ' A state 1 at "0~0" is not filled.
+                If bolAnzeigestatus1_vorhanden Then
                 k = 0
                 ' Append is True, so all unsuppressed components end up selected together.
                 ' ShowComponent2 then makes them all visible in the base state.
@@ -388,6 +392,7 @@ Partial Public Class MakroBox01
                         End If
                     Next
                 Next
+                End If
 
                 IswModel.ClearSelection2(True)
                 boolstatus = IswModel.EditRebuild3()
@@ -509,7 +514,7 @@ Partial Public Class MakroBox01
             End If
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
         Catch ex As Exception
-
+            lstNestSw.Items.Add("AnzeigestatusNormteile: ::::::::::::::::::::::::::::::  " & ex.Message)
         End Try
     End Sub
 

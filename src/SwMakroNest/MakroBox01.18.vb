@@ -262,6 +262,8 @@ Partial Public Class MakroBox01
 
             ' Views are read once here, and the "Blatt" case works on this same list.
             varAnnot = ArrSheet.GetViews()
+            ' A sheet without views gives Nothing.
+            If varAnnot Is Nothing Then varAnnot = New Object() {}
             ReDim arruniquenameView(0)
             ReDim arrnameDimView(0)
             ReDim arrSpalntenDimView(0)

@@ -34,11 +34,11 @@ Partial Public Class MakroBox01
                     CutLstFolder = CutListe.GetSpecificFeature2
                     anzahlBody = CutLstFolder.GetBodyCount
 
-                    ' A cut-list folder without bodies ends the whole run, so later folders keep
-                    ' their flag and no rebuild happens.
+                    ' A cut-list folder without bodies is skipped; the run goes on with the next
+                    ' feature.
                     If anzahlBody < 1 Then
-                        Me.Cursor = Cursors.Default
-                        Exit Sub
+                        CutListe = CutListe.GetNextFeature
+                        Continue Do
                     End If
 
                     lstNestSw.Items.Add("Feature name: " & CutListe.Name)
@@ -57,6 +57,7 @@ Partial Public Class MakroBox01
 
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             lstNestSw.Items.Add("BlattAnsichtStueckliste: ::::::::::::::::::::::::::::::  " & ex.Message)
         End Try
     End Sub
@@ -196,19 +197,19 @@ Partial Public Class MakroBox01
 
                     If Text1 <> "0~0" Then EigWert = Text1
                     If Wert1 <> "0~0" Then
-                        EigWert = EigWert & """" & Wert1 & "@" & ActConfigs(0) & "@" & ActDocNameExt & """"
+                        EigWert = EigWert & """" & Wert1 & "@" & ActConfigs(i10) & "@" & ActDocNameExt & """"
                     End If
                     If Text2 <> "0~0" Then EigWert = EigWert & Text2
                     If Wert2 <> "0~0" Then
-                        EigWert = EigWert & """" & Wert2 & "@" & ActConfigs(0) & "@" & ActDocNameExt & """"
+                        EigWert = EigWert & """" & Wert2 & "@" & ActConfigs(i10) & "@" & ActDocNameExt & """"
                     End If
                     If Text3 <> "0~0" Then EigWert = EigWert & Text3
                     If Wert3 <> "0~0" Then
-                        EigWert = EigWert & """" & Wert3 & "@" & ActConfigs(0) & "@" & ActDocNameExt & """"
+                        EigWert = EigWert & """" & Wert3 & "@" & ActConfigs(i10) & "@" & ActDocNameExt & """"
                     End If
                     If Text4 <> "0~0" Then EigWert = EigWert & Text4
                     If Wert4 <> "0~0" Then
-                        EigWert = EigWert & """" & Wert4 & "@" & ActConfigs(0) & "@" & ActDocNameExt & """"
+                        EigWert = EigWert & """" & Wert4 & "@" & ActConfigs(i10) & "@" & ActDocNameExt & """"
                     End If
 
                     lstNestSw.Items.Add("Konfiguration zu aktualisieren: " & ActConfigs(i10))

@@ -351,10 +351,8 @@ Partial Public Class MakroBox01
 
                 End If
 
-                ' The flag must be the text True or False. An empty or missing table entry makes
-                ' CBool throw, which jumps to the Catch and ends the run before the original
-                ' configuration is restored.
-                If CBool(AndereEigenschaftenLöschen) Then
+                ' Only the text True switches the flag on; an empty or missing entry leaves it off.
+                If AndereEigenschaftenLöschen = "True" Then
                     'Eigenschaften in der Konfiguration löschen, die nicht in der Tabelle sind
                     For ZA01 = 0 To Raus
                         Bibliotheksbauteil = False
@@ -380,7 +378,7 @@ Partial Public Class MakroBox01
                     ' A property is written here when overwriting is switched on or when the
                     ' configuration had no properties at all (Raus stayed -1). Otherwise only the
                     ' names missing from the configuration are added.
-                    If CBool(EigenschaftÜberschreiben) Or Raus < 0 Then
+                    If EigenschaftÜberschreiben = "True" Or Raus < 0 Then
                         strTxt = ArrEigSW(intZa)
                         If Strings.Left(ArrEigSW(intZa), 3) = "SW-" Then
                             strTxt = Chr(34) & ArrEigSW(intZa) & "@" & StrNeueKonf(IntZ1) & "@" & ActDocNameExt & Chr(34)
@@ -391,12 +389,11 @@ Partial Public Class MakroBox01
                         ' Only non-zero return codes from Add3 are logged.
                         If CBool(intRes) Then lstNestSw.Items.Add("intRes  = " & intRes & "         " & strTxt)
                         myValOut = ""
-                        ' ArrEigSW(intZa) is passed by reference, so the raw value read back
-                        ' replaces the table text. The next configuration starts from this
-                        ' returned value.
-                        cusPropMgr.Get2(SDX(intZa), ArrEigSW(intZa), myValOut)
+                        ' The value is read back into strTxt for the log; the next configuration
+                        ' keeps the table text.
+                        cusPropMgr.Get2(SDX(intZa), strTxt, myValOut)
 
-                        lstNestSw.Items.Add("Name: " & SDX(intZa) & "    Value: " & ArrEigSW(intZa) & "    Resolved value: " & myValOut)
+                        lstNestSw.Items.Add("Name: " & SDX(intZa) & "    Value: " & strTxt & "    Resolved value: " & myValOut)
                     Else
                         Bibliotheksbauteil = False
                         ' Without overwriting, a table property is added only if its name is not
@@ -417,9 +414,9 @@ Partial Public Class MakroBox01
                             intRes = cusPropMgr.Add3(SDX(intZa), CInt(SDZ(intZa)), strTxt, swCustomInfoAddOption_e.swCustomPropertyDeleteAndAdd)
                             If CBool(intRes) Then lstNestSw.Items.Add("intRes  = " & intRes & "         " & strTxt)
                             myValOut = ""
-                            cusPropMgr.Get2(SDX(intZa), ArrEigSW(intZa), myValOut)
+                            cusPropMgr.Get2(SDX(intZa), strTxt, myValOut)
 
-                            lstNestSw.Items.Add("Name: " & SDX(intZa) & "    Value: " & ArrEigSW(intZa) & "    Resolved value: " & myValOut)
+                            lstNestSw.Items.Add("Name: " & SDX(intZa) & "    Value: " & strTxt & "    Resolved value: " & myValOut)
                         End If
                     End If
 

@@ -161,12 +161,14 @@ Partial Public Class MakroBox01
                         If IswModel.Extension.DeleteSelection2(swDeleteSelectionOptions_e.swDelete_Children) Then
                             lstNestSw.Items.Add("Stückliste gelöscht !!! " & swFeat.Name)
                             lstNestSw.Items.Add("")
+                            ' The walk starts again after a deletion; a table that was not deleted
+                            ' is stepped over.
+                            swFeat = IswModel.FirstFeature
                         Else
                             lstNestSw.Items.Add("Stückliste nicht gelöscht !!! " & swFeat.Name)
                             lstNestSw.Items.Add("")
                         End If
                         lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
-                        swFeat = IswModel.FirstFeature
                     End If
                     swFeat = swFeat.GetNextFeature
                 End While
@@ -388,6 +390,8 @@ Partial Public Class MakroBox01
                         Dim ASheetsVie As Object
                         lstNestSw.Items.Add("views:")
                         ASheetsVie = eigSheet.GetViews()
+                        ' A sheet without views gives Nothing.
+                        If ASheetsVie Is Nothing Then ASheetsVie = New Object() {}
                         For Each amod In ASheetsVie
                             swVie = amod
                             Dim eigmodelname As String = swVie.GetReferencedModelName

@@ -109,13 +109,15 @@ Partial Public Class MakroBox01
 
             lstNestSw.Items.Add("")
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
-            IswModel.EditDelete()
+            IswModel.ClearSelection2(True)
             IswDrawing.EditRebuild3()
 
             ' The loop leaves the last view's sheet active, so the sheet that was active before
             ' (strBlattAkt) is restored.
             IswDrawing.ActivateSheet(strBlattAkt)
+            swApp.CommandInProgress = False
         Catch ex As Exception
+            swApp.CommandInProgress = False
             lstNestSw.Items.Add("AnsichtBereinigen: ::::::::::::::::::::::::::::::  " & ex.Message)
         End Try
 
@@ -186,7 +188,7 @@ Partial Public Class MakroBox01
             If Not IsNothing(IswDrawing) Then
                 blhIsDrw = True
             End If
-            If Not IswDrawing.IsOpenedReadOnly And strNurReado = "True" Then
+            If blhIsDrw AndAlso Not IswDrawing.IsOpenedReadOnly And strNurReado = "True" Then
                 MessageBox.Show("Dokument ist nicht ReadOnly (Makroeinstellungen) !!!")
                 Me.Cursor = Cursors.Default
                 Exit Sub

@@ -271,6 +271,7 @@ Partial Public Class MakroBox01
             ' The ID is written into the SQL text as an integer literal, not bound as a parameter.
             SQLiteCMD.CommandText = "DELETE FROM " + tblName + " WHERE " + strColumnName + " = " & IdToDelete & ";"
             sqlDeleteReturn = SQLiteCMD.ExecuteNonQuery()
+            SQLiteConnection.Close()
 
         Catch ex As Exception
             MessageBox.Show("DeleteFromTableId: " + ex.Message)
@@ -291,7 +292,7 @@ Partial Public Class MakroBox01
             ' This is a prefix match: "AB" removes every row whose value starts with AB. Any % or
             ' _ inside strToDelete also acts as a wildcard.
             SQLiteCMD.Parameters.AddWithValue("pWert", strToDelete & "%")
-            SQLiteCMD.ExecuteNonQuery()
+            sqlDeleteReturn = SQLiteCMD.ExecuteNonQuery()
             SQLiteConnection.Close()
             If IsNothing(SQLiteConnection) = False Then
                 If SQLiteConnection.State = ConnectionState.Open Then SQLiteConnection.Close()

@@ -68,6 +68,8 @@ Partial Public Class MakroBox01
                     con.Open()
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
+                    ' Each group starts with empty arrays, so a group without rows shows no button.
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ' The array grows by one slot per row and Preserve keeps the rows already
@@ -125,6 +127,7 @@ Partial Public Class MakroBox01
                     ' past the previous upper bound. Without the reset, the first row would not
                     ' land at index 0.
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -163,6 +166,7 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -202,6 +206,7 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -241,6 +246,7 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -280,6 +286,7 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -319,6 +326,7 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -359,6 +367,7 @@ Partial Public Class MakroBox01
                     con.Open()
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -396,6 +405,7 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -434,6 +444,7 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
+                    ReDim ButonName(-1), ButonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ReDim Preserve ButonName(intButton)
@@ -486,6 +497,7 @@ Partial Public Class MakroBox01
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            con.Close()
             MessageBox.Show("MakroKetteEin: " & ex.Message)
         End Try
     End Sub
@@ -518,7 +530,8 @@ Partial Public Class MakroBox01
             'hier wird nach allen Commands des tBtn (MenuBez) gesucht und nach ID sortiert
             cmd.CommandText = "SELECT * FROM tblMakroKetteCommandEnum WHERE MaccComm LIKE :MaccComm ORDER By ID;"
             ' The name is bound as a parameter, so quotes in a chain name do not change the SQL.
-            cmd.Parameters.Add(New SQLiteParameter("MaccComm", Name & "%"))
+            ' Its "÷" separator keeps chain "A1" from collecting the rows of "A10".
+            cmd.Parameters.Add(New SQLiteParameter("MaccComm", Name & "÷%"))
             Dim Strtip(0), StrTxt(), strCom As String
             Dim j As Integer = 0
 
@@ -546,11 +559,12 @@ Partial Public Class MakroBox01
                     con.Close()
                 End If
             Catch ex As Exception
+                con.Close()
                 MessageBox.Show("MakroKetteEin: " & ex.Message)
             End Try
 
             strCom = Strtip(0)
-            If Strtip.GetUpperBound(0) < 0 Then
+            If j = 0 Then
                 strCom = "Keine MakroKette-Command Enumeration!!!"
             Else
                 ' The remaining entries are appended one per line after the first, keeping the ID

@@ -43,7 +43,9 @@ Partial Public Class MakroBox01
             SelBoxTxt = CStr(NodeTxt(3))
             ' Get the CommandBox
             FlpMakroKette = CType(flpNestSw.Controls.Find("FlpMakroKette", True)(0), FlowLayoutPanel)
-            ' The panel is cleared first so it shows only the controls of the node just selected.
+            ' The panel is cleared first so it shows only the controls of the node just selected;
+            ' the removed controls are disposed.
+            For Each ctl As Control In FlpMakroKette.Controls.Cast(Of Control).ToArray : ctl.Dispose() : Next
             FlpMakroKette.Controls.Clear()
 
             Select Case ItmNodeTxt
@@ -198,6 +200,7 @@ Partial Public Class MakroBox01
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             MessageBox.Show("TreViewMakroKette_AfterSelect:  " & ex.Message)
         End Try
     End Sub

@@ -219,6 +219,7 @@ Partial Public Class MakroBox01
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             MessageBox.Show("BasicMakrosErstellen: " + ex.Message)
         End Try
 
@@ -261,9 +262,10 @@ Partial Public Class MakroBox01
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
-            ' Errors are only shown, so the caller carries on. After a failed save,
-            ' MakroKetteNamePub still names the previous chain.
+            ' The error is shown and passed on, so the caller stops and files no command under
+            ' the previous chain.
             MessageBox.Show("MakroKetteSave: " + ex.Message)
+            Throw
         End Try
 
     End Sub

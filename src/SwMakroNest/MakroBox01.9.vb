@@ -26,11 +26,11 @@ Partial Public Class MakroBox01
                     ' commands, then the chain itself.
                     lstNestSw.Items.Clear()
                     lstNestSw.Items.Add("Gelöscht from tblMakroKetteCommandEnum :  " _
-                                      & DeleteFromTableLike("tblMakroKetteCommandEnum", "MaccComm", MakroKetteName, ConnString))
+                                      & DeleteFromTableLike("tblMakroKetteCommandEnum", "MaccComm", MakroKetteName & "÷", ConnString))
                     lstNestSw.Items.Add("Gelöscht from tblMakroKetteCommand :  " _
                                       & DeleteFromTable("tblMakroKetteCommand", "MakroKetteName", MakroKetteName, ConnString))
                     lstNestSw.Items.Add("Gelöscht from tblMakroKette :  " _
-                                      & DeleteFromTableLike("tblMakroKette", "MakroKetteName", MakroKetteName, ConnString))
+                                      & DeleteFromTable("tblMakroKette", "MakroKetteName", MakroKetteName, ConnString))
 
                     lstNestSw.Items.Add("  ")
 

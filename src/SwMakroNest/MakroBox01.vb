@@ -388,16 +388,15 @@ Namespace SwMakroNest
                     strTeile = ActDocPath.Split("\"c)
                     intTeile = strTeile.GetUpperBound(0)
                     ActDocOrdner = strTeile(0)
-                    For i = 1 To intTeile
+                    For i = 1 To intTeile - 1
                         ActDocOrdner = ActDocOrdner & "\" & strTeile(i)
                     Next
                     ActDocNameExt = strTeile(strTeile.GetUpperBound(0))
                     ' Assumes a six-letter extension plus its dot, e.g. "Welle.SLDPRT" gives ext
                     ' "SLDPRT" and name "Welle" (12 - 7 = 5 characters). A path shorter than seven
-                    ' characters, such as the empty path of an unsaved document, makes Left throw,
-                    ' and the error lands in the catch below.
+                    ' characters, such as the empty path of an unsaved document, gives the name "".
                     ActDocExt = Strings.Right(ActDocNameExt, 6)
-                    ActDocName = Strings.Left(ActDocNameExt, Len(ActDocNameExt) - 7)
+                    ActDocName = Strings.Left(ActDocNameExt, Math.Max(Len(ActDocNameExt) - 7, 0))
                     ' SolidWorks document types: 1 part, 2 assembly, 3 drawing. Load picks the
                     ' macro chain from this value.
                     ActDocTyp = IswModel.GetType()

@@ -408,9 +408,7 @@ Partial Public Class MakroBox01
                     arrEnum(11) = "5÷0~0÷ nicht aktualisieren"
                     arrEnum(12) = "6÷1÷ Anzeigestatus 1 Aktiv"
                     arrEnum(13) = "6÷2÷ Anzeigestatus 2 Aktiv"
-                    ' The same value and label appears twice for index 6, and both are returned
-                    ' for intEnum = 6.
-                    arrEnum(14) = "6÷2÷ Anzeigestatus 2 Aktiv"
+                    arrEnum(14) = "6÷3÷ Anzeigestatus 3 Aktiv"
                 Case "Dokument Zeichnung Struktur"
                     arrTyp = {"No", "No", "Yes"}
                     ReDim Preserve arrEnumWert(0)
@@ -675,7 +673,7 @@ Partial Public Class MakroBox01
                 Case "Modelldokumentart"
                     arrTyp = {"Yes", "Yes", "No"}
                     ReDim Preserve arrEnumWert(1)
-                    arrEnumWert(0) = "Eigenschaften -x-÷ ."
+                    arrEnumWert(0) = "Eigenschaften÷-x-÷ ."
                     arrEnumWert(1) = "Eigenschaften Blechdicke÷-x-÷ ."
 
                 Case "Stückliste mit Ansichten verbinden"

@@ -92,7 +92,9 @@ Namespace SolidWorks.Interop.sldworks
             Return Name
         End Function
 
+        ''' <summary>Nothing for a sheet without views.</summary>
         Public Function GetViews() As Object
+            If Views.Count = 0 Then Return Nothing
             Return Views.Cast(Of Object).ToArray
         End Function
 
@@ -440,6 +442,7 @@ Namespace SolidWorks.Interop.sldworks
 
     ''' <summary>A BOM table on a sheet.</summary>
     Public Class IBomTableAnnotation
+        Implements IDeletable
         Public Sheet As ISheet
         Public BomFeature As IBomFeature
         Public Anchored As Boolean
@@ -452,7 +455,7 @@ Namespace SolidWorks.Interop.sldworks
         Public Numbering As Integer
         Public DetailedCutList As Boolean
 
-        Friend Sub Delete()
+        Friend Sub Delete() Implements IDeletable.Delete
             Sheet.Tables.Remove(Me)
         End Sub
     End Class
