@@ -202,9 +202,11 @@ Partial Public Class MakroBox01
             ' The numerator is always kept from the current sheet; only the denominator changes.
             ScaleRatioZahlerTempl = ScaleRatioZahlerTemplAlt
             ScaleRatioNennerTmpl = ScaleRatioNennerTmplAlt
-            ' 100 keeps the current paper or template size code.
+            ' 100 keeps the current paper or template size code; the paper keeps its size too.
             If NummerBlattGrosse = 100 Then
                 NummerBlattGrosse = PaperSizeAlt
+                dblLangeX = dblTempLangeXAlt
+                dblLangeY = dblTempLangeYAlt
             End If
 
             If NummerTemplateGrosse = 100 Then
@@ -219,8 +221,9 @@ Partial Public Class MakroBox01
             DiffVarientAspect = PaperSizeAlt - NummerBlattGrosse
 
             ' Finds the index x where denPaperSizes(x) <= denominator < denPaperSizes(x + 1); the
-            ' strings are compared as numbers. A denominator of 30 gives index 4. One below 1, or
-            ' of 500 and more, matches nothing and leaves intindex as it was.
+            ' strings are compared as numbers. A denominator of 30 gives index 4. One of 500 and
+            ' more gives the last index, one below 1 the first.
+            If ScaleRatioNennerTmplAlt >= denPaperSizes(8) Then intindex = 8 Else intindex = 0
             For x = 0 To 7
                 If (ScaleRatioNennerTmplAlt >= denPaperSizes(x)) And (ScaleRatioNennerTmplAlt < denPaperSizes(x + 1)) Then
                     intindex = x
@@ -443,6 +446,7 @@ Partial Public Class MakroBox01
                         lstNestSw.Items.Add("View.GetName2  " + ArrViews(intViwIndx).GetName2())
 
                         ArrScaleRatio = ArrViews(intViwIndx).ScaleRatio
+                        If ArrScaleRatio(1) >= denPaperSizes(8) Then intindex = 8 Else intindex = 0
                         For x = 0 To 7
                             If (ArrScaleRatio(1) >= denPaperSizes(x)) And (ArrScaleRatio(1) < denPaperSizes(x + 1)) Then
                                 intindex = x
@@ -479,6 +483,7 @@ Partial Public Class MakroBox01
                                 lstNestSw.Items.Add("View.GetName2  " + View.GetName2())
                                 ScaleRatioZahlerTemplIndexAlt = 0
                                 ScaleRatioNennerTmplAlt = ArrScaleRatioNennerAlt(inIndX)
+                                If ScaleRatioNennerTmplAlt >= denPaperSizes(8) Then intindex = 8 Else intindex = 0
                                 For x = 0 To 7
                                     If (ScaleRatioNennerTmplAlt >= denPaperSizes(x)) And (ScaleRatioNennerTmplAlt < denPaperSizes(x + 1)) Then
                                         intindex = x

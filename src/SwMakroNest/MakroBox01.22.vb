@@ -203,7 +203,7 @@ Partial Public Class MakroBox01
                 For j = 1 To arrPart.GetUpperBound(0) - 1
                     strSaveInPath = strSaveInPath & "\" & arrPart(j)
                 Next
-                strSaveInPath = strSaveInPath & ActDocName & "." & ActDocExt
+                strSaveInPath = strSaveInPath & "\" & ActDocName & "." & ActDocExt
             Case "Im zuletzt verwendeten Ordner"
                 strSaveInPath = setTing.SpAlsOrd
                 If Not Strings.Right(strSaveInPath, 1) = "\" Then
@@ -216,8 +216,9 @@ Partial Public Class MakroBox01
         Dim blhzeichnung As Boolean
         Dim lngError1 As Integer
         Dim lngWarnings As Integer
-        ' The model is saved in place. A failed save stops here, before the drawing is touched.
-        blhzeichnung = IswModel.Save3(512, lngError1, lngWarnings)
+        ' The model is saved under the new path. A failed save stops here, before the drawing is
+        ' touched.
+        blhzeichnung = IswModel.SaveAs(strSaveInPath)
 
         If Not blhzeichnung Then
             lstNestSw.Items.Add("Dokument ist nicht gespeichert !    " & ActDocPath)
@@ -315,9 +316,9 @@ Partial Public Class MakroBox01
             Dim selKompMod As ModelDoc2
             selKompMod = selKomp.GetModelDoc2()
             strKopieTxtAlt = selKompMod.GetTitle()
-            ' Assumes the title ends in a 7-character extension such as ".SLDPRT": "Welle.SLDPRT"
-            ' gives "Welle". A title shorter than 7 characters makes Left throw.
-            strKopieTxtAlt = Strings.Left(strKopieTxtAlt, Len(strKopieTxtAlt) - 7)
+            ' A 7-character extension such as ".SLDPRT" is dropped: "Welle.SLDPRT" gives "Welle".
+            ' A title shown without its extension is kept.
+            If UCase(Strings.Right(strKopieTxtAlt, 7)) Like ".SLD???" Then strKopieTxtAlt = Strings.Left(strKopieTxtAlt, Len(strKopieTxtAlt) - 7)
             lstNestSw.Items.Add("selKomp.GetModelDoc2  " & selKompMod.GetTitle())
             lstNestSw.Items.Add("selKomp.GetModelDoc2  " & selKompMod.GetType())
             lstNestSw.Items.Add("selKomp.GetModelDoc2  " & selKompMod.GetPathName())
@@ -384,7 +385,7 @@ Partial Public Class MakroBox01
             ' The new title is taken after the save and cut the same way as the old one. If the
             ' title did not change, the renames below leave the names as they are.
             strKopieTxtNeu = IswModel.GetTitle()
-            strKopieTxtNeu = Strings.Left(strKopieTxtNeu, Len(strKopieTxtNeu) - 7)
+            If UCase(Strings.Right(strKopieTxtNeu, 7)) Like ".SLD???" Then strKopieTxtNeu = Strings.Left(strKopieTxtNeu, Len(strKopieTxtNeu) - 7)
             If Not blhIsFileDrw Then
                 lstNestSw.Items.Add("Keine Zeichnung für :   " & strModHisPath)
                 lstNestSw.Items.Add("  **********************   Model ohne Zeichnung gespeichert !!!   *****************************  ")
