@@ -427,8 +427,8 @@ Partial Public Class FormNest01
                 ' Each view is activated on its own sheet, taken from the parallel strBlatt entry.
                 IswDrawing.ActivateSheet(strBlatt(ViewIx))
 
-                ' The selection is cleared first, and the first Select3 with Append False replaces
-                ' it anyway; so the per-view delete removes only what was picked in this view.
+                ' The selection is cleared first, so the per-view delete removes only what was
+                ' picked in this view, and nothing when nothing was.
                 blnSelect = False
                 IswModel.ClearSelection2(True)
                 If IswDrawing.ActivateView(ArrViews(ViewIx).GetName2) = True Then
