@@ -2,7 +2,7 @@ Imports NestSw
 Imports SolidWorks.Interop.sldworks
 
 ''' <summary>Bills of materials and the pieces of the chain run: Stückliste Einfügen,
-''' Stückliste mit Ansichten verbinden (J27, J28, J8).</summary>
+''' Stückliste mit Ansichten verbinden.</summary>
 Public Class BomTests
     Private Drawing As IDrawingDoc
     Private Template As String
@@ -32,7 +32,7 @@ Public Class BomTests
                 "AnchorX÷Width-0.01÷ .", "AnchorY÷Height*0.95÷ ."}
     End Function
 
-    ' J27: a BOM of the selected view's model and configuration at its place on the sheet
+    ' A BOM of the selected view's model and configuration at its place on the sheet
     ' (fractions of the sheet size), linked to the views of the same model and configuration on
     ' every sheet.
     <Fact>
@@ -51,7 +51,7 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
-    ' J27: an anchored table goes to the sheet's BOM anchor at the point AnchorX/AnchorY give.
+    ' An anchored table goes to the sheet's BOM anchor at the point AnchorX/AnchorY give.
     <Fact>
     Public Sub InsertAnchoredBom()
         Dim form = Start()
@@ -64,7 +64,7 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
-    ' J27: "Vorhandene Stückliste löschen" removes the existing BOMs first.
+    ' "Vorhandene Stückliste löschen" removes the existing BOMs first.
     <Fact>
     Public Sub InsertBomDeletesExistingOnes()
         Dim form = Start()
@@ -76,7 +76,7 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
-    ' J27: a BOM that cannot be deleted is logged and stepped over; the new one is still inserted.
+    ' A BOM that cannot be deleted is logged and stepped over; the new one is still inserted.
     <Fact>
     Public Sub InsertBomStepsOverUndeletableOne()
         Dim form = Start()
@@ -89,7 +89,7 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
-    ' J27 needs a selected view: without one it says so and inserts nothing.
+    ' Stückliste Einfügen needs a selected view: without one it says so and inserts nothing.
     <Fact>
     Public Sub InsertBomNeedsASelectedView()
         Dim form = Start()
@@ -103,7 +103,7 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
-    ' J28: the views collected by Bereich are linked to the selected BOM, picked as feature or as
+    ' The views collected by Bereich are linked to the selected BOM, picked as feature or as
     ' table, and the picked table stays; the sheet is restored.
     <Fact>
     Public Sub LinkViewsToSelectedBom()
@@ -120,7 +120,7 @@ Public Class BomTests
         form.Dispose()
     End Sub
 
-    ' J8: the commands of a chain come in Sort order as numbers (Sort 10 after 5), as the run and
+    ' The commands of a chain come in Sort order as numbers (Sort 10 after 5), as the run and
     ' the tree read them.
     <Fact>
     Public Sub CommandsReadInNumericSortOrder()

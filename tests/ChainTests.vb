@@ -1,8 +1,8 @@
 Imports NestSw
 
-''' <summary>Chain lists by document type, the built-in set, duplicate and delete (J2, J4, J9).</summary>
+''' <summary>Chain lists by document type, the built-in set, duplicate and delete.</summary>
 Public Class ChainTests
-    ' J2: "SldDrw" lists exactly the chains marked Yes for drawings, in MakroSort order (the text).
+    ' "SldDrw" lists exactly the chains marked Yes for drawings, in MakroSort order (the text).
     <Fact>
     Public Sub DrawingListShowsOnlyDrawingChains()
         NewWorkDir()
@@ -17,7 +17,7 @@ Public Class ChainTests
         form.Dispose()
     End Sub
 
-    ' J4: a new chain saved by MakroKetteSave and two commands inserted by BefehlInsert with option
+    ' A new chain saved by MakroKetteSave and two commands inserted by BefehlInsert with option
     ' rows as ArrEnumWertDefault gives them.
     <Fact>
     Public Sub SaveAndInsertBuildAChain()
@@ -39,7 +39,7 @@ Public Class ChainTests
         form.Dispose()
     End Sub
 
-    ' J4 today: after both questions the old chains are gone, and the built-in options stop at
+    ' The built-in set today: after both questions the old chains are gone, and the built-in options stop at
     ' their expiry check.
     <Fact>
     Public Sub BuiltInSetDeletesOldChainsThenStopsAtTheExpiryCheck()
@@ -55,7 +55,7 @@ Public Class ChainTests
         form.Dispose()
     End Sub
 
-    ' J4: "Yes" to the second question ("doch nicht löschen?") keeps every chain.
+    ' "Yes" to the second question ("doch nicht löschen?") keeps every chain.
     <Fact>
     Public Sub BuiltInSetCancelledKeepsChains()
         NewWorkDir()
@@ -69,7 +69,7 @@ Public Class ChainTests
         form.Dispose()
     End Sub
 
-    ' J9: "Makro duplizieren" makes "<text> Copy<id>" with new command rows, each keeping its own options.
+    ' "Makro duplizieren" makes "<text> Copy<id>" with new command rows, each keeping its own options.
     <Fact>
     Public Sub DuplicateCopiesCommandsWithTheirOwnOptions()
         NewWorkDir()
@@ -91,7 +91,7 @@ Public Class ChainTests
         form.Dispose()
     End Sub
 
-    ' J9: "Makro entfernen" answered Yes deletes "MakroKette 1", its commands and options, and
+    ' "Makro entfernen" answered Yes deletes "MakroKette 1", its commands and options, and
     ' leaves "MakroKette 10" whole; No deletes nothing.
     <Fact>
     Public Sub DeleteRemovesOnlyThatChain()

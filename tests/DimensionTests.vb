@@ -2,7 +2,7 @@ Imports NestSw
 Imports SolidWorks.Interop.sldworks
 
 ''' <summary>Dimension commands: Genauigkeit, Pfeilseite, Pfeile Typ, Text, Text zentrieren,
-''' Toleranz (J13 to J18).</summary>
+''' Toleranz.</summary>
 Public Class DimensionTests
     Private Drawing As IDrawingDoc
     Private D1, D2, D3, Radial, OtherSheet As IDisplayDimension
@@ -28,7 +28,7 @@ Public Class DimensionTests
         Next
     End Sub
 
-    ' J13: the four precisions on every dimension of the current sheet's views.
+    ' The four precisions on every dimension of the current sheet's views.
     <Fact>
     Public Sub PrecisionOnSheet()
         Dim form = Start()
@@ -53,7 +53,7 @@ Public Class DimensionTests
         form.Dispose()
     End Sub
 
-    ' J14: a fixed arrow side (2 = InIn) on the dimensions of the current sheet.
+    ' A fixed arrow side (2 = InIn) on the dimensions of the current sheet.
     <Fact>
     Public Sub ArrowSideFixed()
         Dim form = Start()
@@ -62,7 +62,7 @@ Public Class DimensionTests
         form.Dispose()
     End Sub
 
-    ' J14, "5": linear dimensions shorter on paper than the threshold get OutIn, the rest Auto.
+    ' Pfeilseite "5": linear dimensions shorter on paper than the threshold get OutIn, the rest Auto.
     ' Threshold on A3: 0.00001 * 1400 * (1 + 50/1000) = 0.0147 m; at 1:10, 146 mm is below and
     ' 148 mm above. "50.0" is read with the decimal comma. Blatt2's paper size sets no
     ' adjustment, so each of its views has the threshold 0.003 * 1400 = 4.2, not the one before.
@@ -84,7 +84,7 @@ Public Class DimensionTests
         form.Dispose()
     End Sub
 
-    ' J15: both arrow head styles, not from the document.
+    ' Both arrow head styles, not from the document.
     <Fact>
     Public Sub ArrowHeads()
         Dim form = Start()
@@ -94,7 +94,7 @@ Public Class DimensionTests
         form.Dispose()
     End Sub
 
-    ' J16: the texts of the selected dimension; "0~0" leaves a text as it is.
+    ' The texts of the selected dimension; "0~0" leaves a text as it is.
     <Fact>
     Public Sub TextsOfSelectedDimensions()
         Dim form = Start()
@@ -121,7 +121,7 @@ Public Class DimensionTests
         form.Dispose()
     End Sub
 
-    ' J17: centred texts on every dimension of every sheet.
+    ' Centred texts on every dimension of every sheet.
     <Fact>
     Public Sub CentredTexts()
         Dim form = Start()
@@ -131,7 +131,7 @@ Public Class DimensionTests
         form.Dispose()
     End Sub
 
-    ' J18: type 2 with "0,5" and "0.8" mm gives 0.0005 and 0.0008 m, with display style and
+    ' Type 2 with "0,5" and "0.8" mm gives 0.0005 and 0.0008 m, with display style and
     ' parentheses, on the selected dimension only.
     <Fact>
     Public Sub ToleranceLimits()
@@ -159,7 +159,7 @@ Public Class DimensionTests
         form.Dispose()
     End Sub
 
-    ' J18: a fit of type 8 with the shaft "0~0" sets the hole class alone.
+    ' A fit of type 8 with the shaft "0~0" sets the hole class alone.
     <Fact>
     Public Sub ToleranceFitWithOneSide()
         Dim form = Start()

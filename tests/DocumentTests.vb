@@ -2,7 +2,7 @@ Imports NestSw
 Imports SolidWorks.Interop.sldworks
 
 ''' <summary>Document commands: Einblenden Alles, ausblenden einblenden, Anzeigestatus Normteile,
-''' ExcludeFromCutList, Eigenschaften, Eigenschaften aus Tabelle (J19 to J21, J24 to J26).</summary>
+''' ExcludeFromCutList, Eigenschaften, Eigenschaften aus Tabelle.</summary>
 Public Class DocumentTests
     ''' <summary>The part Welle with the configurations Standard (active), Lang (derived) and Kurz.</summary>
     Private Shared Function NewPart() As ModelDoc2
@@ -17,7 +17,7 @@ Public Class DocumentTests
         Return doc.Extension.CustomPropertyManager(config).Values
     End Function
 
-    ' J20: "Einblenden Alles" sets toggle 198 (to the negation of the option, as coded) and rebuilds.
+    ' "Einblenden Alles" sets toggle 198 (to the negation of the option, as coded) and rebuilds.
     <Fact>
     Public Sub DisplayAllTypesSetsToggle()
         NewWorkDir()
@@ -29,7 +29,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J21: each row sets the toggle named by its third field; "0~0" leaves one as it is.
+    ' Each row sets the toggle named by its third field; "0~0" leaves one as it is.
     <Fact>
     Public Sub SetDisplaySetsTogglesFromRows()
         NewWorkDir()
@@ -41,7 +41,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J19: three display states replace the old ones: all components shown, patterned standard
+    ' Three display states replace the old ones: all components shown, patterned standard
     ' parts hidden, all standard parts (toolbox or IsFastener "1") hidden; the sub-assembly
     ' follows, a component without a loaded model counts as a plain part, and the chosen state is
     ' applied.
@@ -83,7 +83,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J19: slot 1 at "0~0" is not filled: the current state keeps its hidden parts, and the
+    ' Slot 1 at "0~0" is not filled: the current state keeps its hidden parts, and the
     ' sub-assembly gets slot 2's state.
     <Fact>
     Public Sub DisplayStateSlotLeftOut()
@@ -104,7 +104,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J19 on a part: its display states are replaced by one.
+    ' Anzeigestatus Normteile on a part: its display states are replaced by one.
     <Fact>
     Public Sub DisplayStatesOfAPart()
         NewWorkDir()
@@ -116,7 +116,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J24: the cut-list folders with bodies are excluded, one without bodies is skipped, and the
+    ' The cut-list folders with bodies are excluded, one without bodies is skipped, and the
     ' part is rebuilt.
     <Fact>
     Public Sub CutListFoldersExcluded()
@@ -135,7 +135,7 @@ Public Class DocumentTests
 
     Private Shared ReadOnly NoTexts As String() = {"Text2÷0~0÷ .", "Wert2÷0~0÷ .", "Text3÷0~0÷ .", "Wert3÷0~0÷ .", "Text4÷0~0÷ .", "Wert4÷0~0÷ ."}
 
-    ' J25: one property from its text and value parts into the standard and derived configurations,
+    ' One property from its text and value parts into the standard and derived configurations,
     ' each linked to its own configuration.
     <Fact>
     Public Sub PropertyIntoChosenConfigurations()
@@ -152,7 +152,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J25: "AktKonf" takes the active configuration alone; named ones and "Benutzerdefiniert"
+    ' "AktKonf" takes the active configuration alone; named ones and "Benutzerdefiniert"
     ' (the document's own properties) add up; a drawing writes to the document.
     <Fact>
     Public Sub PropertyConfigurationChoices()
@@ -197,7 +197,7 @@ Public Class DocumentTests
         RunCommand(form, part, "EigenschaftenAusTabelle", "Dokument Eigenschaften aus Tabelle", options)
     End Sub
 
-    ' J26: table C into the standard configuration, keeping existing values and other properties
+    ' Table C into the standard configuration, keeping existing values and other properties
     ' (options left out count as False); the derived one, which has none, gets all, linked to itself.
     <Fact>
     Public Sub TablePropertiesKeepExistingValues()
@@ -212,7 +212,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J26: "Werte überschreiben" replaces existing values; "Andere Eigenschaften löschen" removes
+    ' "Werte überschreiben" replaces existing values; "Andere Eigenschaften löschen" removes
     ' the properties that the table does not name.
     <Fact>
     Public Sub TablePropertiesOverwriteAndDeleteOthers()
@@ -226,7 +226,7 @@ Public Class DocumentTests
         form.Dispose()
     End Sub
 
-    ' J26 refuses drawings with its message.
+    ' Eigenschaften aus Tabelle refuses drawings with its message.
     <Fact>
     Public Sub TablePropertiesRefuseDrawings()
         NewWorkDir()

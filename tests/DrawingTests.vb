@@ -2,7 +2,7 @@ Imports NestSw
 Imports SolidWorks.Interop.sldworks
 
 ''' <summary>Drawing views and sheets: view collection, Ansicht bereinigen, Tangentiale Kante,
-''' Zeichnung Struktur, Blatt einstellen (J11, J12, J22, J23).</summary>
+''' Zeichnung Struktur, Blatt einstellen.</summary>
 Public Class DrawingTests
     Private Shared Function View(drawing As IDrawingDoc, name As String) As IView
         Return drawing.Sheets.SelectMany(Function(s) s.Views).Single(Function(v) v.Name = name)
@@ -35,7 +35,7 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
-    ' J11: "True" for both deletes every centre mark and line in the views of the current sheet
+    ' "True" for both deletes every centre mark and line in the views of the current sheet
     ' and returns to that sheet; the other sheet keeps its own.
     <Fact>
     Public Sub CleanViewDeletesCentreMarksAndLines()
@@ -56,7 +56,7 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
-    ' J11, "Ungebundene" (the built-in default): only detached centre marks and lines go.
+    ' "Ungebundene" (the built-in default): only detached centre marks and lines go.
     <Fact>
     Public Sub CleanViewUngebundeneDeletesOnlyDetached()
         NewWorkDir()
@@ -72,7 +72,7 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
-    ' J12: the document's tangent-edge line style and each collected view's tangent-edge display.
+    ' The document's tangent-edge line style and each collected view's tangent-edge display.
     <Fact>
     Public Sub TangentEdgesSetOnDocumentAndViews()
         NewWorkDir()
@@ -85,7 +85,7 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
-    ' J22: one line per visible view: sheet, view, linked BOM, model, configuration, display state.
+    ' One line per visible view: sheet, view, linked BOM, model, configuration, display state.
     <Fact>
     Public Sub StructureListsEachVisibleView()
         NewWorkDir()
@@ -101,7 +101,7 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
-    ' J23: A3 at 1:10 becomes A4 with a new template; sheet and view scales step by the size
+    ' A3 at 1:10 becomes A4 with a new template; sheet and view scales step by the size
     ' difference (10 -> 50), and view positions keep their place relative to the sheet.
     <Fact>
     Public Sub SheetSetupChangesSizeTemplateAndScales()
@@ -125,7 +125,7 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
-    ' J23: "100" keeps a user-defined paper with its size; scales of 500 and more step from the
+    ' "100" keeps a user-defined paper with its size; scales of 500 and more step from the
     ' last entry of the table, each view from its own scale.
     <Fact>
     Public Sub SheetSetupKeepsUserSizeAndStepsLargeScales()
@@ -144,7 +144,7 @@ Public Class DrawingTests
         form.Dispose()
     End Sub
 
-    ' J23: a template path that does not exist stops the command with its message; the sheet stays.
+    ' A template path that does not exist stops the command with its message; the sheet stays.
     <Fact>
     Public Sub SheetSetupRefusesMissingTemplate()
         NewWorkDir()

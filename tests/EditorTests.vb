@@ -1,6 +1,6 @@
 Imports NestSw
 
-''' <summary>The chain editor: tree, node panels, saving on leave and the tree menu (J10).</summary>
+''' <summary>The chain editor: tree, node panels, saving on leave and the tree menu.</summary>
 Public Class EditorTests
     Private Chain As String
     Private Text1 As String
@@ -29,7 +29,7 @@ Public Class EditorTests
         CallPrivate(form, "ContextMenuStripTree_ItemClicked", Nothing, New ToolStripItemClickedEventArgs(New ToolStripMenuItem(item)))
     End Sub
 
-    ' J10: the tree shows the chain, its commands in Sort order and their options; the chain
+    ' The tree shows the chain, its commands in Sort order and their options; the chain
     ' panel saves text and a double-clicked flag on leave; a new Sort reorders the commands.
     <Fact>
     Public Sub EditorShowsTreeAndSavesEdits()

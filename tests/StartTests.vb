@@ -1,7 +1,7 @@
 Imports NestSw
 
 Public Class StartTests
-    ' J1: the window opens after the expiry notice and lists the chains from the database, each
+    ' The window opens after the expiry notice and lists the chains from the database, each
     ' in the group of its SldPrt/SldAsm/SldDrw mix, with its command options as tooltip (chain 1's
     ' tooltip does not take chain 10's).
     <Fact>

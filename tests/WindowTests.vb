@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports NestSw
 
-''' <summary>Settings pages, chain order, window size and Esc (J3, J5, J6, J7).</summary>
+''' <summary>Settings pages, chain order, window size and Esc.</summary>
 Public Class WindowTests
     Private Shared Function OpenSettingsPage(form As FormNest01, item As String) As FlowLayoutPanel
         Dim menu = CType(GetField(form, "TsmEinstellungen"), ToolStripMenuItem)
@@ -9,7 +9,7 @@ Public Class WindowTests
         Return CType(GetField(form, "flpNestSw"), FlowLayoutPanel).Controls.OfType(Of FlowLayoutPanel).Single
     End Function
 
-    ' J5: a sheet template edited on its page is saved when the box is left, and a new settings
+    ' A sheet template edited on its page is saved when the box is left, and a new settings
     ' object (as after a restart) reads it back, with the other settings as they were.
     <Fact>
     Public Sub SettingsPageSavesAnEditedBoxOnLeave()
@@ -28,7 +28,7 @@ Public Class WindowTests
         form.Dispose()
     End Sub
 
-    ' J5, error path: a box whose name is no setting changes none, and the log gets only its blank line.
+    ' Error path: a box whose name is no setting changes none, and the log gets only its blank line.
     <Fact>
     Public Sub BoxNamedNoSettingChangesNothing()
         NewWorkDir()
@@ -41,7 +41,7 @@ Public Class WindowTests
         form.Dispose()
     End Sub
 
-    ' J6: double-clicking "Nutzung" in the sort list saves it, and the chain buttons then stand in
+    ' Double-clicking "Nutzung" in the sort list saves it, and the chain buttons then stand in
     ' Nutzung order.
     <Fact>
     Public Sub ChainOrderFollowsTheSavedSort()
@@ -70,7 +70,7 @@ Public Class WindowTests
         End Try
     End Sub
 
-    ' J7: Esc pressed while a chain button has the focus reaches the form and asks to exit; No keeps it open.
+    ' Esc pressed while a chain button has the focus reaches the form and asks to exit; No keeps it open.
     <Fact>
     Public Sub EscOnAFocusedButtonAsksToExit()
         NewWorkDir()
@@ -87,7 +87,7 @@ Public Class WindowTests
         form.Dispose()
     End Sub
 
-    ' J3: the start places the window 20 px inside the next screen's working area (one screen:
+    ' The start places the window 20 px inside the next screen's working area (one screen:
     ' the first), and "Grosse 1920x1080" sets it back to 1880 x 1000.
     <Fact>
     Public Sub WindowPlacedAndSized()
