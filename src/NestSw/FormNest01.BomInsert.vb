@@ -15,23 +15,23 @@ Partial Public Class FormNest01
             MessageBox.Show("Nur für SLDDRW !!!")
             Exit Sub
         End If
-        Dim eut002anchorNew As String = ""
-        Dim eut002xNew As String = ""
-        Dim eut002yNew As String = ""
-        Dim eut002AnchorTypeNew As String = ""
-        Dim eut002BomTypeNew As String = ""
-        Dim eut002ConfigurationNew As String = ""
-        Dim eut002TblTemplateNew As String = ""
-        Dim eut002HiddenNew As String = ""
-        Dim eut002NumberingNew As String = ""
-        Dim eut002IndentedNew As String = ""
-        Dim eut002FollowAssyNew As String = ""
-        Dim eut002UnitAsOneNew As String = ""
-        Dim eut002DeleteExisTblNew As String = ""
-        Dim eut002SheetNew As String = ""
-        Dim eut002AnchorXNew As String = ""
-        Dim eut002AnchorYNew As String = ""
-        Dim eut002AllViewNew As String = ""
+        Dim strAnchorNew As String = ""
+        Dim strXNew As String = ""
+        Dim strYNew As String = ""
+        Dim strAnchorTypeNew As String = ""
+        Dim strBomTypeNew As String = ""
+        Dim strConfigurationNew As String = ""
+        Dim strTblTemplateNew As String = ""
+        Dim strHiddenNew As String = ""
+        Dim strNumberingNew As String = ""
+        Dim strIndentedNew As String = ""
+        Dim strFollowAssyNew As String = ""
+        Dim strUnitAsOneNew As String = ""
+        Dim strDeleteExisTblNew As String = ""
+        Dim strSheetNew As String = ""
+        Dim strAnchorXNew As String = ""
+        Dim strAnchorYNew As String = ""
+        Dim strAllViewNew As String = ""
         Try
             ' Reset on both the normal path and the Catch path at the end.
             If swApp.CommandInProgress = False Then swApp.CommandInProgress = True
@@ -39,23 +39,23 @@ Partial Public Class FormNest01
                 ' Names must match exactly and are case-sensitive. A missing name leaves "" and a
                 ' repeated name keeps the last value. ArrEnumWert is read at the same index as
                 ' ArrEnumName.
-                If ArrEnumName(xi) = "Ankerpunkt verwenden" Then eut002anchorNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Pos-X" Then eut002xNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Pos-Y" Then eut002yNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "AnchorType" Then eut002AnchorTypeNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Stückliste Type" Then eut002BomTypeNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Configuration" Then eut002ConfigurationNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "TableTemplate" Then eut002TblTemplateNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Hidden" Then eut002HiddenNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Nummerierung" Then eut002NumberingNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Detaillierte Schnittliste" Then eut002IndentedNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Baugruppenanordnung folgen" Then eut002FollowAssyNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Als eine Positionsnummer anzeigen" Then eut002UnitAsOneNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Vorhandene Stückliste löschen" Then eut002DeleteExisTblNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Alle Ansichte" Then eut002AllViewNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "Bereich" Then eut002SheetNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "AnchorX" Then eut002AnchorXNew = ArrEnumWert(xi)
-                If ArrEnumName(xi) = "AnchorY" Then eut002AnchorYNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Ankerpunkt verwenden" Then strAnchorNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Pos-X" Then strXNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Pos-Y" Then strYNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "AnchorType" Then strAnchorTypeNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Stückliste Type" Then strBomTypeNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Configuration" Then strConfigurationNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "TableTemplate" Then strTblTemplateNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Hidden" Then strHiddenNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Nummerierung" Then strNumberingNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Detaillierte Schnittliste" Then strIndentedNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Baugruppenanordnung folgen" Then strFollowAssyNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Als eine Positionsnummer anzeigen" Then strUnitAsOneNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Vorhandene Stückliste löschen" Then strDeleteExisTblNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Alle Ansichte" Then strAllViewNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "Bereich" Then strSheetNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "AnchorX" Then strAnchorXNew = ArrEnumWert(xi)
+                If ArrEnumName(xi) = "AnchorY" Then strAnchorYNew = ArrEnumWert(xi)
             Next xi
             'SELECTION
             Dim swSelMgr As ISelectionMgr = IswModel.SelectionManager
@@ -81,24 +81,24 @@ Partial Public Class FormNest01
             Dim useAnchor As Boolean               'Anchor (True/False)
             ' Any value other than "True" or "False" leaves these flags False. The all-views flag
             ' is the exception and stays True.
-            If eut002anchorNew = "False" Then useAnchor = False
-            If eut002anchorNew = "True" Then useAnchor = True
+            If strAnchorNew = "False" Then useAnchor = False
+            If strAnchorNew = "True" Then useAnchor = True
             Dim PositionX As Double
             Dim PositionY As Double
             ' The "." is turned into the current culture's decimal mark before the implicit
             ' conversion, which follows that culture. Text that is not a number throws and ends up
             ' in the outer Catch.
-            PositionX = Replace(eut002xNew, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
-            PositionY = Replace(eut002yNew, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
+            PositionX = Replace(strXNew, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
+            PositionY = Replace(strYNew, ".", Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
             Dim AnchorType As Integer
             ' Implicit String to Integer conversion: an empty or missing setting throws here and
             ' the table is not inserted.
-            AnchorType = eut002AnchorTypeNew
+            AnchorType = strAnchorTypeNew
             Dim bomType As Integer
-            bomType = eut002BomTypeNew
+            bomType = strBomTypeNew
 
             Dim tableTemplateString As String
-            tableTemplateString = eut002TblTemplateNew
+            tableTemplateString = strTblTemplateNew
             ' The template file must exist on disk before anything is deleted or inserted.
             If Not IO.File.Exists(tableTemplateString) Then
                 MessageBox.Show("StueckListeEin: Template existiert nicht!!!   " & tableTemplateString)
@@ -106,32 +106,32 @@ Partial Public Class FormNest01
                 Exit Sub
             End If
             Dim hiddenDb As Boolean = False
-            If eut002HiddenNew = "False" Then hiddenDb = False
-            If eut002HiddenNew = "True" Then hiddenDb = True
+            If strHiddenNew = "False" Then hiddenDb = False
+            If strHiddenNew = "True" Then hiddenDb = True
             Dim numberType As Integer
-            numberType = eut002NumberingNew
+            numberType = strNumberingNew
             ' BOM type 3 always overrides the numbering setting with 3.
             If bomType = 3 Then numberType = 3
             Dim includeHiddenComp As Boolean
-            If eut002IndentedNew = "False" Then includeHiddenComp = False
-            If eut002IndentedNew = "True" Then includeHiddenComp = True
+            If strIndentedNew = "False" Then includeHiddenComp = False
+            If strIndentedNew = "True" Then includeHiddenComp = True
             Dim varyAsSubassembliesCheck As Boolean
-            If eut002FollowAssyNew = "False" Then varyAsSubassembliesCheck = False
-            If eut002FollowAssyNew = "True" Then varyAsSubassembliesCheck = True
+            If strFollowAssyNew = "False" Then varyAsSubassembliesCheck = False
+            If strFollowAssyNew = "True" Then varyAsSubassembliesCheck = True
             Dim existingTableCheck As Boolean
-            If eut002UnitAsOneNew = "False" Then existingTableCheck = False
-            If eut002UnitAsOneNew = "True" Then existingTableCheck = True
+            If strUnitAsOneNew = "False" Then existingTableCheck = False
+            If strUnitAsOneNew = "True" Then existingTableCheck = True
             Dim deleteExisTblNew As Boolean
-            If eut002DeleteExisTblNew = "False" Then deleteExisTblNew = False
-            If eut002DeleteExisTblNew = "True" Then deleteExisTblNew = True
+            If strDeleteExisTblNew = "False" Then deleteExisTblNew = False
+            If strDeleteExisTblNew = "True" Then deleteExisTblNew = True
             Dim stkAlleAnsichteNew As Boolean = True             ' Stückliste Alle Ansichte 
-            If eut002AllViewNew = "False" Then stkAlleAnsichteNew = False
-            If eut002AllViewNew = "True" Then stkAlleAnsichteNew = True
+            If strAllViewNew = "False" Then stkAlleAnsichteNew = False
+            If strAllViewNew = "True" Then stkAlleAnsichteNew = True
 
 
             Dim sheetnameNew As Boolean
-            If eut002SheetNew = "Blatt" Then sheetnameNew = False
-            If eut002SheetNew = "Dokument" Then sheetnameNew = True
+            If strSheetNew = "Blatt" Then sheetnameNew = False
+            If strSheetNew = "Dokument" Then sheetnameNew = True
             Dim swSheet As ISheet
             swSheet = IswDrawing.GetCurrentSheet()
             Dim sheetname1 As String = swSheet.GetName
@@ -167,8 +167,8 @@ Partial Public Class FormNest01
             Dim RfgModelName As String
             Dim compView As String
             compView = swView.GetReferencedModelName
-            Dim viewConfigName As String = eut002ConfigurationNew
-            If eut002ConfigurationNew = "Ansicht" Then viewConfigName = swView.ReferencedConfiguration
+            Dim viewConfigName As String = strConfigurationNew
+            If strConfigurationNew = "Ansicht" Then viewConfigName = swView.ReferencedConfiguration
             '....................................
             Dim SheetFormat As String
             SheetFormat = swView.Sheet.GetSheetFormatName
@@ -191,7 +191,7 @@ Partial Public Class FormNest01
             Dim anchorYOk As Boolean
             ' "÷" marks "no operator found" in opX and opY, so it must not appear in the settings.
             ' This only warns; processing goes on.
-            If InStr(eut002AnchorXNew, "÷") > 0 Or InStr(eut002AnchorYNew, "÷") > 0 Then MessageBox.Show("AnchorX und AnchorY dürfen nicht '÷' enthalten!!!")
+            If InStr(strAnchorXNew, "÷") > 0 Or InStr(strAnchorYNew, "÷") > 0 Then MessageBox.Show("AnchorX und AnchorY dürfen nicht '÷' enthalten!!!")
             Dim anzOpX As Integer = 0
             Dim anzOpY As Integer = 0
             Dim opX As String = "÷"
@@ -201,19 +201,19 @@ Partial Public Class FormNest01
             ' A part is valid only if exactly one of "-", "+" or "*" occurs exactly once, as in
             ' "Width-0.19". An empty text, a text with no operator, or one mixing two operators
             ' leaves the flag False and keeps the default corner position.
-            teileX = Split(eut002AnchorXNew, "-")
+            teileX = Split(strAnchorXNew, "-")
             If teileX.GetUpperBound(0) = 1 Then
                 anzOpX += 1
                 opX = "-"
                 anchorXOk = True
             End If
-            teileX = Split(eut002AnchorXNew, "+")
+            teileX = Split(strAnchorXNew, "+")
             If teileX.GetUpperBound(0) = 1 Then
                 anzOpX += 1
                 opX = "+"
                 anchorXOk = True
             End If
-            teileX = Split(eut002AnchorXNew, "*")
+            teileX = Split(strAnchorXNew, "*")
             If teileX.GetUpperBound(0) = 1 Then
                 anzOpX += 1
                 opX = "*"
@@ -223,19 +223,19 @@ Partial Public Class FormNest01
                 MessageBox.Show("AnchorX und AnchorY dürfen nicht zwei Operatoren enthalten!!!")
                 anchorXOk = False
             End If
-            teileY = Split(eut002AnchorYNew, "-")
+            teileY = Split(strAnchorYNew, "-")
             If teileY.GetUpperBound(0) = 1 Then
                 anzOpY += 1
                 opY = "-"
                 anchorYOk = True
             End If
-            teileY = Split(eut002AnchorYNew, "+")
+            teileY = Split(strAnchorYNew, "+")
             If teileY.GetUpperBound(0) = 1 Then
                 anzOpY += 1
                 opY = "+"
                 anchorYOk = True
             End If
-            teileY = Split(eut002AnchorYNew, "*")
+            teileY = Split(strAnchorYNew, "*")
             If teileY.GetUpperBound(0) = 1 Then
                 anzOpY += 1
                 opY = "*"
@@ -250,7 +250,7 @@ Partial Public Class FormNest01
                 Dim wertX2 As Double
                 Dim wertY1 As Double
                 Dim wertY2 As Double
-                teileX = Split(eut002AnchorXNew, opX)
+                teileX = Split(strAnchorXNew, opX)
                 ' "Width" as the first term stands for the sheet width: "Width-0.19" on a sheet
                 ' 0.42 wide gives 0.23.
                 If teileX(0) = "Width" Then
@@ -274,7 +274,7 @@ Partial Public Class FormNest01
                 If opX = "-" Then Position(0) = wertX1 - wertX2
                 If opX = "+" Then Position(0) = wertX1 + wertX2
                 If opX = "*" Then Position(0) = wertX1 * wertX2
-                teileY = Split(eut002AnchorYNew, opY)
+                teileY = Split(strAnchorYNew, opY)
                 ' "Height" works like "Width": "Height*0.5" on a sheet 0.297 high gives 0.1485.
                 If teileY(0) = "Height" Then
                     wertY1 = sizeH

@@ -475,10 +475,10 @@ Partial Public Class FormNest01
     End Sub
 
     Private Sub OrdnerCreate(OrdnerPath As String, OrdnerName As String)
-        Dim ssdd = CreateObject("Scripting.FileSystemObject")
+        Dim FileSystem = CreateObject("Scripting.FileSystemObject")
         ' The second argument True lets CreateTextFile overwrite an existing file of the same
         ' name.
-        Dim sss = ssdd.CreateTextFile(OrdnerPath & "\" & OrdnerName, True)
+        Dim TextFile = FileSystem.CreateTextFile(OrdnerPath & "\" & OrdnerName, True)
     End Sub
 
     ''' <summary>

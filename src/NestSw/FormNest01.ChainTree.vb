@@ -7,16 +7,16 @@ Partial Public Class FormNest01
         Cursor = Cursors.WaitCursor
         Try
             Dim NodTxt() = TreeViewMKPub.SelectedNode.Text.Split("÷")
-            Dim To_Do As String
+            Dim NodeKind As String
             If InStr(NodTxt(0), ".") > 0 Then
-                To_Do = "Enum"
+                NodeKind = "Enum"
             Else
-                To_Do = "Command"
+                NodeKind = "Command"
             End If
             ' Root nodes are recognised only by their second field starting with "MakroKette". A
             ' root whose chain name does not start that way falls through as a Command. Command
             ' and option nodes carry a numeric ID in that field, so they never match.
-            If Strings.Left(NodTxt(1), 10) = "MakroKette" Then To_Do = "MakroKette"
+            If Strings.Left(NodTxt(1), 10) = "MakroKette" Then NodeKind = "MakroKette"
             Dim CommandName As String = NodTxt(3)
 
             ' The panel is found by the name given in MakroKetteTreeView; without it Find returns
@@ -27,7 +27,7 @@ Partial Public Class FormNest01
             For Each ctl As Control In flpMK.Controls.Cast(Of Control).ToArray : ctl.Dispose() : Next
             flpMK.Controls.Clear()
 
-            Select Case To_Do
+            Select Case NodeKind
                 Case "MakroKette"
                     If MakroKetteNamePub <> NodTxt(1) Then
                         MessageBox.Show("MakroketteNamePub und MakroKetteName stimmen nicht!!!")
@@ -65,9 +65,9 @@ Partial Public Class FormNest01
                         Cursor = Cursors.Default
                         Exit Sub
                     End If
-                    Dim CommendID As Integer
+                    Dim CommandId As Integer
                     Try
-                        CommendID = CInt(NodTxt(1))
+                        CommandId = CInt(NodTxt(1))
                     Catch ex As Exception
                         MessageBox.Show("Command: NodTxt(1)   " & NodTxt(1))
                         Cursor = Cursors.Default
@@ -81,7 +81,7 @@ Partial Public Class FormNest01
                     Dim Sort As String = NodTxt(7)
 
                     AddLabelflpButt(flpMK, "LblID", "ID", flpMK.Width / 5 - 10, 30, Color.White, "-x-")
-                    AddTextBoxflpButt(flpMK, "ID", CommendID, flpMK.Width / 5 * 4 - 20, 30, Color.LightGray, True, "-x-")
+                    AddTextBoxflpButt(flpMK, "ID", CommandId, flpMK.Width / 5 * 4 - 20, 30, Color.LightGray, True, "-x-")
                     AddLabelflpButt(flpMK, "LblMakroKetteName", "MakroKetteName", flpMK.Width / 5 - 10, 30, Color.White, "-x-")
                     AddTextBoxflpButt(flpMK, "MakroKetteName", MakroKetteNamePub, flpMK.Width / 5 * 4 - 20, 30, Color.LightGray, True, "-x-")
                     AddLabelflpButt(flpMK, "LblBefehlName", "BefehlName", flpMK.Width / 5 - 10, 30, Color.White, "-x-")          'MakroKetteCommand
@@ -132,14 +132,13 @@ Partial Public Class FormNest01
                     ' Same three-part rule as for commands: MaccComm fills indexes 2 to 4, which
                     ' puts Enum at 5, EnumWert at 6 and EnumBool at 7.
                     Dim MaccCommId As String = NodTxt(2) & "÷" & NodTxt(3) & "÷" & NodTxt(4)
-                    Dim CommendName As String = NodTxt(3)
                     Dim Sort As String = NodTxt(5)
                     Dim EnumComment As String = NodTxt(6)
                     Dim TxtEnumMakr As String = NodTxt(7)
 
                     AddTextBoxflpButt(flpMK, "ID", EnumId, flpMK.Width - 10, 30, Color.LightGray, True, "-x-")              'CommandEnum_ID
                     AddTextBoxflpButt(flpMK, "MaccCommId", MaccCommId, flpMK.Width - 10, 30, Color.LightGray, True, "-x-")
-                    AddTextBoxflpButt(flpMK, "CommendName", CommendName, flpMK.Width - 10, 30, Color.LightGray, True, "-x-")
+                    AddTextBoxflpButt(flpMK, "CommendName", CommandName, flpMK.Width - 10, 30, Color.LightGray, True, "-x-")
                     AddTextBoxflpButt(flpMK, "TxtBoxEnum", Sort, flpMK.Width - 10, 30, Color.LightGray, True, "-x-")            'tblMakroKetteCommand mit Sort
                     Dim EnuWertArrFix As Array = Nothing                                                                    'Arraysliste tblMakroKetteCommandEnum
                     Dim EnuWertArrName As Array = Nothing
@@ -184,7 +183,7 @@ Partial Public Class FormNest01
 
     Private Sub AddNeuMakroKetteflpButt(FlowPan As FlowLayoutPanel, Name As String, Text As String, L As Long, H As Long, frbBack As Color)
         Try
-            Dim board = New Button With {
+            Dim NewButton = New Button With {
                     .Name = Name,
                     .Text = Text,
                     .Font = New System.Drawing.Font("Arial", 9, FontStyle.Regular, GraphicsUnit.Point),
@@ -192,10 +191,10 @@ Partial Public Class FormNest01
                     .BackColor = frbBack,
                     .Size = New System.Drawing.Size(L, H)
                 }
-            With board
+            With NewButton
                 .FlatAppearance.BorderSize = 3
                 .FlatAppearance.BorderColor = Color.Blue
-                FlowPan.Controls.Add(board)
+                FlowPan.Controls.Add(NewButton)
             End With
         Catch ex As Exception
             MessageBox.Show("AddNeuMakroKetteflpButt: " & ex.Message)
@@ -241,7 +240,7 @@ Partial Public Class FormNest01
 
             lstNestSw.Items.Clear()
             Dim CmdNam As String = ""
-            Dim CommenName As String = ""
+            Dim MacComName As String = ""
 
             'Array alle "MakroKetteName" 
             Dim arrID As Array = ArrayFillAlles(ConnString, "tblMakroKette", "ID", strFieldName, strFieldWert, "-x-", "-x-", "ID")
@@ -276,14 +275,14 @@ Partial Public Class FormNest01
                 NodeText(0) = Text01
                 For b = 0 To arrMakroKetteCommand_ID.GetUpperBound(0)  'Knoten Commend untersuchen
                     posi += 1
-                    CommenName = arrMakroKetteCommand_MacCom(b)          'Befehlsname
+                    MacComName = arrMakroKetteCommand_MacCom(b)          'Befehlsname
                     ' Options are matched by the command's MacCom value, not its ID, so commands
                     ' sharing a MacCom show the same options.
-                    Dim arrMaccCommandEnumarr0_ID As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "ID", "MaccComm", CommenName, "-x-", "-x-", "ID")
-                    Dim arrMaccCommandEnumarr0_MaccComm As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "MaccComm", "MaccComm", CommenName, "-x-", "-x-", "ID")
-                    Dim arrMaccCommandEnumarr0_Enum As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "Enum", "MaccComm", CommenName, "-x-", "-x-", "ID")
-                    Dim arrMaccCommandEnumarr0_EnumWert As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "EnumWert", "MaccComm", CommenName, "-x-", "-x-", "ID")
-                    Dim arrMaccCommandEnumarr0_EnumBool As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "EnumBool", "MaccComm", CommenName, "-x-", "-x-", "ID")
+                    Dim arrMaccCommandEnumarr0_ID As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "ID", "MaccComm", MacComName, "-x-", "-x-", "ID")
+                    Dim arrMaccCommandEnumarr0_MaccComm As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "MaccComm", "MaccComm", MacComName, "-x-", "-x-", "ID")
+                    Dim arrMaccCommandEnumarr0_Enum As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "Enum", "MaccComm", MacComName, "-x-", "-x-", "ID")
+                    Dim arrMaccCommandEnumarr0_EnumWert As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "EnumWert", "MaccComm", MacComName, "-x-", "-x-", "ID")
+                    Dim arrMaccCommandEnumarr0_EnumBool As Array = ArrayFillAlles(ConnString, "tblMakroKetteCommandEnum", "EnumBool", "MaccComm", MacComName, "-x-", "-x-", "ID")
 
                     ReDim Preserve KnotName1(posi)
                     KnotName1(posi) = a & "." & b

@@ -263,8 +263,8 @@ Partial Public Class FormNest01
                 Dim nnComponent As Component2
                 Dim swModeldoc As IModelDoc2
                 Dim bolIsKompFastener As Boolean
-                Dim tbPnPropWertev As String = "-x-"
-                Dim tbPnPropWertEvs As String = "-x-"
+                Dim IsFastenerValue As String = "-x-"
+                Dim IsFastenerResolved As String = "-x-"
 
                 For i = 0 To UBound(vComponents)
                     'Component abarbeiten
@@ -293,13 +293,13 @@ Partial Public Class FormNest01
 
                             ' Only the resolved value is tested, and only an exact "1" marks the
                             ' component as a fastener.
-                            mathCustomPropMgrEX.Get4("IsFastener", False, tbPnPropWertev, tbPnPropWertEvs)
+                            mathCustomPropMgrEX.Get4("IsFastener", False, IsFastenerValue, IsFastenerResolved)
 
 
                             lstNestSw.Items.Add("bolIsKompFastener = " & bolIsKompFastener)
                             Try
 
-                                If tbPnPropWertEvs = "1" Then
+                                If IsFastenerResolved = "1" Then
                                     bolIsKompFastener = True
                                     lstNestSw.Items.Add("bolIsKompFastener = " & bolIsKompFastener)
                                 End If

@@ -10,7 +10,7 @@ Partial Public Class FormNest01
     ''' on top, then a fresh list below. The entry is chosen by the clicked item's Name, so the Case
     ''' strings must match the menu item names exactly.
     ''' </summary>
-    Private Sub Menu_DropDownItemmClicked(sender As Object, e As ToolStripItemClickedEventArgs)
+    Private Sub Menu_DropDownItemClicked(sender As Object, e As ToolStripItemClickedEventArgs)
         Me.Cursor = Cursors.WaitCursor        'Mauszeiger
 
         Dim ClickItemName As String = e.ClickedItem.Name

@@ -207,7 +207,7 @@ Partial Public Class FormNest01
             ' A sheet without views gives Nothing.
             If vSheetViews Is Nothing Then vSheetViews = New Object() {}
             Dim strViewName() As String            'View Name
-            Dim strViewIdenitifier(0) As String            'View Name
+            Dim strViewIdentifier(0) As String            'View Name
             Dim iDimType(0) As Integer
             Dim arrDimNameFsel(0) As String        'dimension names
             Dim dblScaleArr1(1) As Double
@@ -223,17 +223,16 @@ Partial Public Class FormNest01
                     ViewX = CType(vSheetView, IView)
                     If ViewX.GetVisible() Then
                         ReDim Preserve strViewName(viewCount)
-                        ReDim Preserve strViewIdenitifier(viewCount)
+                        ReDim Preserve strViewIdentifier(viewCount)
                         ReDim Preserve dblScale1Old(viewCount)
                         ReDim Preserve dblScale2Old(viewCount)
                         ReDim Preserve dblPosXOld(viewCount)
                         ReDim Preserve dblPosYOld(viewCount)
                         strViewName(viewCount) = ViewX.GetName2
                         ' The "Blatt" pass finds these views again by this unique name.
-                        strViewIdenitifier(viewCount) = ViewX.GetUniqueName
+                        strViewIdentifier(viewCount) = ViewX.GetUniqueName
                         dblScaleArr1 = ViewX.ScaleRatio
 
-                        Dim dblScle2 As Double = ViewX.ScaleDecimal
                         dblScale1Old(viewCount) = dblScaleArr1(0)
                         dblScale2Old(viewCount) = dblScaleArr1(1)
                         vPosition = ViewX.Position
@@ -384,8 +383,8 @@ Partial Public Class FormNest01
                 Case "Blatt"
                     For Each vSheetView As Object In vSheetViews
                         ViewX = CType(vSheetView, IView)
-                        For iView As Integer = 0 To strViewIdenitifier.GetUpperBound(0)
-                            If ViewX.GetUniqueName = strViewIdenitifier(iView) Then
+                        For iView As Integer = 0 To strViewIdentifier.GetUpperBound(0)
+                            If ViewX.GetUniqueName = strViewIdentifier(iView) Then
 
                                 lstNestSw.Items.Add("View.GetName2  " & ViewX.GetName2)
                                 i2 = 0

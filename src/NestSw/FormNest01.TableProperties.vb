@@ -160,8 +160,8 @@ Partial Public Class FormNest01
                     mDocSM = BasisDocSM.Thickness
                     ' Assigning to Long rounds to whole micro-units, so the thickness keeps six
                     ' decimals. For example, 0.0015000000004 becomes 1500 and then 0.0015.
-                    Dim aerer As Long = mDocSM * 1000000
-                    mDocSM = aerer / 1000000
+                    Dim MicroUnits As Long = mDocSM * 1000000
+                    mDocSM = MicroUnits / 1000000
                 End If
 
                 ' Any bend sub-feature under these flange or bend features turns "LT" into "LKT".

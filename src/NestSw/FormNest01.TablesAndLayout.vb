@@ -400,37 +400,35 @@ Partial Public Class FormNest01
 
 
     Private Sub YesNoDblClick(sender As Object, e As EventArgs)
-        Dim DrbName As String = sender.name
+        Dim BoxName As String = sender.name
         ' Both lookups take element (0), so a missing panel or control throws instead of being
         ' skipped.
         Dim FlpMakroKette As FlowLayoutPanel = CType(flpNestSw.Controls.Find("FlpMakroKette", True)(0), FlowLayoutPanel)
-        Dim Drb As TextBox = CType(FlpMakroKette.Controls.Find(DrbName, True)(0), TextBox)
-        Dim DrbCase As String = Drb.Text
-        Select Case DrbCase
+        Dim BoxClicked As TextBox = CType(FlpMakroKette.Controls.Find(BoxName, True)(0), TextBox)
+        Select Case BoxClicked.Text
             Case "Yes"
-                Drb.Text = "No"
+                BoxClicked.Text = "No"
             Case "No"
-                Drb.Text = "Yes"
+                BoxClicked.Text = "Yes"
             ' Any other text, including an empty box, is set to "No", so the field always ends in
             ' one of the two values.
             Case Else
-                Drb.Text = "No"
+                BoxClicked.Text = "No"
         End Select
     End Sub
 
     Private Sub TrueFalseDblClick(sender As Object, e As EventArgs)
-        Dim DrbName As String = sender.name
+        Dim BoxName As String = sender.name
         Dim FlpMakroKette As FlowLayoutPanel = CType(flpNestSw.Controls.Find("FlpMakroKette", True)(0), FlowLayoutPanel)
-        Dim Drb As TextBox = CType(FlpMakroKette.Controls.Find(DrbName, True)(0), TextBox)
-        Dim DrbCase As String = Drb.Text
-        Select Case DrbCase
+        Dim BoxClicked As TextBox = CType(FlpMakroKette.Controls.Find(BoxName, True)(0), TextBox)
+        Select Case BoxClicked.Text
             Case "True"
-                Drb.Text = "False"
+                BoxClicked.Text = "False"
             Case "False"
-                Drb.Text = "True"
+                BoxClicked.Text = "True"
             ' Any other text, including an empty box, is set to "False".
             Case Else
-                Drb.Text = "False"
+                BoxClicked.Text = "False"
         End Select
     End Sub
 

@@ -73,7 +73,7 @@ Partial Public Class FormNest01
         InitializeComponent()
     End Sub
 
-    Private Sub MyTowar_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormNest01_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Try
 
@@ -93,7 +93,7 @@ Partial Public Class FormNest01
             ' not ToolStripMenuItem have no drop-down and are skipped.
             For Each tsi As ToolStripItem In MenuStripMakroKette.Items
                 If TypeOf tsi Is ToolStripMenuItem Then
-                    AddHandler DirectCast(tsi, ToolStripMenuItem).DropDownItemClicked, AddressOf Menu_DropDownItemmClicked
+                    AddHandler DirectCast(tsi, ToolStripMenuItem).DropDownItemClicked, AddressOf Menu_DropDownItemClicked
                 End If
             Next
 
