@@ -92,7 +92,7 @@ Partial Public Class FormNest01
 					' After the read loop i is the last index, so the height is 38 px per started
 					' row of six buttons. Examples: 1 to 6 rows give 38, 7 gives 76, 13 gives 114.
 					' Zero rows leave i at -1, and Int(-1/6) is -1, so the height is 0.
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					' H starts as the panel height minus 16. Each group takes its height plus 8 px
 					' of spacing, and what is left sizes the list box. It can drop below zero when
 					' the groups fill the area.
@@ -142,7 +142,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpTeilBg = New FlowLayoutPanel
@@ -184,7 +184,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpBg = New FlowLayoutPanel
@@ -226,7 +226,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpBgZei = New FlowLayoutPanel
@@ -268,7 +268,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpZei = New FlowLayoutPanel
@@ -310,7 +310,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpZeiTeil = New FlowLayoutPanel
@@ -352,7 +352,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					' The seventh group reuses FlpZeiTeil, so two child panels carry the name
@@ -399,7 +399,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpTeil = New FlowLayoutPanel
@@ -444,7 +444,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpBg = New FlowLayoutPanel
@@ -489,7 +489,7 @@ Partial Public Class FormNest01
 						End If
 					End If
 
-					MakroKetteHeight = CType((Int(i / (6)) + 1) * 38, Long)
+					MakroKetteHeight = (Int(i / 6) + 1) * 38
 					H = H - (MakroKetteHeight + 8)
 
 					FlpZei = New FlowLayoutPanel
@@ -515,7 +515,7 @@ Partial Public Class FormNest01
 			lstNestSw = lstTlView
 			lstTlView.Width = (flpNestSw.Width) - 16
 			' H is a Long and is narrowed to the Integer Height here.
-			lstTlView.Height = CType(H, Long)
+			lstTlView.Height = H
 
 			Me.Cursor = Cursors.Default
 

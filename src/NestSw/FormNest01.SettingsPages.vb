@@ -355,7 +355,7 @@ Partial Public Class FormNest01
     ''' </summary>
     Private Sub NameNutzung(sender As Object, e As EventArgs)
         Try
-            Dim name As String = CType(sender.name, String)
+            Dim name As String = sender.name
 
             Dim txt200 As TextBox = sender
             Select Case txt200.Text
