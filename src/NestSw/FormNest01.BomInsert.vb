@@ -1,4 +1,5 @@
 Imports SolidWorks.Interop.sldworks
+Imports SolidWorks.Interop.swconst
 
 Namespace NestSw
 Partial Public Class FormNest01
@@ -11,7 +12,7 @@ Partial Public Class FormNest01
     Private Sub StueckListeEin(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
         ActivatedDoc(lstNestSw)
         ' Works only on a drawing, type 3 in ActDocTyp.
-        If Not ActDocTyp = 3 Then
+        If Not ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nur für SLDDRW !!!")
             Exit Sub
         End If
@@ -68,7 +69,7 @@ Partial Public Class FormNest01
             ' Keeps the newest log line in view. The same pattern follows every log write.
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
             Dim swView As IView
-            If SelTyp = 12 Then
+            If SelTyp = swSelectType_e.swSelDRAWINGVIEWS Then
                 swView = swSelMgr.GetSelectedObject(1)
             Else
                 MessageBox.Show("Es muss ein Ansicht gewählt sein!!! ")

@@ -16,7 +16,7 @@ Partial Public Class FormNest01
 
         ' A document type of 3 is a drawing (swDocDRAWING), so views and parts lists only exist in
         ' that case.
-        If Not ActDocTyp = 3 Then
+        If Not ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Return
         End If
@@ -133,7 +133,7 @@ Partial Public Class FormNest01
 
         ActivatedDoc(lstNestSw)
 
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
             Return
         End If
@@ -270,7 +270,7 @@ Partial Public Class FormNest01
         Dim iError As Integer
         Dim iWarning As Integer
         ' A document type of 2 is an assembly. Components can only be selected inside one.
-        If Not ActDocTyp = 2 Then
+        If Not ActDocTyp = swDocumentTypes_e.swDocASSEMBLY Then
             lstNestSw.Items.Add(" Nur für Baugruppe  " & ActDocExt)
             lstNestSw.Items.Add("  **********************   Abgebrochen !!!   *****************************  ")
             lstNestSw.Items.Add("")

@@ -129,7 +129,7 @@ Partial Public Class FormNest01
         ActivatedDoc(lstNestSw)
 
         Try
-            If ActDocTyp = 3 Then
+            If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
                 For Ix = 0 To ArrCommand.GetUpperBound(0)
                     Dim CommandMacroName As String
                     CommandMacroName = ArrMacCommand(Ix)
@@ -218,7 +218,7 @@ Partial Public Class FormNest01
             End If
 
 
-            If ActDocTyp = 2 Then '--- Part doc 
+            If ActDocTyp = swDocumentTypes_e.swDocASSEMBLY Then
                 For Ix = 0 To ArrCommand.GetUpperBound(0)
                     Dim CommandMacroName As String
                     CommandMacroName = ArrMacCommand(Ix)
@@ -256,7 +256,7 @@ Partial Public Class FormNest01
             End If
 
 
-            If ActDocTyp = 1 Then '--- Assembly doc = 1
+            If ActDocTyp = swDocumentTypes_e.swDocPART Then
                 For Ix = 0 To ArrCommand.GetUpperBound(0)
                     Dim CommandMacroName As String
                     CommandMacroName = ArrMacCommand(Ix)
@@ -382,7 +382,7 @@ Partial Public Class FormNest01
     ''' </summary>
     Private Sub AnsichtBereinigen(ByVal ArrEnumName As Array, ByVal ArrEnumWert As Array, ByVal ArrEnumbol As Array)
 
-        If Not ActDocTyp = 3 Then
+        If Not ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -511,7 +511,7 @@ Partial Public Class FormNest01
     ''' </summary>
     Private Sub AnsichtTangentialeKante(ByVal ArrEnumName As Array, ByVal ArrEnumWert As Array, ByVal ArrEnumbol As Array)
 
-        If Not ActDocTyp = 3 Then
+        If Not ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
         Else
             IswDrawing = IswModel

@@ -23,7 +23,7 @@ Partial Public Class FormNest01
             If Not swApp.CommandInProgress = True Then swApp.CommandInProgress = True
 
             ' Only part documents (swDocPART = 1) have cut-list folders.
-            If Not ActDocTyp = 1 Then
+            If Not ActDocTyp = swDocumentTypes_e.swDocPART Then
                 MessageBox.Show("Nur für SLDPRT !!!")
                 Cursor = Cursors.Default
                 If swApp.CommandInProgress = True Then swApp.CommandInProgress = False

@@ -33,7 +33,7 @@ Partial Public Class FormNest01
 
          ' 3 is the SolidWorks drawing document type; parts and assemblies are turned away with a
          ' message.
-         If (Not ActDocTyp = 3)
+         If (Not ActDocTyp = swDocumentTypes_e.swDocDRAWING)
              lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
              Exit Sub
          End If
@@ -206,7 +206,7 @@ Partial Public Class FormNest01
         Dim AnpassungA4 As Double
 
 
-        If (Not ActDocTyp = 3)
+        If (Not ActDocTyp = swDocumentTypes_e.swDocDRAWING)
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -478,7 +478,7 @@ Partial Public Class FormNest01
     ''' </summary>
     Private Sub BemassungPfeileTyp(ByVal ArrEnumName As System.Array, ByVal ArrEnumWert As System.Array, ByVal ArrEnumbol As System.Array)
 
-        If (Not ActDocTyp = 3)
+        If (Not ActDocTyp = swDocumentTypes_e.swDocDRAWING)
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If

@@ -19,7 +19,7 @@ Partial Public Class FormNest01
     ''' ArrEnumName and ArrEnumWert hold at the same index.
     ''' </summary>
     Private Sub BemassungText(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
 
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
@@ -59,25 +59,25 @@ Partial Public Class FormNest01
                 If ArrEnumName(i) = "Text unten" Then strText_unten = ArrEnumWert(i)
             Next i
             Dim ArrSelectedObjects() As String = Nothing
-            Dim Mysm As SolidWorks.Interop.sldworks.ISelectionMgr
-            Mysm = IswModel.SelectionManager
-            Dim objt As Integer = -1
-            Dim objt1 As Long
+            Dim swSelMgr As SolidWorks.Interop.sldworks.ISelectionMgr
+            swSelMgr = IswModel.SelectionManager
+            Dim iSelDim As Integer = -1
+            Dim lSelType As Long
             Dim Arr() As String
             ReDim Arr(0)
 
             ' Selection indices run from 1. Only objects of type 14 are kept, by selection name.
-            ' objt counts from -1, so -1 afterwards means none were found.
-            For i = 1 To Mysm.GetSelectedObjectCount2(0)
-                objt1 = Mysm.GetSelectedObjectType3(i, -1)
-                If objt1 = 14 Then
-                    objt += 1
-                    ReDim Preserve ArrSelectedObjects(objt)
-                    ArrSelectedObjects(objt) = Mysm.GetSelectedObject(i).GetNameForSelection
+            ' iSelDim counts from -1, so -1 afterwards means none were found.
+            For i = 1 To swSelMgr.GetSelectedObjectCount2(0)
+                lSelType = swSelMgr.GetSelectedObjectType3(i, -1)
+                If lSelType = swSelectType_e.swSelDIMENSIONS Then
+                    iSelDim += 1
+                    ReDim Preserve ArrSelectedObjects(iSelDim)
+                    ArrSelectedObjects(iSelDim) = swSelMgr.GetSelectedObject(i).GetNameForSelection
                 End If
             Next
 
-            If objt = -1 Then
+            If iSelDim = -1 Then
                 lstNestSw.Items.Add("Keine Bemaßungen ausgewählt !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
                 If swApp.CommandInProgress Then swApp.CommandInProgress = False
                 Exit Sub
@@ -143,7 +143,7 @@ Partial Public Class FormNest01
     ''' </summary>
     Private Sub BemassungTextZentrieren(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
 
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -169,9 +169,9 @@ Partial Public Class FormNest01
             ' "Zentriert" entry, turns it off.
             If strZentrieren = "True" Then bolZentrieren = True
             Dim ArrSelectedObjects() As String = Nothing
-            Dim Mysm As SolidWorks.Interop.sldworks.ISelectionMgr
-            Dim objt As Integer
-            Dim objt1 As Long
+            Dim swSelMgr As SolidWorks.Interop.sldworks.ISelectionMgr
+            Dim iSelDim As Integer
+            Dim lSelType As Long
             Dim Arr() As String
 
 
@@ -181,16 +181,16 @@ Partial Public Class FormNest01
             If strBereich = "Bemassung" Then
 
 
-                Mysm = IswModel.SelectionManager
-                objt = -1
+                swSelMgr = IswModel.SelectionManager
+                iSelDim = -1
                 ReDim Arr(0)
 
-                For i = 1 To Mysm.GetSelectedObjectCount2(0)
-                    objt1 = Mysm.GetSelectedObjectType3(i, -1)
-                    If objt1 = 14 Then
-                        objt += 1
-                        ReDim Preserve ArrSelectedObjects(objt)
-                        ArrSelectedObjects(objt) = Mysm.GetSelectedObject(i).GetNameForSelection
+                For i = 1 To swSelMgr.GetSelectedObjectCount2(0)
+                    lSelType = swSelMgr.GetSelectedObjectType3(i, -1)
+                    If lSelType = swSelectType_e.swSelDIMENSIONS Then
+                        iSelDim += 1
+                        ReDim Preserve ArrSelectedObjects(iSelDim)
+                        ArrSelectedObjects(iSelDim) = swSelMgr.GetSelectedObject(i).GetNameForSelection
                     End If
                 Next
                 GetViewsArray("Dokument")
@@ -262,7 +262,7 @@ Partial Public Class FormNest01
     ''' </summary>
     Private Sub BemassungToleranz(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
 
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -312,23 +312,23 @@ Partial Public Class FormNest01
             If strKlammer = "False" Then bolKlammer = False
 
             Dim ArrSelectedObjects() As String = Nothing
-            Dim Mysm As SolidWorks.Interop.sldworks.ISelectionMgr
-            Mysm = IswModel.SelectionManager
-            Dim objt As Integer = -1
-            Dim objt1 As Long
+            Dim swSelMgr As SolidWorks.Interop.sldworks.ISelectionMgr
+            swSelMgr = IswModel.SelectionManager
+            Dim iSelDim As Integer = -1
+            Dim lSelType As Long
             Dim Arr() As String
             ReDim Arr(0)
 
-            For i = 1 To Mysm.GetSelectedObjectCount2(0)
-                objt1 = Mysm.GetSelectedObjectType3(i, -1)
-                If objt1 = 14 Then
-                    objt += 1
-                    ReDim Preserve ArrSelectedObjects(objt)
-                    ArrSelectedObjects(objt) = Mysm.GetSelectedObject(i).GetNameForSelection
+            For i = 1 To swSelMgr.GetSelectedObjectCount2(0)
+                lSelType = swSelMgr.GetSelectedObjectType3(i, -1)
+                If lSelType = swSelectType_e.swSelDIMENSIONS Then
+                    iSelDim += 1
+                    ReDim Preserve ArrSelectedObjects(iSelDim)
+                    ArrSelectedObjects(iSelDim) = swSelMgr.GetSelectedObject(i).GetNameForSelection
                 End If
             Next
 
-            If objt = -1 Then
+            If iSelDim = -1 Then
                 lstNestSw.Items.Add("Keine Bemaßungen ausgewählt !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
                 If swApp.CommandInProgress Then swApp.CommandInProgress = False
                 Exit Sub

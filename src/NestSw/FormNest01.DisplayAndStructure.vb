@@ -49,7 +49,7 @@ Partial Public Class FormNest01
 
     Private Sub BlattAnsichtStueckliste(ByVal ArrEnumName As Array, ByVal ArrEnumWert As Array, ByVal ArrEnumbol As Array)
 
-        If ActDocTyp <> 3 Then lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!") : Exit Sub
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!") : Exit Sub
 
         IswDrawing = IswModel
 

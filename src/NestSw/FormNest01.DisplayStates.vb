@@ -44,7 +44,7 @@ Partial Public Class FormNest01
 
 
         ' 3 is a drawing. The method stops before any configuration is read.
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
             Exit Sub
         End If
@@ -347,7 +347,7 @@ Partial Public Class FormNest01
                             ' Only non-standard subassemblies are collected here; they get their
                             ' referenced display state set below rather than being shown or
                             ' hidden.
-                            If docType = 2 Then
+                            If docType = swDocumentTypes_e.swDocASSEMBLY Then
                                 intStOhneNtMus = intStOhneNtMus + 1
                                 ReDim Preserve strAnBg(intStOhneNtMus)
                                 strAnBg(intStOhneNtMus) = nnComponent.GetSelectByIDString ' Ist Baugruppe

@@ -57,7 +57,7 @@ Partial Public Class FormNest01
     End Sub
     Private Sub ModDocArtAuto(MaccCommName As String)
         ActivatedDoc(lstNestSw)
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
             Exit Sub
         End If

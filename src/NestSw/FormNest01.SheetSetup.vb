@@ -22,7 +22,7 @@ Partial Public Class FormNest01
 
         ' Only drawings (document type 3) are handled. Any other document logs one line and
         ' returns before CommandInProgress is touched.
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!! -------------------------------   ")
             Exit Sub
         End If

@@ -12,7 +12,7 @@ Partial Public Class FormNest01
     Private Sub EigenschaftenAusTabelle(ByVal ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
         ActivatedDoc(lstNestSw)
         ' In swDocumentTypes_e, 3 is a drawing. Drawings are rejected before the model is touched.
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
             Exit Sub
         End If
@@ -143,7 +143,7 @@ Partial Public Class FormNest01
         Dim val As String = "-x-"
         Dim valResolved As String = "-x-"
 
-        If ActDocTyp = 1 Then
+        If ActDocTyp = swDocumentTypes_e.swDocPART Then
             Dim SMfirstFeat As IFeature
             Dim SMsubFeat As IFeature
             SMfirstFeat = IswModel.FirstFeature
