@@ -204,8 +204,6 @@ Partial Public Class FormNest01
         Beep()
         Dim retVal As Boolean
 
-        Dim error0 As Integer
-        Dim warning1 As Integer
         retVal = IswModel.SaveAs(strPfadDraw)
         If retVal = False Then
             lstNestSw.Items.Add("Dokument ist nicht gespeichert !    " & ActDocPath)

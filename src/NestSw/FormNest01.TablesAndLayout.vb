@@ -232,7 +232,6 @@ Partial Public Class FormNest01
         Dim iLast As Integer = strValueArray.GetUpperBound(0)
         Dim sqlCommand As SQLiteCommand
         Dim tableFieldCollection As DataTableCollection
-        Dim newRow As DataRow
         Dim dataTable As New DataTable
         Dim dataSet As DataSet
         Dim insertValues As New List(Of String)
