@@ -177,7 +177,7 @@ Public Class DocumentTests
     End Sub
 
     Private Shared Function TablePart(form As FormNest01) As ModelDoc2
-        Dim settings = GetField(form, "setTing")
+        Dim settings = GetField(form, "Settings")
         settings.EigTblC_0 = "Bezeichnung÷30÷Welle"
         settings.EigTblC_1 = "Gewicht÷30÷SW-Mass"
         settings.EigTblC_2 = "÷30÷"

@@ -204,38 +204,38 @@ Partial Public Class FormNest01
             ArrWerte(2) = "Vorlage Grosse÷0÷ ."
             ' Template paths come from the settings, so each sheet chain stores the path current
             ' when the set is created.
-            ArrWerte(3) = "Blatt Vorlage÷" & setTing.VorlageA0 & "÷ ."
+            ArrWerte(3) = "Blatt Vorlage÷" & Settings.VorlageA0 & "÷ ."
             MakroKetteSave(0, "A0", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", ArrWerte, ArrKopp, ArrWert2)
             ' A1 to A3 reuse the A0 array and only overwrite indexes 1 to 3, so a field changed at
             ' any other index would reach all four sheets.
             ArrWerte(1) = "Blatt Grosse÷1÷ ."
             ArrWerte(2) = "Vorlage Grosse÷1÷ ."
-            ArrWerte(3) = "Blatt Vorlage÷" & setTing.VorlageA1 & "÷ ."
+            ArrWerte(3) = "Blatt Vorlage÷" & Settings.VorlageA1 & "÷ ."
             MakroKetteSave(0, "A1", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", ArrWerte, ArrKopp, ArrWert2)
             ArrWerte(1) = "Blatt Grosse÷2÷ ."
             ArrWerte(2) = "Vorlage Grosse÷2÷ ."
-            ArrWerte(3) = "Blatt Vorlage÷" & setTing.VorlageA2 & "÷ ."
+            ArrWerte(3) = "Blatt Vorlage÷" & Settings.VorlageA2 & "÷ ."
             MakroKetteSave(0, "A2", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", ArrWerte, ArrKopp, ArrWert2)
             ArrWerte(1) = "Blatt Grosse÷3÷ ."
             ArrWerte(2) = "Vorlage Grosse÷3÷ ."
-            ArrWerte(3) = "Blatt Vorlage÷" & setTing.VorlageA3 & "÷ ."
+            ArrWerte(3) = "Blatt Vorlage÷" & Settings.VorlageA3 & "÷ ."
             MakroKetteSave(0, "A3", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", ArrWerte, ArrKopp, ArrWert2)
 
             ArrEnumWertDefault("Dokument Blatt einstellen", 0, ArrWerte, ArrKopp, ArrWert2)
             ArrWerte(1) = "Blatt Grosse÷4÷ ."
             ArrWerte(2) = "Vorlage Grosse÷4÷ ."
-            ArrWerte(3) = "Blatt Vorlage÷" & setTing.VorlageA4_H & "÷ ."
+            ArrWerte(3) = "Blatt Vorlage÷" & Settings.VorlageA4_H & "÷ ."
             MakroKetteSave(0, "A4_Horizontal", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", ArrWerte, ArrKopp, ArrWert2)
 
             ArrEnumWertDefault("Dokument Blatt einstellen", 0, ArrWerte, ArrKopp, ArrWert2)
             ArrWerte(1) = "Blatt Grosse÷5÷ ."
             ArrWerte(2) = "Vorlage Grosse÷5÷ ."
-            ArrWerte(3) = "Blatt Vorlage÷" & setTing.VorlageA4_V & "÷ ."
+            ArrWerte(3) = "Blatt Vorlage÷" & Settings.VorlageA4_V & "÷ ."
             MakroKetteSave(0, "A4_Vertikal", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", ArrWerte, ArrKopp, ArrWert2)
 

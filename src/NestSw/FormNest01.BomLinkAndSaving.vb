@@ -195,7 +195,7 @@ Partial Public Class FormNest01
             Next
             strPfadDraw = strPfadDraw & "\" & ActDocName & "." & ActDocExt
         ElseIf strSpeichernIn = "Im zuletzt verwendeten Ordner" Then
-            strPfadDraw = setTing.SpAlsOrd
+            strPfadDraw = Settings.SpAlsOrd
             ' The stored folder may or may not end with a backslash, so one is added when it is
             ' missing.
             If Not Strings.Right(strPfadDraw, 1) = "\" Then strPfadDraw = strPfadDraw & "\"

@@ -36,7 +36,7 @@ Partial Public Class FormNest01
 			' MakroSort is used as a column name, and identifiers cannot be bound parameters, so
 			' it is wrapped in double quotes with inner quotes doubled. Example: MakroKetteName
 			' becomes "MakroKetteName". A value naming no column makes every query fail.
-			Dim MakroKetteSort As String = """" & Replace(setTing.MakroSort, """", """""") & """"
+			Dim MakroKetteSort As String = """" & Replace(Settings.MakroSort, """", """""") & """"
 
 			Dim i As Integer = 0
 			Dim MacName(0), MacText(0) As String

@@ -447,10 +447,10 @@ Partial Public Class FormNest01
                     arr01(0) = "Blattname÷0~0÷ nicht aktualisieren"
                     arr01(1) = "Blatt Grosse÷3÷ ."
                     arr01(2) = "Vorlage Grosse÷3÷ ."
-                    ' setTing.VorlageA3 is read on every call, so the default follows the current
+                    ' Settings.VorlageA3 is read on every call, so the default follows the current
                     ' setting. It is the same text as choice arr02(18). A template name containing
                     ' "÷" would shift the fields after Split.
-                    arr01(3) = "Blatt Vorlage÷" & setTing.VorlageA3 & "÷ ."
+                    arr01(3) = "Blatt Vorlage÷" & Settings.VorlageA3 & "÷ ."
                     arr01(4) = "Blattmaßstab anpassen÷True÷ ."
                     arr01(5) = "Ansichtmaßstab anpassen÷True÷ ."
                     arr01(6) = "Bereich÷Blatt÷ ."
@@ -473,12 +473,12 @@ Partial Public Class FormNest01
                     arr02(14) = "2÷100÷ nicht aktualisieren"
                     ' The template choices are built from the current settings on every call, in
                     ' the same order as the size choices A0 to A4 Vertikal above.
-                    arr02(15) = "3÷" & setTing.VorlageA0 & "÷ ."
-                    arr02(16) = "3÷" & setTing.VorlageA1 & "÷ ."
-                    arr02(17) = "3÷" & setTing.VorlageA2 & "÷ ."
-                    arr02(18) = "3÷" & setTing.VorlageA3 & "÷ ."
-                    arr02(19) = "3÷" & setTing.VorlageA4_H & "÷ ."
-                    arr02(20) = "3÷" & setTing.VorlageA4_V & "÷ ."
+                    arr02(15) = "3÷" & Settings.VorlageA0 & "÷ ."
+                    arr02(16) = "3÷" & Settings.VorlageA1 & "÷ ."
+                    arr02(17) = "3÷" & Settings.VorlageA2 & "÷ ."
+                    arr02(18) = "3÷" & Settings.VorlageA3 & "÷ ."
+                    arr02(19) = "3÷" & Settings.VorlageA4_H & "÷ ."
+                    arr02(20) = "3÷" & Settings.VorlageA4_V & "÷ ."
                     arr02(21) = "3÷0~0÷ nicht aktualisieren"
                     arr02(22) = "4÷True÷ Automatisch vergrößern oder verkleinern"
                     arr02(23) = "4÷False÷ Blattmaßstab nicht anpassen"
@@ -722,7 +722,7 @@ Partial Public Class FormNest01
                     arr01(5) = "Configuration÷Ansicht÷ ."
                     ' The default template is the same text as choice arr02(28), taken from the
                     ' current settings on each call.
-                    arr01(6) = "TableTemplate÷" & setTing.StListeA & "÷ ."
+                    arr01(6) = "TableTemplate÷" & Settings.StListeA & "÷ ."
                     arr01(7) = "Hidden÷False÷ ."
                     arr01(8) = "Nummerierung÷1÷ ."
                     arr01(9) = "Detaillierte Schnittliste÷False÷ ."
@@ -765,9 +765,9 @@ Partial Public Class FormNest01
                     arr02(25) = "4÷2÷ Nur oberste Ebene"
                     arr02(26) = "4÷3÷ Mit Einzug"
                     arr02(27) = "5÷Ansicht÷ Konfiguration von der aktiven Ansicht"
-                    arr02(28) = "6÷" & setTing.StListeA & "÷ ."
-                    arr02(29) = "6÷" & setTing.StListeB & "÷ ."
-                    arr02(30) = "6÷" & setTing.StListeC & "÷ ."
+                    arr02(28) = "6÷" & Settings.StListeA & "÷ ."
+                    arr02(29) = "6÷" & Settings.StListeB & "÷ ."
+                    arr02(30) = "6÷" & Settings.StListeC & "÷ ."
                     arr02(31) = "7÷True÷ ausgeblendet"
                     arr02(32) = "7÷False÷ nicht ausgeblendet"
                     arr02(33) = "8÷0÷ Keine Nummerierung"

@@ -48,51 +48,51 @@ Partial Public Class FormNest01
                         txt30.Enabled = False
                         ' The current setting is the starting text. SettSave is bound to Leave, so
                         ' an edit is stored only when focus moves off the box.
-                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "txtA0", setTing.VorlageA0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "txtA0", Settings.VorlageA0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         ' FunAddTextBox was called with ReadOnly True; this reverses it so the
                         ' value can be typed.
                         txt40.ReadOnly = False
 
                         Dim txt31 As TextBox = FunAddTextBox(FlPns, "txtLblA1", "Blatt Vorlage A1:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt31.Enabled = False
-                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "txtA1", setTing.VorlageA1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "txtA1", Settings.VorlageA1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt41.ReadOnly = False
 
                         Dim txt32 As TextBox = FunAddTextBox(FlPns, "txtLblA2", "Blatt Vorlage A2:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt32.Enabled = False
-                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "txtA2", setTing.VorlageA2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "txtA2", Settings.VorlageA2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt42.ReadOnly = False
 
                         Dim txt33 As TextBox = FunAddTextBox(FlPns, "txtLblA3", "Blatt Vorlage A3:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt33.Enabled = False
-                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "txtA3", setTing.VorlageA3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "txtA3", Settings.VorlageA3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt43.ReadOnly = False
 
                         Dim txt34 As TextBox = FunAddTextBox(FlPns, "txtLblA4_H", "Blatt Vorlage A4 Hor:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt34.Enabled = False
-                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "txtA4_H", setTing.VorlageA4_H, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "txtA4_H", Settings.VorlageA4_H, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt44.ReadOnly = False
 
                         Dim txt35 As TextBox = FunAddTextBox(FlPns, "txtLblA4_V", "Blatt Vorlage A4 Ver:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt35.Enabled = False
-                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "txtA4_V", setTing.VorlageA4_V, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "txtA4_V", Settings.VorlageA4_V, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt45.ReadOnly = False
 
                     Case "TsddStuecklisteVorlage"
 
                         Dim txt30 As TextBox = FunAddTextBox(FlPns, "txtStListeA", "Stückliste A Vorlage:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt30.Enabled = False
-                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "txtSlA", setTing.StListeA, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "txtSlA", Settings.StListeA, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt40.ReadOnly = False
 
                         Dim txt31 As TextBox = FunAddTextBox(FlPns, "txtStListeB", "Stückliste B Vorlage:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt31.Enabled = False
-                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "txtSlB", setTing.StListeB, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "txtSlB", Settings.StListeB, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt41.ReadOnly = False
 
                         Dim txt32 As TextBox = FunAddTextBox(FlPns, "txtStListeC", "Stückliste C Vorlage:", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt32.Enabled = False
-                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "txtSlC", setTing.StListeC, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "txtSlC", Settings.StListeC, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt42.ReadOnly = False
 
                     Case "TsddEigTblA"
@@ -102,156 +102,156 @@ Partial Public Class FormNest01
                         ' In the property tables the value box Name equals the settings property
                         ' name. The Leave handler receives only the sender, so this Name is the
                         ' one detail that tells the fields apart.
-                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "EigTblA_0", setTing.EigTblA_0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "EigTblA_0", Settings.EigTblA_0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt40.ReadOnly = False
 
                         Dim txt31 As TextBox = FunAddTextBox(FlPns, "txtEigA1", "EigTblA_1", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt31.Enabled = False
-                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "EigTblA_1", setTing.EigTblA_1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "EigTblA_1", Settings.EigTblA_1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt41.ReadOnly = False
 
                         Dim txt32 As TextBox = FunAddTextBox(FlPns, "txtEigA2", "EigTblA_2", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt32.Enabled = False
-                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "EigTblA_2", setTing.EigTblA_2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "EigTblA_2", Settings.EigTblA_2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt42.ReadOnly = False
 
                         Dim txt33 As TextBox = FunAddTextBox(FlPns, "txtEigA3", "EigTblA_3", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt33.Enabled = False
-                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "EigTblA_3", setTing.EigTblA_3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "EigTblA_3", Settings.EigTblA_3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt43.ReadOnly = False
 
                         Dim txt34 As TextBox = FunAddTextBox(FlPns, "txtEigA4", "EigTblA_4", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt34.Enabled = False
-                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "EigTblA_4", setTing.EigTblA_4, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "EigTblA_4", Settings.EigTblA_4, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt44.ReadOnly = False
 
                         Dim txt35 As TextBox = FunAddTextBox(FlPns, "txtEigA5", "EigTblA_5", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt35.Enabled = False
-                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "EigTblA_5", setTing.EigTblA_5, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "EigTblA_5", Settings.EigTblA_5, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt45.ReadOnly = False
 
                         Dim txt36 As TextBox = FunAddTextBox(FlPns, "txtEigA6", "EigTblA_6", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt36.Enabled = False
-                        Dim txt46 As TextBox = FunAddTextBox(FlPns, "EigTblA_6", setTing.EigTblA_6, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt46 As TextBox = FunAddTextBox(FlPns, "EigTblA_6", Settings.EigTblA_6, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt46.ReadOnly = False
 
                         Dim txt37 As TextBox = FunAddTextBox(FlPns, "txtEigA7", "EigTblA_7", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt37.Enabled = False
-                        Dim txt47 As TextBox = FunAddTextBox(FlPns, "EigTblA_7", setTing.EigTblA_7, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt47 As TextBox = FunAddTextBox(FlPns, "EigTblA_7", Settings.EigTblA_7, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt47.ReadOnly = False
 
                         Dim txt38 As TextBox = FunAddTextBox(FlPns, "txtEigA8", "EigTblA_8", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt38.Enabled = False
-                        Dim txt48 As TextBox = FunAddTextBox(FlPns, "EigTblA_8", setTing.EigTblA_8, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt48 As TextBox = FunAddTextBox(FlPns, "EigTblA_8", Settings.EigTblA_8, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt48.ReadOnly = False
 
                         Dim txt39 As TextBox = FunAddTextBox(FlPns, "txtEigA9", "EigTblA_9", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt39.Enabled = False
-                        Dim txt49 As TextBox = FunAddTextBox(FlPns, "EigTblA_9", setTing.EigTblA_9, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt49 As TextBox = FunAddTextBox(FlPns, "EigTblA_9", Settings.EigTblA_9, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt49.ReadOnly = False
 
                     Case "TsddEigTblB"
 
                         Dim txt30 As TextBox = FunAddTextBox(FlPns, "txtEigB0", "EigTblB_0", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt30.Enabled = False
-                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "EigTblB_0", setTing.EigTblB_0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "EigTblB_0", Settings.EigTblB_0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt40.ReadOnly = False
 
                         Dim txt31 As TextBox = FunAddTextBox(FlPns, "txtEigB1", "EigTblB_1", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt31.Enabled = False
-                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "EigTblB_1", setTing.EigTblB_1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "EigTblB_1", Settings.EigTblB_1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt41.ReadOnly = False
 
                         Dim txt32 As TextBox = FunAddTextBox(FlPns, "txtEigB2", "EigTblB_2", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt32.Enabled = False
-                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "EigTblB_2", setTing.EigTblB_2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "EigTblB_2", Settings.EigTblB_2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt42.ReadOnly = False
 
                         Dim txt33 As TextBox = FunAddTextBox(FlPns, "txtEigB3", "EigTblB_3", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt33.Enabled = False
-                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "EigTblB_3", setTing.EigTblB_3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "EigTblB_3", Settings.EigTblB_3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt43.ReadOnly = False
 
                         Dim txt34 As TextBox = FunAddTextBox(FlPns, "txtEigB4", "EigTblB_4", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt34.Enabled = False
-                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "EigTblB_4", setTing.EigTblB_4, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "EigTblB_4", Settings.EigTblB_4, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt44.ReadOnly = False
 
                         Dim txt35 As TextBox = FunAddTextBox(FlPns, "txtEigB5", "EigTblB_5", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt35.Enabled = False
-                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "EigTblB_5", setTing.EigTblB_5, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "EigTblB_5", Settings.EigTblB_5, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt45.ReadOnly = False
 
                         Dim txt36 As TextBox = FunAddTextBox(FlPns, "txtEigB6", "EigTblB_6", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt36.Enabled = False
-                        Dim txt46 As TextBox = FunAddTextBox(FlPns, "EigTblB_6", setTing.EigTblB_6, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt46 As TextBox = FunAddTextBox(FlPns, "EigTblB_6", Settings.EigTblB_6, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt46.ReadOnly = False
 
                         Dim txt37 As TextBox = FunAddTextBox(FlPns, "txtEigB7", "EigTblB_7", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt37.Enabled = False
-                        Dim txt47 As TextBox = FunAddTextBox(FlPns, "EigTblB_7", setTing.EigTblB_7, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt47 As TextBox = FunAddTextBox(FlPns, "EigTblB_7", Settings.EigTblB_7, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt47.ReadOnly = False
 
                         Dim txt38 As TextBox = FunAddTextBox(FlPns, "txtEigB8", "EigTblB_8", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt38.Enabled = False
-                        Dim txt48 As TextBox = FunAddTextBox(FlPns, "EigTblB_8", setTing.EigTblB_8, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt48 As TextBox = FunAddTextBox(FlPns, "EigTblB_8", Settings.EigTblB_8, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt48.ReadOnly = False
 
                         Dim txt39 As TextBox = FunAddTextBox(FlPns, "txtEigB9", "EigTblB_9", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt39.Enabled = False
-                        Dim txt49 As TextBox = FunAddTextBox(FlPns, "EigTblB_9", setTing.EigTblB_9, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt49 As TextBox = FunAddTextBox(FlPns, "EigTblB_9", Settings.EigTblB_9, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt49.ReadOnly = False
 
                     Case "TsddEigTblC"
 
                         Dim txt30 As TextBox = FunAddTextBox(FlPns, "txtEigC0", "EigTblC_0", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt30.Enabled = False
-                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "EigTblC_0", setTing.EigTblC_0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt40 As TextBox = FunAddTextBox(FlPns, "EigTblC_0", Settings.EigTblC_0, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt40.ReadOnly = False
 
                         Dim txt31 As TextBox = FunAddTextBox(FlPns, "txtEigC1", "EigTblC_1", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt31.Enabled = False
-                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "EigTblC_1", setTing.EigTblC_1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt41 As TextBox = FunAddTextBox(FlPns, "EigTblC_1", Settings.EigTblC_1, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt41.ReadOnly = False
 
                         Dim txt32 As TextBox = FunAddTextBox(FlPns, "txtEigC2", "EigTblC_2", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt32.Enabled = False
-                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "EigTblC_2", setTing.EigTblC_2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt42 As TextBox = FunAddTextBox(FlPns, "EigTblC_2", Settings.EigTblC_2, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt42.ReadOnly = False
 
                         Dim txt33 As TextBox = FunAddTextBox(FlPns, "txtEigC3", "EigTblC_3", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt33.Enabled = False
-                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "EigTblC_3", setTing.EigTblC_3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt43 As TextBox = FunAddTextBox(FlPns, "EigTblC_3", Settings.EigTblC_3, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt43.ReadOnly = False
 
                         Dim txt34 As TextBox = FunAddTextBox(FlPns, "txtEigC4", "EigTblC_4", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt34.Enabled = False
-                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "EigTblC_4", setTing.EigTblC_4, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt44 As TextBox = FunAddTextBox(FlPns, "EigTblC_4", Settings.EigTblC_4, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt44.ReadOnly = False
 
                         Dim txt35 As TextBox = FunAddTextBox(FlPns, "txtEigC5", "EigTblC_5", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt35.Enabled = False
-                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "EigTblC_5", setTing.EigTblC_5, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt45 As TextBox = FunAddTextBox(FlPns, "EigTblC_5", Settings.EigTblC_5, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt45.ReadOnly = False
 
                         Dim txt36 As TextBox = FunAddTextBox(FlPns, "txtEigC6", "EigTblC_6", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt36.Enabled = False
-                        Dim txt46 As TextBox = FunAddTextBox(FlPns, "EigTblC_6", setTing.EigTblC_6, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt46 As TextBox = FunAddTextBox(FlPns, "EigTblC_6", Settings.EigTblC_6, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt46.ReadOnly = False
 
                         Dim txt37 As TextBox = FunAddTextBox(FlPns, "txtEigC7", "EigTblC_7", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt37.Enabled = False
-                        Dim txt47 As TextBox = FunAddTextBox(FlPns, "EigTblC_7", setTing.EigTblC_7, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt47 As TextBox = FunAddTextBox(FlPns, "EigTblC_7", Settings.EigTblC_7, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt47.ReadOnly = False
 
                         Dim txt38 As TextBox = FunAddTextBox(FlPns, "txtEigC8", "EigTblC_8", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt38.Enabled = False
-                        Dim txt48 As TextBox = FunAddTextBox(FlPns, "EigTblC_8", setTing.EigTblC_8, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt48 As TextBox = FunAddTextBox(FlPns, "EigTblC_8", Settings.EigTblC_8, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt48.ReadOnly = False
 
                         Dim txt39 As TextBox = FunAddTextBox(FlPns, "txtEigC9", "EigTblC_9", FlPns.Width / 5 - 10, 10, Color.WhiteSmoke, True, "-x-")
                         txt39.Enabled = False
-                        Dim txt49 As TextBox = FunAddTextBox(FlPns, "EigTblC_9", setTing.EigTblC_9, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
+                        Dim txt49 As TextBox = FunAddTextBox(FlPns, "EigTblC_9", Settings.EigTblC_9, FlPns.Width / 5 * 4 - 20, 10, Color.WhiteSmoke, True, "SettSave")
                         txt49.ReadOnly = False
 
                     Case "TsddMeineEinstellungen"
@@ -278,7 +278,7 @@ Partial Public Class FormNest01
                             ' SelectedItems(0) is the item just set only while the list allows a
                             ' single selection; with multiple selection, earlier items would stay
                             ' selected and the first of them would be compared each time.
-                            If setTing.MakroSort = lstBox30.SelectedItems(0).ToString Then
+                            If Settings.MakroSort = lstBox30.SelectedItems(0).ToString Then
                                 Exit For
                             End If
                         Next
@@ -366,8 +366,8 @@ Partial Public Class FormNest01
                 Case Else
                     txt200.Text = "Name"
             End Select
-            setTing(name) = txt200.Text
-            setTing.Save()
+            Settings(name) = txt200.Text
+            Settings.Save()
         Catch ex As Exception
             MessageBox.Show("NameNutzung: " & ex.Message)
         End Try

@@ -17,134 +17,134 @@ Partial Public Class FormNest01
                 Case "txtA0"
                     ' The text is stored as typed, with no trimming or checks, so an empty box
                     ' stores an empty string.
-                    setTing.VorlageA0 = txtBox.Text
+                    Settings.VorlageA0 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA0 ist geändert zu:" & txtBox.Text)
                 Case "txtA1"
-                    setTing.VorlageA1 = txtBox.Text
+                    Settings.VorlageA1 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA1 ist geändert zu:" & txtBox.Text)
                 Case "txtA2"
-                    setTing.VorlageA2 = txtBox.Text
+                    Settings.VorlageA2 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA2 ist geändert zu:" & txtBox.Text)
                 Case "txtA3"
-                    setTing.VorlageA3 = txtBox.Text
+                    Settings.VorlageA3 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA3 ist geändert zu:" & txtBox.Text)
                 Case "txtA4_H"
-                    setTing.VorlageA4_H = txtBox.Text
+                    Settings.VorlageA4_H = txtBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA4_H ist geändert zu:" & txtBox.Text)
                 Case "txtA4_V"
-                    setTing.VorlageA4_V = txtBox.Text
+                    Settings.VorlageA4_V = txtBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA4_V ist geändert zu:" & txtBox.Text)
 
                 Case "txtSlA"
-                    setTing.StListeA = txtBox.Text
+                    Settings.StListeA = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:Stückliste A ist geändert zu:" & txtBox.Text)
                 Case "txtSlB"
-                    setTing.StListeB = txtBox.Text
+                    Settings.StListeB = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:Stückliste B ist geändert zu:" & txtBox.Text)
                 Case "txtSlC"
-                    setTing.StListeC = txtBox.Text
+                    Settings.StListeC = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:Stückliste C ist geändert zu:" & txtBox.Text)
 
 
                 Case "EigTblA_0"
-                    setTing.EigTblA_0 = txtBox.Text
+                    Settings.EigTblA_0 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_0 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_1"
-                    setTing.EigTblA_1 = txtBox.Text
+                    Settings.EigTblA_1 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_1 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_2"
-                    setTing.EigTblA_2 = txtBox.Text
+                    Settings.EigTblA_2 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_2 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_3"
-                    setTing.EigTblA_3 = txtBox.Text
+                    Settings.EigTblA_3 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_3 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_4"
-                    setTing.EigTblA_4 = txtBox.Text
+                    Settings.EigTblA_4 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_4 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_5"
-                    setTing.EigTblA_5 = txtBox.Text
+                    Settings.EigTblA_5 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_5 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_6"
-                    setTing.EigTblA_6 = txtBox.Text
+                    Settings.EigTblA_6 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_6 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_7"
-                    setTing.EigTblA_7 = txtBox.Text
+                    Settings.EigTblA_7 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_7 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_8"
-                    setTing.EigTblA_8 = txtBox.Text
+                    Settings.EigTblA_8 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_8 ist geändert zu:" & txtBox.Text)
                 Case "EigTblA_9"
-                    setTing.EigTblA_9 = txtBox.Text
+                    Settings.EigTblA_9 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_9 ist geändert zu:" & txtBox.Text)
 
 
                 Case "EigTblB_0"
-                    setTing.EigTblB_0 = txtBox.Text
+                    Settings.EigTblB_0 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_0 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_1"
-                    setTing.EigTblB_1 = txtBox.Text
+                    Settings.EigTblB_1 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_1 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_2"
-                    setTing.EigTblB_2 = txtBox.Text
+                    Settings.EigTblB_2 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_2 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_3"
-                    setTing.EigTblB_3 = txtBox.Text
+                    Settings.EigTblB_3 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_3 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_4"
-                    setTing.EigTblB_4 = txtBox.Text
+                    Settings.EigTblB_4 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_4 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_5"
-                    setTing.EigTblB_5 = txtBox.Text
+                    Settings.EigTblB_5 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_5 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_6"
-                    setTing.EigTblB_6 = txtBox.Text
+                    Settings.EigTblB_6 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_6 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_7"
-                    setTing.EigTblB_7 = txtBox.Text
+                    Settings.EigTblB_7 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_7 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_8"
-                    setTing.EigTblB_8 = txtBox.Text
+                    Settings.EigTblB_8 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_8 ist geändert zu:" & txtBox.Text)
                 Case "EigTblB_9"
-                    setTing.EigTblB_9 = txtBox.Text
+                    Settings.EigTblB_9 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_9 ist geändert zu:" & txtBox.Text)
 
 
                 Case "EigTblC_0"
-                    setTing.EigTblC_0 = txtBox.Text
+                    Settings.EigTblC_0 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_0 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_1"
-                    setTing.EigTblC_1 = txtBox.Text
+                    Settings.EigTblC_1 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_1 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_2"
-                    setTing.EigTblC_2 = txtBox.Text
+                    Settings.EigTblC_2 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_2 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_3"
-                    setTing.EigTblC_3 = txtBox.Text
+                    Settings.EigTblC_3 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_3 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_4"
-                    setTing.EigTblC_4 = txtBox.Text
+                    Settings.EigTblC_4 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_4 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_5"
-                    setTing.EigTblC_5 = txtBox.Text
+                    Settings.EigTblC_5 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_5 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_6"
-                    setTing.EigTblC_6 = txtBox.Text
+                    Settings.EigTblC_6 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_6 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_7"
-                    setTing.EigTblC_7 = txtBox.Text
+                    Settings.EigTblC_7 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_7 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_8"
-                    setTing.EigTblC_8 = txtBox.Text
+                    Settings.EigTblC_8 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_8 ist geändert zu:" & txtBox.Text)
                 Case "EigTblC_9"
-                    setTing.EigTblC_9 = txtBox.Text
+                    Settings.EigTblC_9 = txtBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_9 ist geändert zu:" & txtBox.Text)
             End Select
             ' Save runs after every edit and writes all user settings, not just the one changed.
             ' The log entry is added before this, so if Save throws, the list still shows the
             ' change while only the in-memory value holds it.
-            setTing.Save()
+            Settings.Save()
             ' The blank line separates one change from the next in the log.
             lstNestSw.Items.Add("")
             ' The list can't be empty here because a line was just added, so Count - 1 is always a
@@ -169,10 +169,10 @@ Partial Public Class FormNest01
                     ' SelectedItem is Object and is converted late-bound on assignment. With no
                     ' selection it is Nothing, and & in the log line treats Nothing as an empty
                     ' string.
-                    setTing.MakroSort = lst.SelectedItem
+                    Settings.MakroSort = lst.SelectedItem
                     lstNestSw.Items.Add("Einstellung: MakroSort ist geändert zu:" & lst.SelectedItem)
             End Select
-            setTing.Save()
+            Settings.Save()
             lstNestSw.Items.Add("")
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
         Catch ex As Exception

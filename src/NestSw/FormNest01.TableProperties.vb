@@ -189,47 +189,47 @@ Partial Public Class FormNest01
 
             Select Case TblCustomProperty
                 Case "Tabelle A"
-                    arrEigTbl(0) = setTing.EigTblA_0
-                    arrEigTbl(1) = setTing.EigTblA_1
-                    arrEigTbl(2) = setTing.EigTblA_2
-                    arrEigTbl(3) = setTing.EigTblA_3
-                    arrEigTbl(4) = setTing.EigTblA_4
-                    arrEigTbl(5) = setTing.EigTblA_5
-                    arrEigTbl(6) = setTing.EigTblA_6
-                    arrEigTbl(7) = setTing.EigTblA_7
-                    arrEigTbl(8) = setTing.EigTblA_8
-                    arrEigTbl(9) = setTing.EigTblA_9
+                    arrEigTbl(0) = Settings.EigTblA_0
+                    arrEigTbl(1) = Settings.EigTblA_1
+                    arrEigTbl(2) = Settings.EigTblA_2
+                    arrEigTbl(3) = Settings.EigTblA_3
+                    arrEigTbl(4) = Settings.EigTblA_4
+                    arrEigTbl(5) = Settings.EigTblA_5
+                    arrEigTbl(6) = Settings.EigTblA_6
+                    arrEigTbl(7) = Settings.EigTblA_7
+                    arrEigTbl(8) = Settings.EigTblA_8
+                    arrEigTbl(9) = Settings.EigTblA_9
 
             End Select
 
 
             Select Case TblCustomProperty
                 Case "Tabelle B"
-                    arrEigTbl(0) = setTing.EigTblB_0
-                    arrEigTbl(1) = setTing.EigTblB_1
-                    arrEigTbl(2) = setTing.EigTblB_2
-                    arrEigTbl(3) = setTing.EigTblB_3
-                    arrEigTbl(4) = setTing.EigTblB_4
-                    arrEigTbl(5) = setTing.EigTblB_5
-                    arrEigTbl(6) = setTing.EigTblB_6
-                    arrEigTbl(7) = setTing.EigTblB_7
-                    arrEigTbl(8) = setTing.EigTblB_8
-                    arrEigTbl(9) = setTing.EigTblB_9
+                    arrEigTbl(0) = Settings.EigTblB_0
+                    arrEigTbl(1) = Settings.EigTblB_1
+                    arrEigTbl(2) = Settings.EigTblB_2
+                    arrEigTbl(3) = Settings.EigTblB_3
+                    arrEigTbl(4) = Settings.EigTblB_4
+                    arrEigTbl(5) = Settings.EigTblB_5
+                    arrEigTbl(6) = Settings.EigTblB_6
+                    arrEigTbl(7) = Settings.EigTblB_7
+                    arrEigTbl(8) = Settings.EigTblB_8
+                    arrEigTbl(9) = Settings.EigTblB_9
             End Select
 
 
             Select Case TblCustomProperty
                 Case "Tabelle C"
-                    arrEigTbl(0) = setTing.EigTblC_0
-                    arrEigTbl(1) = setTing.EigTblC_1
-                    arrEigTbl(2) = setTing.EigTblC_2
-                    arrEigTbl(3) = setTing.EigTblC_3
-                    arrEigTbl(4) = setTing.EigTblC_4
-                    arrEigTbl(5) = setTing.EigTblC_5
-                    arrEigTbl(6) = setTing.EigTblC_6
-                    arrEigTbl(7) = setTing.EigTblC_7
-                    arrEigTbl(8) = setTing.EigTblC_8
-                    arrEigTbl(9) = setTing.EigTblC_9
+                    arrEigTbl(0) = Settings.EigTblC_0
+                    arrEigTbl(1) = Settings.EigTblC_1
+                    arrEigTbl(2) = Settings.EigTblC_2
+                    arrEigTbl(3) = Settings.EigTblC_3
+                    arrEigTbl(4) = Settings.EigTblC_4
+                    arrEigTbl(5) = Settings.EigTblC_5
+                    arrEigTbl(6) = Settings.EigTblC_6
+                    arrEigTbl(7) = Settings.EigTblC_7
+                    arrEigTbl(8) = Settings.EigTblC_8
+                    arrEigTbl(9) = Settings.EigTblC_9
             End Select
             Dim g As Integer = -1
             Dim ArrTemp() As String

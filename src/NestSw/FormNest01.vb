@@ -14,7 +14,7 @@ Partial Public Class FormNest01
     '      Administration
     '-------------------------------------------------------------------------
     '---Lesen der letzten Einstellungen ---------------------------------------------
-    Private setTing As My.MySettings = New My.MySettings
+    Private Settings As My.MySettings = New My.MySettings
     Private SolidWorksDa As Boolean
     ''' <summary>
     ''' Sizes are fixed for a 1920 x 1080 screen.
