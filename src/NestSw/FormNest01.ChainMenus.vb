@@ -228,7 +228,7 @@ Namespace NestSw
         End Sub
         'Ende Button  ContextMenu *****************************************
 
-        Private Sub TreViewMouseDown(sender As Object, e As MouseEventArgs)
+        Private Sub TreeViewMouseDown(sender As Object, e As MouseEventArgs)
 
             Try
 

@@ -2,7 +2,7 @@ Namespace NestSw
 Partial Public Class FormNest01
     Inherits System.Windows.Forms.Form
 
-    Private Sub TreViewMakroKette_AfterSelect(sender As Object, e As TreeViewEventArgs)
+    Private Sub TreeViewMakroKette_AfterSelect(sender As Object, e As TreeViewEventArgs)
         lstNestSw.Items.Clear()
         Cursor = Cursors.WaitCursor
         Try
@@ -217,8 +217,8 @@ Partial Public Class FormNest01
         tvs.Height = flpNestSw.Height - 12
         tvs.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point)
         tvs.ContextMenuStrip = ContextMenuStripTree     'ContextMenüStrip zuweisen
-        AddHandler tvs.AfterSelect, AddressOf TreViewMakroKette_AfterSelect
-        AddHandler tvs.MouseDown, AddressOf TreViewMouseDown
+        AddHandler tvs.AfterSelect, AddressOf TreeViewMakroKette_AfterSelect
+        AddHandler tvs.MouseDown, AddressOf TreeViewMouseDown
         ' The selection handler reads the chosen node through this field, so it must point at the
         ' tree just created.
         TreeViewMKPub = tvs
