@@ -141,40 +141,40 @@ Partial Public Class MakroBox01
             arEnum(2) = "Vorlage Grosse÷0÷ ."
             ' The template path is read from the settings here, so the stored chain keeps the path
             ' that was set at creation time.
-            arEnum(3) = "Blatt Vorlage÷" & setTing.VorlageA0 & "÷ ."
+            arEnum(3) = "Blatt Vorlage÷" & Settings.VorlageA0 & "÷ ."
             MakroKetteSave(0, "A0", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", arEnum, arEnumWert, arTyp)
 
             ' A1 to A3 reuse the A0 array and differ only in entries 1 to 3.
             arEnum(1) = "Blatt Grosse÷1÷ ."
             arEnum(2) = "Vorlage Grosse÷1÷ ."
-            arEnum(3) = "Blatt Vorlage÷" & setTing.VorlageA1 & "÷ ."
+            arEnum(3) = "Blatt Vorlage÷" & Settings.VorlageA1 & "÷ ."
             MakroKetteSave(0, "A1", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", arEnum, arEnumWert, arTyp)
 
             arEnum(1) = "Blatt Grosse÷2÷ ."
             arEnum(2) = "Vorlage Grosse÷2÷ ."
-            arEnum(3) = "Blatt Vorlage÷" & setTing.VorlageA2 & "÷ ."
+            arEnum(3) = "Blatt Vorlage÷" & Settings.VorlageA2 & "÷ ."
             MakroKetteSave(0, "A2", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", arEnum, arEnumWert, arTyp)
 
             arEnum(1) = "Blatt Grosse÷3÷ ."
             arEnum(2) = "Vorlage Grosse÷3÷ ."
-            arEnum(3) = "Blatt Vorlage÷" & setTing.VorlageA3 & "÷ ."
+            arEnum(3) = "Blatt Vorlage÷" & Settings.VorlageA3 & "÷ ."
             MakroKetteSave(0, "A3", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", arEnum, arEnumWert, arTyp)
 
             ArrEnumWertDefault("Dokument Blatt einstellen", 0, arEnum, arEnumWert, arTyp)
             arEnum(1) = "Blatt Grosse÷4÷ ."
             arEnum(2) = "Vorlage Grosse÷4÷ ."
-            arEnum(3) = "Blatt Vorlage÷" & setTing.VorlageA4_H & "÷ ."
+            arEnum(3) = "Blatt Vorlage÷" & Settings.VorlageA4_H & "÷ ."
             MakroKetteSave(0, "A4_Horizontal", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", arEnum, arEnumWert, arTyp)
 
             ArrEnumWertDefault("Dokument Blatt einstellen", 0, arEnum, arEnumWert, arTyp)
             arEnum(1) = "Blatt Grosse÷5÷ ."
             arEnum(2) = "Vorlage Grosse÷5÷ ."
-            arEnum(3) = "Blatt Vorlage÷" & setTing.VorlageA4_V & "÷ ."
+            arEnum(3) = "Blatt Vorlage÷" & Settings.VorlageA4_V & "÷ ."
             MakroKetteSave(0, "A4_Vertikal", "No", "No", "Yes", "0")
             BefehlInsert(MakroKetteNamePub, "Dokument Blatt einstellen", arEnum, arEnumWert, arTyp)
 

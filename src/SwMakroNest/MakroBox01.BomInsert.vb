@@ -182,10 +182,10 @@ Partial Public Class MakroBox01
 
             Dim SheetformatName As String
             SheetformatName = swVie.Sheet.GetSheetFormatName
-            Dim TableAncho As ITableAnchor
-            TableAncho = swVie.Sheet.TableAnchor(swTableAnnotationType_e.swTableAnnotation_BillOfMaterials)
+            Dim swTableAnchor As ITableAnchor
+            swTableAnchor = swVie.Sheet.TableAnchor(swTableAnnotationType_e.swTableAnnotation_BillOfMaterials)
             Dim Pos As Object
-            Pos = TableAncho.Position
+            Pos = swTableAnchor.Position
             Dim Ri As Integer
             Dim sheetWidth As Double
             Dim sheetHeight As Double
@@ -369,7 +369,7 @@ Partial Public Class MakroBox01
                 CObj(swBOMTableAnnotation).Anchored = False
                 CObj(swBOMTableAnnotation).AnchorType = iAnchorT
                 CObj(swBOMTableAnnotation).Anchored = True
-                TableAncho.Position = TableR
+                swTableAnchor.Position = TableR
             End If
 
             Dim sheetNames As Array
@@ -387,22 +387,22 @@ Partial Public Class MakroBox01
 
                     If AllViewBool Then
 
-                        Dim ASheetsVie As Object
+                        Dim SheetViews As Object
                         lstNestSw.Items.Add("views:")
-                        ASheetsVie = eigSheet.GetViews()
+                        SheetViews = eigSheet.GetViews()
                         ' A sheet without views gives Nothing.
-                        If ASheetsVie Is Nothing Then ASheetsVie = New Object() {}
-                        For Each amod In ASheetsVie
+                        If SheetViews Is Nothing Then SheetViews = New Object() {}
+                        For Each amod In SheetViews
                             swVie = amod
                             Dim eigmodelname As String = swVie.GetReferencedModelName
                             Dim eigconfig As String = swVie.ReferencedConfiguration
-                            Dim eigvieSheet As ISheet
-                            eigvieSheet = swVie.Sheet
+                            Dim eigViewSheet As ISheet
+                            eigViewSheet = swVie.Sheet
                             ' Views whose name begins with "*" are skipped.
                             If Not Strings.Left(swVie.Name, 1) = "*" Then
                                 lstNestSw.Items.Add("**************")
-                                lstNestSw.Items.Add("eigSheet.GetName     " & eigvieSheet.GetName)
-                                lstNestSw.Items.Add("    eigSheet.GetName     " & eigvieSheet.GetName & "    swView.Name     " & swVie.Name & "    swView.Typ     " & swVie.Type & "    Getname2     " & swVie.GetName2)
+                                lstNestSw.Items.Add("eigSheet.GetName     " & eigViewSheet.GetName)
+                                lstNestSw.Items.Add("    eigSheet.GetName     " & eigViewSheet.GetName & "    swView.Name     " & swVie.Name & "    swView.Typ     " & swVie.Type & "    Getname2     " & swVie.GetName2)
                                 lstNestSw.Items.Add("swView.GetReferencedModelName     " & eigmodelname)
                                 lstNestSw.Items.Add("wView.ReferencedConfiguration     " & eigconfig)
                                 lstNestSw.Items.Add(swVie.GetDisplayMode2)

@@ -85,16 +85,16 @@ Partial Public Class MakroBox01
             End If
             swApp.CommandInProgress = True
             Dim swView As IView
-            Dim blhAkiv As Boolean
+            Dim blhAktiv As Boolean
             Dim blhSetBom As Boolean
             Dim k As Integer
             For k = 0 To ArrViews.GetUpperBound(0)
                 ' Each view can sit on a different sheet, so its sheet is activated before the
                 ' view.
                 IswDrawing.ActivateSheet(strBlatt(k))
-                blhAkiv = False
-                blhAkiv = IswDrawing.ActivateView(ArrViews(k).GetName2)
-                If blhAkiv Then
+                blhAktiv = False
+                blhAktiv = IswDrawing.ActivateView(ArrViews(k).GetName2)
+                If blhAktiv Then
                     swView = IswDrawing.ActiveDrawingView
                     ' Hidden views are skipped and nothing is logged for them.
                     If swView.GetVisible Then
@@ -142,7 +142,7 @@ Partial Public Class MakroBox01
         Dim strSaveInPath As String
         Dim strZeichSpeich As String = ""
         Dim strSpeichIn As String = ""
-        Dim strNurReado As String = ""
+        Dim strNurReadOnly As String = ""
         For i = 0 To ArrEnumName.GetUpperBound(0)
             If ArrEnumName(i) = "Zeichnung speichern" Then
                 strZeichSpeich = ArrEnumWert(i)
@@ -151,11 +151,11 @@ Partial Public Class MakroBox01
                 strSpeichIn = ArrEnumWert(i)
             End If
             If ArrEnumName(i) = "Nur schreibgeschutzte Dokumente" Then
-                strNurReado = ArrEnumWert(i)
+                strNurReadOnly = ArrEnumWert(i)
             End If
         Next
         ' The option is compared as the text "True", with exact case.
-        If Not IswModel.IsOpenedReadOnly And strNurReado = "True" Then
+        If Not IswModel.IsOpenedReadOnly And strNurReadOnly = "True" Then
             MessageBox.Show("Dokument ist nicht ReadOnly (Makroeinstellungen) !!!")
             Me.Cursor = Cursors.Default
             Exit Sub
@@ -188,7 +188,7 @@ Partial Public Class MakroBox01
             If Not IsNothing(IswDrawing) Then
                 blhIsDrw = True
             End If
-            If blhIsDrw AndAlso Not IswDrawing.IsOpenedReadOnly And strNurReado = "True" Then
+            If blhIsDrw AndAlso Not IswDrawing.IsOpenedReadOnly And strNurReadOnly = "True" Then
                 MessageBox.Show("Dokument ist nicht ReadOnly (Makroeinstellungen) !!!")
                 Me.Cursor = Cursors.Default
                 Exit Sub
@@ -205,7 +205,7 @@ Partial Public Class MakroBox01
                 Next
                 strSaveInPath = strSaveInPath & "\" & ActDocName & "." & ActDocExt
             Case "Im zuletzt verwendeten Ordner"
-                strSaveInPath = setTing.SpAlsOrd
+                strSaveInPath = Settings.SpAlsOrd
                 If Not Strings.Right(strSaveInPath, 1) = "\" Then
                     strSaveInPath = strSaveInPath & "\"
                 End If
@@ -279,7 +279,7 @@ Partial Public Class MakroBox01
         Dim blhOpen As Boolean = True
         ActivatedDoc(lstNestSw)     ' BgKomp
         Dim blhAktiv As Boolean
-        Dim AvtDocPath As String = ActDocPath
+        Dim AsmDocPath As String = ActDocPath
         If ActDocTyp <> 2 Then
             lstNestSw.Items.Add(" Nur für Baugruppe  " & ActDocExt)
             lstNestSw.Items.Add("  **********************   Abgebrochen !!!   *****************************  ")
@@ -422,9 +422,9 @@ Partial Public Class MakroBox01
                 Exit Sub
             End If
 
-            ' AvtDocPath was taken from the assembly before ActDocPath was overwritten, so it
+            ' AsmDocPath was taken from the assembly before ActDocPath was overwritten, so it
             ' brings the assembly back.
-            swApp.ActivateDoc(AvtDocPath)
+            swApp.ActivateDoc(AsmDocPath)
             ActivatedDoc(lstNestSw)     ' BgKomp
             Dim swFeat As Feature = IswModel.FirstFeature
             Dim HisFeatName As String

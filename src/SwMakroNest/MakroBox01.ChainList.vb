@@ -40,9 +40,9 @@ Partial Public Class MakroBox01
 
         Try
             Dim strSql As String
-            Dim strSort As String = setTing.MakroSort
+            Dim strSort As String = Settings.MakroSort
             intButton = 0
-            Dim ButonName(0), ButonText(0), strDb(0), ButonBez(0), ButonText2(0), strQuell(0) As String
+            Dim ButtonName(0), ButtonText(0), strDb(0), ButtonBez(0), ButtonText2(0), strQuell(0) As String
             Dim intRow As Long
             ' There is one panel per document-type group. Only the panels whose case runs are
             ' created.
@@ -69,16 +69,16 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     ' Each group starts with empty arrays, so a group without rows shows no button.
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
                         ' The array grows by one slot per row and Preserve keeps the rows already
                         ' read. The name and text arrays are grown together so the same index
                         ' always pairs a name with its text.
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     ' After the loop, intButton is the index of the last row read, or -1 when the
@@ -111,11 +111,11 @@ Partial Public Class MakroBox01
                     FlpTeil.AutoScroll = True
                     FlpTeil.Controls.Clear()
                     FlpTeil.BorderStyle = BorderStyle.FixedSingle
-                    For intButton = 0 To ButonName.GetUpperBound(0)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
                         ' Six buttons fit across, with 8 pixels of each sixth left for margins.
                         ' For example, a 616-pixel flpNestSw gives L = 600, and 600/6 - 8 = 92
                         ' pixels per button.
-                        AddNeuMakroKetteFlow(FlpTeil, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c2)
+                        AddNeuMakroKetteFlow(FlpTeil, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c2)
                     Next
 
                     '----------------------------------------------------------
@@ -127,13 +127,13 @@ Partial Public Class MakroBox01
                     ' past the previous upper bound. Without the reset, the first row would not
                     ' land at index 0.
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -156,8 +156,8 @@ Partial Public Class MakroBox01
                     FlpTeilBg.Controls.Clear()
                     FlpTeilBg.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpTeilBg, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c5)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpTeilBg, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c5)
                     Next
 
                     '----------------------------------------------------------
@@ -166,13 +166,13 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -195,8 +195,8 @@ Partial Public Class MakroBox01
                     FlpBg.Controls.Clear()
                     FlpBg.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpBg, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c3)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpBg, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c3)
                     Next
 
                     '----------------------------------------------------------
@@ -206,13 +206,13 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -235,8 +235,8 @@ Partial Public Class MakroBox01
                     FlpBgZei.Controls.Clear()
                     FlpBgZei.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpBgZei, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c5)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpBgZei, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c5)
                     Next
 
                     '----------------------------------------------------------
@@ -246,13 +246,13 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -275,8 +275,8 @@ Partial Public Class MakroBox01
                     FlpZei.Controls.Clear()
                     FlpZei.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpZei, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c4)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpZei, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c4)
                     Next
 
                     '----------------------------------------------------------
@@ -286,13 +286,13 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -315,8 +315,8 @@ Partial Public Class MakroBox01
                     FlpZeiTeil.Controls.Clear()
                     FlpZeiTeil.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpZeiTeil, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c5)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpZeiTeil, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c5)
                     Next
 
                     '----------------------------------------------------------
@@ -326,13 +326,13 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -355,8 +355,8 @@ Partial Public Class MakroBox01
                     FlpZeiTeilBg.Controls.Clear()
                     FlpZeiTeilBg.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpZeiTeilBg, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c5)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpZeiTeilBg, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c5)
                     Next
                     '-----------------------------------------------------------------------------------------------------------
 
@@ -367,13 +367,13 @@ Partial Public Class MakroBox01
                     con.Open()
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -395,8 +395,8 @@ Partial Public Class MakroBox01
                     FlpTeil.AutoScroll = True
                     FlpTeil.Controls.Clear()
                     FlpTeil.BorderStyle = BorderStyle.FixedSingle
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpTeil, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c2)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpTeil, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c2)
                     Next
 
                 Case "TsmSldAsm"
@@ -405,13 +405,13 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -434,8 +434,8 @@ Partial Public Class MakroBox01
                     FlpBg.Controls.Clear()
                     FlpBg.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpBg, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c3)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpBg, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c3)
                     Next
 
                 Case "TsmSldDrw"
@@ -444,13 +444,13 @@ Partial Public Class MakroBox01
                     cmd = con.CreateCommand()
                     cmd.CommandText = strSql
                     intButton = 0
-                    ReDim ButonName(-1), ButonText(-1)
+                    ReDim ButtonName(-1), ButtonText(-1)
                     dr = cmd.ExecuteReader()
                     While dr.Read()
-                        ReDim Preserve ButonName(intButton)
-                        ReDim Preserve ButonText(intButton)
-                        ButonName(intButton) = dr("MakroKetteName")
-                        ButonText(intButton) = dr("MakroKetteText")
+                        ReDim Preserve ButtonName(intButton)
+                        ReDim Preserve ButtonText(intButton)
+                        ButtonName(intButton) = dr("MakroKetteName")
+                        ButtonText(intButton) = dr("MakroKetteText")
                         intButton = intButton + 1
                     End While
                     intButton = intButton - 1
@@ -473,8 +473,8 @@ Partial Public Class MakroBox01
                     FlpZei.Controls.Clear()
                     FlpZei.BorderStyle = BorderStyle.FixedSingle
 
-                    For intButton = 0 To ButonName.GetUpperBound(0)
-                        AddNeuMakroKetteFlow(FlpZei, ButonName(intButton), ButonText(intButton), L / 6 - 8, 30, c3)
+                    For intButton = 0 To ButtonName.GetUpperBound(0)
+                        AddNeuMakroKetteFlow(FlpZei, ButtonName(intButton), ButtonText(intButton), L / 6 - 8, 30, c3)
                     Next
 
             End Select

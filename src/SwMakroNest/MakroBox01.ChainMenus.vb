@@ -159,7 +159,7 @@ Partial Public Class MakroBox01
 
     End Sub
 
-    Private Sub TreViewMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub TreeViewMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         Try
             ' Nothing converts to 0 for an Integer, so this is true for any real click.
             If e.Clicks <> Nothing Then

@@ -22,8 +22,8 @@ Partial Public Class MakroBox01
     TV.Height = flpNestSw.Height - 12
     TV.Font = New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point)
     TV.ContextMenuStrip = ContextMenuStripTree
-    AddHandler TV.AfterSelect, AddressOf TreViewMakroKette_AfterSelect
-    AddHandler TV.MouseDown, AddressOf TreViewMouseDown
+    AddHandler TV.AfterSelect, AddressOf TreeViewMakroKette_AfterSelect
+    AddHandler TV.MouseDown, AddressOf TreeViewMouseDown
 
     TreeViewMKPub = TV
 
@@ -191,7 +191,7 @@ Partial Public Class MakroBox01
 
   Private Sub AddLabelflpButt(ByVal FlowPan As System.Windows.Forms.FlowLayoutPanel, ByVal Name As String _
                          , ByVal Text As String, ByVal L As Long, ByVal H As Long, ByVal frbBack As Color _
-                         , ByVal strTextAllign As String)
+                         , ByVal strTextAlign As String)
     Dim mnu As Label
     Try
       mnu = New Label
@@ -205,7 +205,7 @@ Partial Public Class MakroBox01
       mnu.TextAlign = ContentAlignment.MiddleRight
       FlowPan.Controls.Add(mnu)
       ' Labels are right-aligned unless "MiddleCenter" is asked for.
-      If strTextAllign = "MiddleCenter" Then
+      If strTextAlign = "MiddleCenter" Then
         mnu.TextAlign = ContentAlignment.MiddleCenter
       End If
     Catch ex As Exception
@@ -289,12 +289,12 @@ Partial Public Class MakroBox01
       Select Case strNameBox
         Case "LstBefehls"
           Dim EnumArr As Array = Nothing
-          Dim EnumDeaultArr As Array = Nothing
+          Dim EnumDefaultArr As Array = Nothing
           Dim MakName As Array = Nothing
           ' The three arrays are filled by this call and then passed on to insert the command into
           ' the current chain.
-          ArrEnumWertDefault(strSelectBox, 0, EnumArr, EnumDeaultArr, MakName)
-          BefehlInsert(MakroKetteNamePub, strSelectBox, EnumArr, EnumDeaultArr, MakName)
+          ArrEnumWertDefault(strSelectBox, 0, EnumArr, EnumDefaultArr, MakName)
+          BefehlInsert(MakroKetteNamePub, strSelectBox, EnumArr, EnumDefaultArr, MakName)
 
         Case "LstEnumWert"
           ' If no control has this name, Find returns an empty array and (0) throws, which the

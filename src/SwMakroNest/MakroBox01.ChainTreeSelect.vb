@@ -14,7 +14,7 @@ Partial Public Class MakroBox01
     ''' Command. Field 1 starting with "MakroKette" overrides both. Every kind reads field 3, so a
     ''' node text needs at least four fields. An index error is caught by the outer handler.
     ''' </summary>
-    Private Sub TreViewMakroKette_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub TreeViewMakroKette_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
         Dim NodeTxt() As Object
         Dim ItmNodeTxt, SelBoxTxt, MaccCommText, EnumTxt As String
         Dim NodIndex, ID As Integer

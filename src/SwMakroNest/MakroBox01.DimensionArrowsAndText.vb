@@ -55,23 +55,23 @@ Partial Public Class MakroBox01
             Dim name() As String = Nothing
             Dim objs As Object
             If strPfeilpfeil3 = "Bemassung" Then
-                Dim swSelmrg As ISelectionMgr
-                swSelmrg = CType(IswModel.SelectionManager, ISelectionMgr)
+                Dim swSelMgr As ISelectionMgr
+                swSelMgr = CType(IswModel.SelectionManager, ISelectionMgr)
                 ' Starts at -1 so that the first ReDim Preserve creates index 0. If no dimension
                 ' is selected, name stays Nothing and selection mode changes nothing.
-                Dim Zzz As Integer = -1
+                Dim iSelDim As Integer = -1
                 Dim names(0) As String
                 Dim type As Long
                 ' Selection indices start at 1, and mark -1 accepts any selection mark. Only
                 ' dimensions are collected; other selected objects are ignored.
-                For i As Integer = 1 To swSelmrg.GetSelectedObjectCount2(0)
-                    type = swSelmrg.GetSelectedObjectType3(i, -1)
+                For i As Integer = 1 To swSelMgr.GetSelectedObjectCount2(0)
+                    type = swSelMgr.GetSelectedObjectType3(i, -1)
                     If type = swSelectType_e.swSelDIMENSIONS Then
-                        Zzz += 1
-                        ReDim Preserve name(Zzz)
+                        iSelDim += 1
+                        ReDim Preserve name(iSelDim)
                         ' Selected objects are matched to the view's display dimensions by
                         ' selection name, not by object reference.
-                        name(Zzz) = CStr(swSelmrg.GetSelectedObject(i).GetNameForSelection())
+                        name(iSelDim) = CStr(swSelMgr.GetSelectedObject(i).GetNameForSelection())
                     End If
                 Next i
                 ' GetViewsArray runs only in selection mode. For all dimensions, ArrViews and
@@ -170,21 +170,21 @@ Partial Public Class MakroBox01
             Dim objs As Object
             Dim type As Long
             Dim names() As String
-            Dim swSelmrg As ISelectionMgr
-            swSelmrg = CType(IswModel.SelectionManager, ISelectionMgr)
-            Dim ZZZ As Integer = -1
+            Dim swSelMgr As ISelectionMgr
+            swSelMgr = CType(IswModel.SelectionManager, ISelectionMgr)
+            Dim iSelDim As Integer = -1
             ReDim names(0)
-            For i As Integer = 1 To swSelmrg.GetSelectedObjectCount2(0)
-                type = swSelmrg.GetSelectedObjectType3(i, -1)
+            For i As Integer = 1 To swSelMgr.GetSelectedObjectCount2(0)
+                type = swSelMgr.GetSelectedObjectType3(i, -1)
                 If type = swSelectType_e.swSelDIMENSIONS Then
-                    ZZZ += 1
-                    ReDim Preserve name(ZZZ)
-                    name(ZZZ) = CStr(swSelmrg.GetSelectedObject(i).GetNameForSelection())
+                    iSelDim += 1
+                    ReDim Preserve name(iSelDim)
+                    name(iSelDim) = CStr(swSelMgr.GetSelectedObject(i).GetNameForSelection())
                 End If
             Next
-            ' ZZZ still at -1 means no dimension is selected, so the method stops before any sheet
+            ' iSelDim still at -1 means no dimension is selected, so the method stops before any sheet
             ' or view is activated.
-            If ZZZ = -1 Then
+            If iSelDim = -1 Then
                 lstNestSw.Items.Add("Keine Bemaßungen ausgewählt !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
                 Exit Sub
             End If
@@ -276,17 +276,17 @@ Partial Public Class MakroBox01
             Dim name() As String = Nothing
             Dim objs As Object
             If strBereich = "Bemassung" Then
-                Dim swSelmrg As ISelectionMgr
-                swSelmrg = CType(IswModel.SelectionManager, ISelectionMgr)
-                Dim Zzz As Integer = -1
+                Dim swSelMgr As ISelectionMgr
+                swSelMgr = CType(IswModel.SelectionManager, ISelectionMgr)
+                Dim iSelDim As Integer = -1
                 Dim names(0) As String
                 Dim type As Long
-                For i As Integer = 1 To swSelmrg.GetSelectedObjectCount2(0)
-                    type = swSelmrg.GetSelectedObjectType3(i, -1)
+                For i As Integer = 1 To swSelMgr.GetSelectedObjectCount2(0)
+                    type = swSelMgr.GetSelectedObjectType3(i, -1)
                     If type = swSelectType_e.swSelDIMENSIONS Then
-                        Zzz += 1
-                        ReDim Preserve name(Zzz)
-                        name(Zzz) = CStr(swSelmrg.GetSelectedObject(i).GetNameForSelection())
+                        iSelDim += 1
+                        ReDim Preserve name(iSelDim)
+                        name(iSelDim) = CStr(swSelMgr.GetSelectedObject(i).GetNameForSelection())
                     End If
                 Next i
                 GetViewsArray("Dokument")

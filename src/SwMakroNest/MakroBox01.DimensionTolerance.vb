@@ -59,7 +59,7 @@ Partial Public Class MakroBox01
             Dim bolshowparentheses As Boolean
 
             'ToleranzTypen: In the following code snippet boolParenthesis is a boolean value that specifies whether or not to show the parentheses and boolFitDispStyle is a value of the swFitDisplayStyle_e enumeration that specifies how the Fit shows between the hole and shaft tolerance types:
-            Dim intTolTpye As Integer = strTolTyp
+            Dim intTolType As Integer = strTolTyp
             ' An empty or non-numeric setting makes these conversions throw, which aborts the
             ' whole run through the Catch below.
             Dim dblMinWert As Double = strMinWert
@@ -126,9 +126,9 @@ Partial Public Class MakroBox01
                                             swDimTol = swDim.Tolerance
                                             ' The type is set first, and the case below then fills
                                             ' only the values that type uses.
-                                            swDimTol.Type = intTolTpye
+                                            swDimTol.Type = intTolType
 
-                                            Select Case intTolTpye
+                                            Select Case intTolType
                                                 Case 0
                                                     lstNestSw.Items.Add("bolMinMaxValue = " & swDimTol.SetValues(0, 0))
                                                     lstNestSw.Items.Add("bolHoleFit = " & swDimTol.SetFitValues(Nothing, Nothing))

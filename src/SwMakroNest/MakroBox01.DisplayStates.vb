@@ -32,7 +32,7 @@ Partial Public Class MakroBox01
         Dim modeldoc As IModelDoc2
         Dim swCustPropMngr As CustomPropertyManager
         Dim arrStr() As String
-        Dim arrStrAn0hneNt() As String
+        Dim arrStrAnOhneNt() As String
         Dim arrStrAn1() As String
         Dim arrStrAnBg() As String
         Dim iArray As Integer
@@ -256,7 +256,7 @@ Partial Public Class MakroBox01
                 ' Every "For ... To counter" loop below then runs zero times when nothing was
                 ' collected.
                 ReDim arrStr(-1)
-                ReDim arrStrAn0hneNt(-1)
+                ReDim arrStrAnOhneNt(-1)
                 ReDim arrStrAn1(-1)
                 ReDim arrAllComp(-1)
                 ReDim arrStrAnBg(-1)
@@ -324,8 +324,8 @@ Partial Public Class MakroBox01
                         If IntToolboxPartType = 1 Or IntToolboxPartType = 2 Or bolIsKompFastener = True Then
 
                             ah = ah + 1
-                            ReDim Preserve arrStrAn0hneNt(ah)
-                            arrStrAn0hneNt(ah) = swComp.GetSelectByIDString
+                            ReDim Preserve arrStrAnOhneNt(ah)
+                            arrStrAnOhneNt(ah) = swComp.GetSelectByIDString
                             If ComponentPattern = True Then
 
                                 ai = ai + 1
@@ -475,7 +475,7 @@ Partial Public Class MakroBox01
                     k = 0
                     For i = 0 To ah
                         k = k + 1
-                        boolstatus = IswModel.Extension.SelectByID2(arrStrAn0hneNt(i), "COMPONENT", 0, 0, 0, True, 0, Nothing, 0)
+                        boolstatus = IswModel.Extension.SelectByID2(arrStrAnOhneNt(i), "COMPONENT", 0, 0, 0, True, 0, Nothing, 0)
                         lstNestSw.Items.Add("Selectiert (strAnOhneNt): " & i & " von " & ah)
                         lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
                     Next

@@ -2,7 +2,7 @@ Namespace SwMakroNest
 Partial Public Class MakroBox01
     Inherits System.Windows.Forms.Form
 
-    Private Sub Menu_DropDownItemmClicked(sender As Object, e As ToolStripItemClickedEventArgs)
+    Private Sub Menu_DropDownItemClicked(sender As Object, e As ToolStripItemClickedEventArgs)
         ' The wait cursor is reset on both the success path and the error path, so any new exit
         ' from this method must reset it too.
         Me.Cursor = Cursors.WaitCursor
@@ -45,49 +45,49 @@ Partial Public Class MakroBox01
                     ' The value box is created read-only and then opened for editing on the next
                     ' line. Passing "SettSave" attaches the Leave handler, so the value is saved
                     ' only when focus leaves the box.
-                    Dim txtA0 As TextBox = FunAddTextBox(Teil, "txtA0", setTing.VorlageA0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtA0 As TextBox = FunAddTextBox(Teil, "txtA0", Settings.VorlageA0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtA0.ReadOnly = False
 
                     Dim txtLblA1 As TextBox = FunAddTextBox(Teil, "txtLblA1", "Blatt Vorlage A1:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtLblA1.Enabled = False
-                    Dim txtA1 As TextBox = FunAddTextBox(Teil, "txtA1", setTing.VorlageA1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtA1 As TextBox = FunAddTextBox(Teil, "txtA1", Settings.VorlageA1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtA1.ReadOnly = False
 
                     Dim txtLblA2 As TextBox = FunAddTextBox(Teil, "txtLblA2", "Blatt Vorlage A2:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtLblA2.Enabled = False
-                    Dim txtA2 As TextBox = FunAddTextBox(Teil, "txtA2", setTing.VorlageA2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtA2 As TextBox = FunAddTextBox(Teil, "txtA2", Settings.VorlageA2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtA2.ReadOnly = False
 
                     Dim txtLblA3 As TextBox = FunAddTextBox(Teil, "txtLblA3", "Blatt Vorlage A3:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtLblA3.Enabled = False
-                    Dim txtA3 As TextBox = FunAddTextBox(Teil, "txtA3", setTing.VorlageA3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtA3 As TextBox = FunAddTextBox(Teil, "txtA3", Settings.VorlageA3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtA3.ReadOnly = False
 
                     Dim txtLblA4_H As TextBox = FunAddTextBox(Teil, "txtLblA4_H", "Blatt Vorlage A4 Hor:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtLblA4_H.Enabled = False
-                    Dim txtA4_H As TextBox = FunAddTextBox(Teil, "txtA4_H", setTing.VorlageA4_H, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtA4_H As TextBox = FunAddTextBox(Teil, "txtA4_H", Settings.VorlageA4_H, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtA4_H.ReadOnly = False
 
                     Dim txtLblA4_V As TextBox = FunAddTextBox(Teil, "txtLblA4_V", "Blatt Vorlage A4 Ver:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtLblA4_V.Enabled = False
-                    Dim txtA4_V As TextBox = FunAddTextBox(Teil, "txtA4_V", setTing.VorlageA4_V, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtA4_V As TextBox = FunAddTextBox(Teil, "txtA4_V", Settings.VorlageA4_V, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtA4_V.ReadOnly = False
 
                 ' Parts list templates use the same caption/value layout as the sheet templates.
                 Case "TsddStuecklisteVorlage"
                     Dim txtStListeA As TextBox = FunAddTextBox(Teil, "txtStListeA", "Stückliste A Vorlage:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtStListeA.Enabled = False
-                    Dim txtSlA As TextBox = FunAddTextBox(Teil, "txtSlA", setTing.StListeA, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtSlA As TextBox = FunAddTextBox(Teil, "txtSlA", Settings.StListeA, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtSlA.ReadOnly = False
 
                     Dim txtStListeB As TextBox = FunAddTextBox(Teil, "txtStListeB", "Stückliste B Vorlage:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtStListeB.Enabled = False
-                    Dim txtSlB As TextBox = FunAddTextBox(Teil, "txtSlB", setTing.StListeB, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtSlB As TextBox = FunAddTextBox(Teil, "txtSlB", Settings.StListeB, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtSlB.ReadOnly = False
 
                     Dim txtStListeC As TextBox = FunAddTextBox(Teil, "txtStListeC", "Stückliste C Vorlage:", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtStListeC.Enabled = False
-                    Dim txtSlC As TextBox = FunAddTextBox(Teil, "txtSlC", setTing.StListeC, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim txtSlC As TextBox = FunAddTextBox(Teil, "txtSlC", Settings.StListeC, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     txtSlC.ReadOnly = False
 
                 ' Property table A has ten fixed entries, 0 to 9. Each value box has the same Name
@@ -95,156 +95,156 @@ Partial Public Class MakroBox01
                 Case "TsddEigTblA"
                     Dim txtEigA0 As TextBox = FunAddTextBox(Teil, "txtEigA0", "EigTblA_0", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA0.Enabled = False
-                    Dim EigTblA_0 As TextBox = FunAddTextBox(Teil, "EigTblA_0", setTing.EigTblA_0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_0 As TextBox = FunAddTextBox(Teil, "EigTblA_0", Settings.EigTblA_0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_0.ReadOnly = False
 
                     Dim txtEigA1 As TextBox = FunAddTextBox(Teil, "txtEigA1", "EigTblA_1", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA1.Enabled = False
-                    Dim EigTblA_1 As TextBox = FunAddTextBox(Teil, "EigTblA_1", setTing.EigTblA_1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_1 As TextBox = FunAddTextBox(Teil, "EigTblA_1", Settings.EigTblA_1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_1.ReadOnly = False
 
                     Dim txtEigA2 As TextBox = FunAddTextBox(Teil, "txtEigA2", "EigTblA_2", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA2.Enabled = False
-                    Dim EigTblA_2 As TextBox = FunAddTextBox(Teil, "EigTblA_2", setTing.EigTblA_2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_2 As TextBox = FunAddTextBox(Teil, "EigTblA_2", Settings.EigTblA_2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_2.ReadOnly = False
 
                     Dim txtEigA3 As TextBox = FunAddTextBox(Teil, "txtEigA3", "EigTblA_3", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA3.Enabled = False
-                    Dim EigTblA_3 As TextBox = FunAddTextBox(Teil, "EigTblA_3", setTing.EigTblA_3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_3 As TextBox = FunAddTextBox(Teil, "EigTblA_3", Settings.EigTblA_3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_3.ReadOnly = False
 
                     Dim txtEigA4 As TextBox = FunAddTextBox(Teil, "txtEigA4", "EigTblA_4", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA4.Enabled = False
-                    Dim EigTblA_4 As TextBox = FunAddTextBox(Teil, "EigTblA_4", setTing.EigTblA_4, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_4 As TextBox = FunAddTextBox(Teil, "EigTblA_4", Settings.EigTblA_4, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_4.ReadOnly = False
 
                     Dim txtEigA5 As TextBox = FunAddTextBox(Teil, "txtEigA5", "EigTblA_5", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA5.Enabled = False
-                    Dim EigTblA_5 As TextBox = FunAddTextBox(Teil, "EigTblA_5", setTing.EigTblA_5, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_5 As TextBox = FunAddTextBox(Teil, "EigTblA_5", Settings.EigTblA_5, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_5.ReadOnly = False
 
                     Dim txtEigA6 As TextBox = FunAddTextBox(Teil, "txtEigA6", "EigTblA_6", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA6.Enabled = False
-                    Dim EigTblA_6 As TextBox = FunAddTextBox(Teil, "EigTblA_6", setTing.EigTblA_6, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_6 As TextBox = FunAddTextBox(Teil, "EigTblA_6", Settings.EigTblA_6, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_6.ReadOnly = False
 
                     Dim txtEigA7 As TextBox = FunAddTextBox(Teil, "txtEigA7", "EigTblA_7", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA7.Enabled = False
-                    Dim EigTblA_7 As TextBox = FunAddTextBox(Teil, "EigTblA_7", setTing.EigTblA_7, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_7 As TextBox = FunAddTextBox(Teil, "EigTblA_7", Settings.EigTblA_7, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_7.ReadOnly = False
 
                     Dim txtEigA8 As TextBox = FunAddTextBox(Teil, "txtEigA8", "EigTblA_8", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA8.Enabled = False
-                    Dim EigTblA_8 As TextBox = FunAddTextBox(Teil, "EigTblA_8", setTing.EigTblA_8, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_8 As TextBox = FunAddTextBox(Teil, "EigTblA_8", Settings.EigTblA_8, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_8.ReadOnly = False
 
                     Dim txtEigA9 As TextBox = FunAddTextBox(Teil, "txtEigA9", "EigTblA_9", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigA9.Enabled = False
-                    Dim EigTblA_9 As TextBox = FunAddTextBox(Teil, "EigTblA_9", setTing.EigTblA_9, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblA_9 As TextBox = FunAddTextBox(Teil, "EigTblA_9", Settings.EigTblA_9, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblA_9.ReadOnly = False
 
                 ' Property table B follows the same ten-entry pattern as table A.
                 Case "TsddEigTblB"
                     Dim txtEigB0 As TextBox = FunAddTextBox(Teil, "txtEigB0", "EigTblB_0", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB0.Enabled = False
-                    Dim EigTblB_0 As TextBox = FunAddTextBox(Teil, "EigTblB_0", setTing.EigTblB_0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_0 As TextBox = FunAddTextBox(Teil, "EigTblB_0", Settings.EigTblB_0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_0.ReadOnly = False
 
                     Dim txtEigB1 As TextBox = FunAddTextBox(Teil, "txtEigB1", "EigTblB_1", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB1.Enabled = False
-                    Dim EigTblB_1 As TextBox = FunAddTextBox(Teil, "EigTblB_1", setTing.EigTblB_1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_1 As TextBox = FunAddTextBox(Teil, "EigTblB_1", Settings.EigTblB_1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_1.ReadOnly = False
 
                     Dim txtEigB2 As TextBox = FunAddTextBox(Teil, "txtEigB2", "EigTblB_2", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB2.Enabled = False
-                    Dim EigTblB_2 As TextBox = FunAddTextBox(Teil, "EigTblB_2", setTing.EigTblB_2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_2 As TextBox = FunAddTextBox(Teil, "EigTblB_2", Settings.EigTblB_2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_2.ReadOnly = False
 
                     Dim txtEigB3 As TextBox = FunAddTextBox(Teil, "txtEigB3", "EigTblB_3", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB3.Enabled = False
-                    Dim EigTblB_3 As TextBox = FunAddTextBox(Teil, "EigTblB_3", setTing.EigTblB_3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_3 As TextBox = FunAddTextBox(Teil, "EigTblB_3", Settings.EigTblB_3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_3.ReadOnly = False
 
                     Dim txtEigB4 As TextBox = FunAddTextBox(Teil, "txtEigB4", "EigTblB_4", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB4.Enabled = False
-                    Dim EigTblB_4 As TextBox = FunAddTextBox(Teil, "EigTblB_4", setTing.EigTblB_4, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_4 As TextBox = FunAddTextBox(Teil, "EigTblB_4", Settings.EigTblB_4, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_4.ReadOnly = False
 
                     Dim txtEigB5 As TextBox = FunAddTextBox(Teil, "txtEigB5", "EigTblB_5", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB5.Enabled = False
-                    Dim EigTblB_5 As TextBox = FunAddTextBox(Teil, "EigTblB_5", setTing.EigTblB_5, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_5 As TextBox = FunAddTextBox(Teil, "EigTblB_5", Settings.EigTblB_5, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_5.ReadOnly = False
 
                     Dim txtEigB6 As TextBox = FunAddTextBox(Teil, "txtEigB6", "EigTblB_6", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB6.Enabled = False
-                    Dim EigTblB_6 As TextBox = FunAddTextBox(Teil, "EigTblB_6", setTing.EigTblB_6, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_6 As TextBox = FunAddTextBox(Teil, "EigTblB_6", Settings.EigTblB_6, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_6.ReadOnly = False
 
                     Dim txtEigB7 As TextBox = FunAddTextBox(Teil, "txtEigB7", "EigTblB_7", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB7.Enabled = False
-                    Dim EigTblB_7 As TextBox = FunAddTextBox(Teil, "EigTblB_7", setTing.EigTblB_7, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_7 As TextBox = FunAddTextBox(Teil, "EigTblB_7", Settings.EigTblB_7, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_7.ReadOnly = False
 
                     Dim txtEigB8 As TextBox = FunAddTextBox(Teil, "txtEigB8", "EigTblB_8", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB8.Enabled = False
-                    Dim EigTblB_8 As TextBox = FunAddTextBox(Teil, "EigTblB_8", setTing.EigTblB_8, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_8 As TextBox = FunAddTextBox(Teil, "EigTblB_8", Settings.EigTblB_8, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_8.ReadOnly = False
 
                     Dim txtEigB9 As TextBox = FunAddTextBox(Teil, "txtEigB9", "EigTblB_9", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigB9.Enabled = False
-                    Dim EigTblB_9 As TextBox = FunAddTextBox(Teil, "EigTblB_9", setTing.EigTblB_9, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblB_9 As TextBox = FunAddTextBox(Teil, "EigTblB_9", Settings.EigTblB_9, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblB_9.ReadOnly = False
 
                 ' Property table C follows the same ten-entry pattern as table A.
                 Case "TsddEigTblC"
                     Dim txtEigC0 As TextBox = FunAddTextBox(Teil, "txtEigC0", "EigTblC_0", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC0.Enabled = False
-                    Dim EigTblC_0 As TextBox = FunAddTextBox(Teil, "EigTblC_0", setTing.EigTblC_0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_0 As TextBox = FunAddTextBox(Teil, "EigTblC_0", Settings.EigTblC_0, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_0.ReadOnly = False
 
                     Dim txtEigC1 As TextBox = FunAddTextBox(Teil, "txtEigC1", "EigTblC_1", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC1.Enabled = False
-                    Dim EigTblC_1 As TextBox = FunAddTextBox(Teil, "EigTblC_1", setTing.EigTblC_1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_1 As TextBox = FunAddTextBox(Teil, "EigTblC_1", Settings.EigTblC_1, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_1.ReadOnly = False
 
                     Dim txtEigC2 As TextBox = FunAddTextBox(Teil, "txtEigC2", "EigTblC_2", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC2.Enabled = False
-                    Dim EigTblC_2 As TextBox = FunAddTextBox(Teil, "EigTblC_2", setTing.EigTblC_2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_2 As TextBox = FunAddTextBox(Teil, "EigTblC_2", Settings.EigTblC_2, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_2.ReadOnly = False
 
                     Dim txtEigC3 As TextBox = FunAddTextBox(Teil, "txtEigC3", "EigTblC_3", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC3.Enabled = False
-                    Dim EigTblC_3 As TextBox = FunAddTextBox(Teil, "EigTblC_3", setTing.EigTblC_3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_3 As TextBox = FunAddTextBox(Teil, "EigTblC_3", Settings.EigTblC_3, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_3.ReadOnly = False
 
                     Dim txtEigC4 As TextBox = FunAddTextBox(Teil, "txtEigC4", "EigTblC_4", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC4.Enabled = False
-                    Dim EigTblC_4 As TextBox = FunAddTextBox(Teil, "EigTblC_4", setTing.EigTblC_4, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_4 As TextBox = FunAddTextBox(Teil, "EigTblC_4", Settings.EigTblC_4, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_4.ReadOnly = False
 
                     Dim txtEigC5 As TextBox = FunAddTextBox(Teil, "txtEigC5", "EigTblC_5", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC5.Enabled = False
-                    Dim EigTblC_5 As TextBox = FunAddTextBox(Teil, "EigTblC_5", setTing.EigTblC_5, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_5 As TextBox = FunAddTextBox(Teil, "EigTblC_5", Settings.EigTblC_5, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_5.ReadOnly = False
 
                     Dim txtEigC6 As TextBox = FunAddTextBox(Teil, "txtEigC6", "EigTblC_6", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC6.Enabled = False
-                    Dim EigTblC_6 As TextBox = FunAddTextBox(Teil, "EigTblC_6", setTing.EigTblC_6, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_6 As TextBox = FunAddTextBox(Teil, "EigTblC_6", Settings.EigTblC_6, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_6.ReadOnly = False
 
                     Dim txtEigC7 As TextBox = FunAddTextBox(Teil, "txtEigC7", "EigTblC_7", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC7.Enabled = False
-                    Dim EigTblC_7 As TextBox = FunAddTextBox(Teil, "EigTblC_7", setTing.EigTblC_7, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_7 As TextBox = FunAddTextBox(Teil, "EigTblC_7", Settings.EigTblC_7, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_7.ReadOnly = False
 
                     Dim txtEigC8 As TextBox = FunAddTextBox(Teil, "txtEigC8", "EigTblC_8", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC8.Enabled = False
-                    Dim EigTblC_8 As TextBox = FunAddTextBox(Teil, "EigTblC_8", setTing.EigTblC_8, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_8 As TextBox = FunAddTextBox(Teil, "EigTblC_8", Settings.EigTblC_8, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_8.ReadOnly = False
 
                     Dim txtEigC9 As TextBox = FunAddTextBox(Teil, "txtEigC9", "EigTblC_9", CLng(Teil.Width / 5 - 10), 10, Color.WhiteSmoke, True, "-x-")
                     txtEigC9.Enabled = False
-                    Dim EigTblC_9 As TextBox = FunAddTextBox(Teil, "EigTblC_9", setTing.EigTblC_9, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
+                    Dim EigTblC_9 As TextBox = FunAddTextBox(Teil, "EigTblC_9", Settings.EigTblC_9, CLng(Teil.Width / 5 * 4 - 20), 10, Color.WhiteSmoke, True, "SettSave")
                     EigTblC_9.ReadOnly = False
 
                 Case "TsddMeineEinstellungen"
@@ -266,7 +266,7 @@ Partial Public Class MakroBox01
                         ' line before. If no item equals MakroSort, the loop runs to the end and
                         ' the last item, "Nutzung", stays selected. The comparison is an exact
                         ' string match.
-                        If setTing.MakroSort = LstBoxSort.SelectedItems(0).ToString Then
+                        If Settings.MakroSort = LstBoxSort.SelectedItems(0).ToString Then
                             Exit For
                         End If
                     Next
@@ -362,10 +362,10 @@ Partial Public Class MakroBox01
                 Case Else
                     txtBox.Text = "Name"
             End Select
-            setTing(MenuName) = txtBox.Text
+            Settings(MenuName) = txtBox.Text
             ' Save writes the user settings immediately, so the value is kept even if the form is
             ' closed right after the click.
-            setTing.Save()
+            Settings.Save()
         Catch ex As Exception
             MessageBox.Show("NameNutzung: " & ex.Message)
         End Try

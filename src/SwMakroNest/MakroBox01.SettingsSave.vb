@@ -19,126 +19,126 @@ Partial Public Class MakroBox01
             Dim sBox As TextBox = CType(sender, TextBox)
             Select Case sBoxName
                 Case "txtA0"
-                    setTing.VorlageA0 = sBox.Text
+                    Settings.VorlageA0 = sBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA0 ist geändert zu:" & sBox.Text)
                 Case "txtA1"
-                    setTing.VorlageA1 = sBox.Text
+                    Settings.VorlageA1 = sBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA1 ist geändert zu:" & sBox.Text)
                 Case "txtA2"
-                    setTing.VorlageA2 = sBox.Text
+                    Settings.VorlageA2 = sBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA2 ist geändert zu:" & sBox.Text)
                 Case "txtA3"
-                    setTing.VorlageA3 = sBox.Text
+                    Settings.VorlageA3 = sBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA3 ist geändert zu:" & sBox.Text)
                 Case "txtA4_H"
-                    setTing.VorlageA4_H = sBox.Text
+                    Settings.VorlageA4_H = sBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA4_H ist geändert zu:" & sBox.Text)
                 Case "txtA4_V"
-                    setTing.VorlageA4_V = sBox.Text
+                    Settings.VorlageA4_V = sBox.Text
                     lstNestSw.Items.Add("Einstellung: VorlageA4_V ist geändert zu:" & sBox.Text)
                 Case "txtSlA"
-                    setTing.StListeA = sBox.Text
+                    Settings.StListeA = sBox.Text
                     lstNestSw.Items.Add("Einstellung:Stückliste A ist geändert zu:" & sBox.Text)
                 Case "txtSlB"
-                    setTing.StListeB = sBox.Text
+                    Settings.StListeB = sBox.Text
                     lstNestSw.Items.Add("Einstellung:Stückliste B ist geändert zu:" & sBox.Text)
                 Case "txtSlC"
-                    setTing.StListeC = sBox.Text
+                    Settings.StListeC = sBox.Text
                     lstNestSw.Items.Add("Einstellung:Stückliste C ist geändert zu:" & sBox.Text)
                 Case "EigTblA_0"
-                    setTing.EigTblA_0 = sBox.Text
+                    Settings.EigTblA_0 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_0 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_1"
-                    setTing.EigTblA_1 = sBox.Text
+                    Settings.EigTblA_1 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_1 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_2"
-                    setTing.EigTblA_2 = sBox.Text
+                    Settings.EigTblA_2 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_2 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_3"
-                    setTing.EigTblA_3 = sBox.Text
+                    Settings.EigTblA_3 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_3 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_4"
-                    setTing.EigTblA_4 = sBox.Text
+                    Settings.EigTblA_4 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_4 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_5"
-                    setTing.EigTblA_5 = sBox.Text
+                    Settings.EigTblA_5 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_5 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_6"
-                    setTing.EigTblA_6 = sBox.Text
+                    Settings.EigTblA_6 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_6 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_7"
-                    setTing.EigTblA_7 = sBox.Text
+                    Settings.EigTblA_7 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_7 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_8"
-                    setTing.EigTblA_8 = sBox.Text
+                    Settings.EigTblA_8 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_8 ist geändert zu:" & sBox.Text)
                 Case "EigTblA_9"
-                    setTing.EigTblA_9 = sBox.Text
+                    Settings.EigTblA_9 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblA_9 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_0"
-                    setTing.EigTblB_0 = sBox.Text
+                    Settings.EigTblB_0 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_0 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_1"
-                    setTing.EigTblB_1 = sBox.Text
+                    Settings.EigTblB_1 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_1 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_2"
-                    setTing.EigTblB_2 = sBox.Text
+                    Settings.EigTblB_2 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_2 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_3"
-                    setTing.EigTblB_3 = sBox.Text
+                    Settings.EigTblB_3 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_3 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_4"
-                    setTing.EigTblB_4 = sBox.Text
+                    Settings.EigTblB_4 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_4 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_5"
-                    setTing.EigTblB_5 = sBox.Text
+                    Settings.EigTblB_5 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_5 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_6"
-                    setTing.EigTblB_6 = sBox.Text
+                    Settings.EigTblB_6 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_6 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_7"
-                    setTing.EigTblB_7 = sBox.Text
+                    Settings.EigTblB_7 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_7 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_8"
-                    setTing.EigTblB_8 = sBox.Text
+                    Settings.EigTblB_8 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_8 ist geändert zu:" & sBox.Text)
                 Case "EigTblB_9"
-                    setTing.EigTblB_9 = sBox.Text
+                    Settings.EigTblB_9 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblB_9 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_0"
-                    setTing.EigTblC_0 = sBox.Text
+                    Settings.EigTblC_0 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_0 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_1"
-                    setTing.EigTblC_1 = sBox.Text
+                    Settings.EigTblC_1 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_1 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_2"
-                    setTing.EigTblC_2 = sBox.Text
+                    Settings.EigTblC_2 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_2 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_3"
-                    setTing.EigTblC_3 = sBox.Text
+                    Settings.EigTblC_3 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_3 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_4"
-                    setTing.EigTblC_4 = sBox.Text
+                    Settings.EigTblC_4 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_4 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_5"
-                    setTing.EigTblC_5 = sBox.Text
+                    Settings.EigTblC_5 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_5 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_6"
-                    setTing.EigTblC_6 = sBox.Text
+                    Settings.EigTblC_6 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_6 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_7"
-                    setTing.EigTblC_7 = sBox.Text
+                    Settings.EigTblC_7 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_7 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_8"
-                    setTing.EigTblC_8 = sBox.Text
+                    Settings.EigTblC_8 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_8 ist geändert zu:" & sBox.Text)
                 Case "EigTblC_9"
-                    setTing.EigTblC_9 = sBox.Text
+                    Settings.EigTblC_9 = sBox.Text
                     lstNestSw.Items.Add("Einstellung:EigTblC_9 ist geändert zu:" & sBox.Text)
             End Select
             ' Save runs even when no Case matched. An unknown sender still writes the settings
             ' file and still adds a blank separator line to the log.
-            setTing.Save()
+            Settings.Save()
             lstNestSw.Items.Add("")
             ' Selecting the last item scrolls the log so the newest entry and its separator stay
             ' visible.
@@ -161,10 +161,10 @@ Partial Public Class MakroBox01
                 Case "LstBoxSort"
                     ' SelectedItem is Nothing when no entry is selected. In that case the log line
                     ' ends right after the colon.
-                    setTing.MakroSort = sBox.SelectedItem
+                    Settings.MakroSort = sBox.SelectedItem
                     lstNestSw.Items.Add("Einstellung: MakroSort ist geändert zu:" & sBox.SelectedItem)
             End Select
-            setTing.Save()
+            Settings.Save()
             lstNestSw.Items.Add("")
             lstNestSw.SelectedIndex = lstNestSw.Items.Count - 1
         Catch ex As Exception

@@ -39,7 +39,7 @@ Partial Public Class MakroBox01
         Dim Configuration As Configuration
         Dim ZA01 As Integer
         Dim IntZ1 As Integer
-        Dim FeauKonfName As String
+        Dim FeatKonfName As String
         Dim swFeat As IFeature
         Dim swFeat0 As IFeature
         Dim swFeatListe() As IFeature
@@ -47,7 +47,7 @@ Partial Public Class MakroBox01
         Dim lEigTyp As Int32
         Dim myValOut As String
         Dim vTest As String
-        Dim Epriff1 As Integer
+        Dim iEnum As Integer
         Dim BlechTypIntern As String
         Dim ArrBlechtypRund As Long
         Dim EigKonf() As String
@@ -74,45 +74,45 @@ Partial Public Class MakroBox01
 
         Try
             ' Keys must match exactly. If a key appears more than once, the last occurrence wins.
-            For Epriff1 = 0 To ArrEnumName.GetUpperBound(0)
-                If ArrEnumName(Epriff1) = "Konfiguration-Alle" Then
-                    BlechDickeEig = ArrEnumWert(Epriff1)
+            For iEnum = 0 To ArrEnumName.GetUpperBound(0)
+                If ArrEnumName(iEnum) = "Konfiguration-Alle" Then
+                    BlechDickeEig = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Konfiguration-abgeleitete" Then
-                    VarianteAbgeleitet = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Konfiguration-abgeleitete" Then
+                    VarianteAbgeleitet = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Konfiguration-Benutzerdefiniert" Then
-                    VarianteBenutzerdefiniert = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Konfiguration-Benutzerdefiniert" Then
+                    VarianteBenutzerdefiniert = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Konfiguration-Standard" Then
-                    VarianteStandard = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Konfiguration-Standard" Then
+                    VarianteStandard = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Abgeleitete-StandardSM-FLAT-PATTERN" Then
-                    FlatPat = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Abgeleitete-StandardSM-FLAT-PATTERN" Then
+                    FlatPat = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Konfigurationen" Then
-                    Konfiguration = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Konfigurationen" Then
+                    Konfiguration = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Tabellenname" Then
-                    Tabellenname = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Tabellenname" Then
+                    Tabellenname = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Werte überschreiben" Then
-                    EigenschaftÜberschreiben = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Werte überschreiben" Then
+                    EigenschaftÜberschreiben = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Andere Eigenschaften löschen" Then
-                    AndereEigenschaftenLöschen = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Andere Eigenschaften löschen" Then
+                    AndereEigenschaftenLöschen = ArrEnumWert(iEnum)
                 End If
 
-                If ArrEnumName(Epriff1) = "Konfigurationen" Then
-                    Konfiguration = ArrEnumWert(Epriff1)
+                If ArrEnumName(iEnum) = "Konfigurationen" Then
+                    Konfiguration = ArrEnumWert(iEnum)
                 End If
             Next
 
@@ -215,7 +215,7 @@ Partial Public Class MakroBox01
                     ' the thickness.
                     If swFeat0.GetTypeName2() = "SMBaseFlange" And ThicknessX = 0 Then
                         BlechTyp = "LT"
-                        FeauKonfName = swFeat0.Name
+                        FeatKonfName = swFeat0.Name
                         swBaseFlangeFeatureData = swFeat0.IGetDefinition
 
                         ThicknessX = swBaseFlangeFeatureData.Thickness
@@ -257,44 +257,44 @@ Partial Public Class MakroBox01
 
             ' Only the exact names Tabelle A, B and C load settings, ten slots each.
             If Tabellenname = "Tabelle A" Then
-                EigKonf(0) = setTing.EigTblA_0
-                EigKonf(1) = setTing.EigTblA_1
-                EigKonf(2) = setTing.EigTblA_2
-                EigKonf(3) = setTing.EigTblA_3
-                EigKonf(4) = setTing.EigTblA_4
-                EigKonf(5) = setTing.EigTblA_5
-                EigKonf(6) = setTing.EigTblA_6
-                EigKonf(7) = setTing.EigTblA_7
-                EigKonf(8) = setTing.EigTblA_8
-                EigKonf(9) = setTing.EigTblA_9
+                EigKonf(0) = Settings.EigTblA_0
+                EigKonf(1) = Settings.EigTblA_1
+                EigKonf(2) = Settings.EigTblA_2
+                EigKonf(3) = Settings.EigTblA_3
+                EigKonf(4) = Settings.EigTblA_4
+                EigKonf(5) = Settings.EigTblA_5
+                EigKonf(6) = Settings.EigTblA_6
+                EigKonf(7) = Settings.EigTblA_7
+                EigKonf(8) = Settings.EigTblA_8
+                EigKonf(9) = Settings.EigTblA_9
 
             End If
 
             If Tabellenname = "Tabelle B" Then
-                EigKonf(0) = setTing.EigTblB_0
-                EigKonf(1) = setTing.EigTblB_1
-                EigKonf(2) = setTing.EigTblB_2
-                EigKonf(3) = setTing.EigTblB_3
-                EigKonf(4) = setTing.EigTblB_4
-                EigKonf(5) = setTing.EigTblB_5
-                EigKonf(6) = setTing.EigTblB_6
-                EigKonf(7) = setTing.EigTblB_7
-                EigKonf(8) = setTing.EigTblB_8
-                EigKonf(9) = setTing.EigTblB_9
+                EigKonf(0) = Settings.EigTblB_0
+                EigKonf(1) = Settings.EigTblB_1
+                EigKonf(2) = Settings.EigTblB_2
+                EigKonf(3) = Settings.EigTblB_3
+                EigKonf(4) = Settings.EigTblB_4
+                EigKonf(5) = Settings.EigTblB_5
+                EigKonf(6) = Settings.EigTblB_6
+                EigKonf(7) = Settings.EigTblB_7
+                EigKonf(8) = Settings.EigTblB_8
+                EigKonf(9) = Settings.EigTblB_9
 
             End If
 
             If Tabellenname = "Tabelle C" Then
-                EigKonf(0) = setTing.EigTblC_0
-                EigKonf(1) = setTing.EigTblC_1
-                EigKonf(2) = setTing.EigTblC_2
-                EigKonf(3) = setTing.EigTblC_3
-                EigKonf(4) = setTing.EigTblC_4
-                EigKonf(5) = setTing.EigTblC_5
-                EigKonf(6) = setTing.EigTblC_6
-                EigKonf(7) = setTing.EigTblC_7
-                EigKonf(8) = setTing.EigTblC_8
-                EigKonf(9) = setTing.EigTblC_9
+                EigKonf(0) = Settings.EigTblC_0
+                EigKonf(1) = Settings.EigTblC_1
+                EigKonf(2) = Settings.EigTblC_2
+                EigKonf(3) = Settings.EigTblC_3
+                EigKonf(4) = Settings.EigTblC_4
+                EigKonf(5) = Settings.EigTblC_5
+                EigKonf(6) = Settings.EigTblC_6
+                EigKonf(7) = Settings.EigTblC_7
+                EigKonf(8) = Settings.EigTblC_8
+                EigKonf(9) = Settings.EigTblC_9
             End If
 
             'Úmwandlung der Eigenschaft in eine Stringtabelle mit den 3 Einträgen "EigenschaftName, EigenschaftTyp, Eigenschaftwert(Formel)

@@ -101,7 +101,7 @@ Namespace SwMakroNest
 #Region "Globale Deklarations Allgemein"
 
         Dim swApp As SldWorks
-        Dim setTing As My.MySettings = New My.MySettings
+        Dim Settings As My.MySettings = New My.MySettings
         Dim SolidWorksDa As Boolean
 
         ReadOnly FormBreite As Long = 1920
@@ -113,7 +113,7 @@ Namespace SwMakroNest
         ReadOnly BenutzerName As String = Environ("USERNAME")
         ReadOnly PcName As String = Environ("COMPUTERNAME")
 
-        Private Sub MyTowar_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Private Sub MakroBox01_Load(sender As Object, e As EventArgs) Handles Me.Load
 
             If DateTime.Now.Month > 7 And DateTime.Now.Year > 2023 Then
                 MessageBox.Show("Expiry date: 01.08.2024. 'kontakt@mail.example'")
@@ -218,7 +218,7 @@ Namespace SwMakroNest
             ' Ereignishandler für die Dropdown-Menüeinträge hinzufügen
             For Each menuItem As ToolStripItem In MenuStripMakroKette.Items
                 If TypeOf menuItem Is ToolStripMenuItem Then
-                    AddHandler DirectCast(menuItem, ToolStripMenuItem).DropDownItemClicked, AddressOf Menu_DropDownItemmClicked
+                    AddHandler DirectCast(menuItem, ToolStripMenuItem).DropDownItemClicked, AddressOf Menu_DropDownItemClicked
                 End If
             Next
 
