@@ -17,7 +17,7 @@ Partial Public Class MakroBox01
 
         ActivatedDoc(lstNestSw)
         ' 3 is the drawing document type. Parts and assemblies are rejected.
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nur für SLDDRW !!!")
             Exit Sub
         End If
@@ -76,7 +76,7 @@ Partial Public Class MakroBox01
 
             Dim swVie As IView
 
-            If SelTyp = 12 Then
+            If SelTyp = swSelectType_e.swSelDRAWINGVIEWS Then
                 swVie = swSelMgr.GetSelectedObject(1)
             Else
                 MessageBox.Show("Es muss ein Ansicht gewählt sein!!! ")

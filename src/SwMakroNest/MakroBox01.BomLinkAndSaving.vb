@@ -16,7 +16,7 @@ Partial Public Class MakroBox01
     Private Sub AnsichteAnStueckliste(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
 
         ' Ansichten zu Stücklisten  (Achtung Sheet in Drawing und Feature in Model)
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -134,7 +134,7 @@ Partial Public Class MakroBox01
     Private Sub SpeichernAlsNeu(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
         ' Dokument als Neu und als Zeichnung 
         ActivatedDoc(lstNestSw)
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
             Exit Sub
         End If
@@ -280,7 +280,7 @@ Partial Public Class MakroBox01
         ActivatedDoc(lstNestSw)     ' BgKomp
         Dim blhAktiv As Boolean
         Dim AsmDocPath As String = ActDocPath
-        If ActDocTyp <> 2 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocASSEMBLY Then
             lstNestSw.Items.Add(" Nur für Baugruppe  " & ActDocExt)
             lstNestSw.Items.Add("  **********************   Abgebrochen !!!   *****************************  ")
             lstNestSw.Items.Add("")

@@ -3,6 +3,7 @@ Imports Devart.Data
 Imports Devart
 
 Imports SolidWorks.Interop.sldworks
+Imports SolidWorks.Interop.swconst
 Imports SwMakroNest.basodk
 
 Namespace SwMakroNest
@@ -118,7 +119,7 @@ Partial Public Class MakroBox01
         Try
             ' ActDocTyp picks the branch: 3 is a drawing, 2 an assembly and 1 a part. Any other
             ' value runs no steps, but usage is still recorded.
-            If ActDocTyp = 3 Then '"Zeichnung"
+            If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then '"Zeichnung"
                 For i = 0 To CommandNameArrLok.GetUpperBound(0)
                     MaccCommandStr = MaccCommandArr(i)
                     Dim ArrEnumName As Array
@@ -232,7 +233,7 @@ Partial Public Class MakroBox01
                 Next i
             End If
 
-            If ActDocTyp = 2 Then 'Baugruppe
+            If ActDocTyp = swDocumentTypes_e.swDocASSEMBLY Then 'Baugruppe
                 For i = 0 To CommandNameArrLok.GetUpperBound(0)
                     MaccCommandStr = MaccCommandArr(i)
                     Dim ArrEnumName As Array
@@ -264,7 +265,7 @@ Partial Public Class MakroBox01
 
                 Next i
             End If
-            If ActDocTyp = 1 Then 'Teil
+            If ActDocTyp = swDocumentTypes_e.swDocPART Then 'Teil
                 For i = 0 To CommandNameArrLok.GetUpperBound(0)
                     MaccCommandStr = MaccCommandArr(i)
                     Dim ArrEnumName As Array
@@ -377,7 +378,7 @@ Partial Public Class MakroBox01
         Dim booSuccess As Boolean
         Dim ActiveView As IView
 
-        If Not ActDocTyp = 3 Then
+        If Not ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -491,7 +492,7 @@ Partial Public Class MakroBox01
     ''' </summary>
     Private Sub AnsichtTangentialeKante(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
 
-        If Not ActDocTyp = 3 Then
+        If Not ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If

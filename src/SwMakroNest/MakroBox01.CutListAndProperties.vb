@@ -1,5 +1,5 @@
 Imports SolidWorks.Interop.sldworks
-
+Imports SolidWorks.Interop.swconst
 Namespace SwMakroNest
 Partial Public Class MakroBox01
     Inherits System.Windows.Forms.Form
@@ -12,7 +12,7 @@ Partial Public Class MakroBox01
             Me.Cursor = Cursors.WaitCursor
 
             ' Only document type 1 is handled, and ActDocTyp is read as ActivatedDoc left it.
-            If ActDocTyp <> 1 Then
+            If ActDocTyp <> swDocumentTypes_e.swDocPART Then
                 MessageBox.Show("Nur für SLDPRT !!!")
                 Me.Cursor = Cursors.Default
                 Exit Sub

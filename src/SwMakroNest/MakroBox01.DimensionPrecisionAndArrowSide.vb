@@ -4,8 +4,7 @@ Imports System.Data.SqlClient
 Imports System.Threading.Thread
 Imports System.Math
 Imports SolidWorks.Interop.sldworks
-
-
+Imports SolidWorks.Interop.swconst
 Namespace SwMakroNest
 Partial Public Class MakroBox01
     Inherits System.Windows.Forms.Form
@@ -19,7 +18,7 @@ Partial Public Class MakroBox01
     ''' </summary>
     Private Sub BemassungGenauigkeit(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
 
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -79,7 +78,7 @@ Partial Public Class MakroBox01
                     ' Only selections of type 14 are collected. Their selection names are matched
                     ' against each display dimension later, since the selection itself is cleared
                     ' at the end.
-                    If swSelectType = 14 Then
+                    If swSelectType = swSelectType_e.swSelDIMENSIONS Then
                         intStand = intStand + 1
                         ReDim Preserve StrIstArr(intStand)
                         StrIstArr(intStand) = SelMgr.GetSelectedObject(i).GetNameForSelection
@@ -138,7 +137,7 @@ Partial Public Class MakroBox01
     ''' a threshold that depends on the sheet format.
     ''' </summary>
     Private Sub BemaßungPfeilseiteEinstellen(ArrEnumName As Array, ArrEnumWert As Array, ArrEnumbol As Array)
-        If ActDocTyp <> 3 Then
+        If ActDocTyp <> swDocumentTypes_e.swDocDRAWING Then
             lstNestSw.Items.Add("Nur für SLDDRW !!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!!")
             Exit Sub
         End If
@@ -217,7 +216,7 @@ Partial Public Class MakroBox01
 
                 For i = 1 To SelMgr.GetSelectedObjectCount2(0)
                     Dim swSelectType As Long = SelMgr.GetSelectedObjectType3(i, -1)
-                    If swSelectType = 14 Then
+                    If swSelectType = swSelectType_e.swSelDIMENSIONS Then
                         intStand = intStand + 1
                         ReDim Preserve StrAnzahlIst(intStand)
                         StrAnzahlIst(intStand) = SelMgr.GetSelectedObject(i).GetNameForSelection

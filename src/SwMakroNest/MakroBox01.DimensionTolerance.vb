@@ -84,7 +84,7 @@ Partial Public Class MakroBox01
 
                 ' Only selections of type 14 are collected. Their selection names are matched
                 ' later against each view's display dimensions.
-                If longtype = 14 Then
+                If longtype = swSelectType_e.swSelDIMENSIONS Then
                     iSelCount = iSelCount + 1
 
                     ReDim Preserve selList(iSelCount)

@@ -70,7 +70,7 @@ Partial Public Class MakroBox01
 
         Call ActivatedDoc(lstNestSw)
         ' Type 3 is a drawing, which this routine refuses.
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
             Exit Sub
         End If

@@ -1,4 +1,5 @@
 Imports SolidWorks.Interop.sldworks
+Imports SolidWorks.Interop.swconst
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 Imports System.Math
@@ -118,7 +119,7 @@ Partial Public Class MakroBox01
         Dim strEigName, strEigValue, strBuff, strBuff01 As String
         Dim SrcConf As String
 
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
 
         Else
@@ -285,7 +286,7 @@ Partial Public Class MakroBox01
                     For i = 1 To SelMngr.GetSelectedObjectCount2(0)
                         lngSelectType = SelMngr.GetSelectedObjectType3(i, -1)
 
-                        If lngSelectType = 12 Then               ' Eine Zeichnungsansicht ist selektiert
+                        If lngSelectType = swSelectType_e.swSelDRAWINGVIEWS Then               ' Eine Zeichnungsansicht ist selektiert
                             nCount = nCount + 1
                             ReDim Preserve ArrViews(nCount)                  ' die Größe eine Array-Elemen anpassen
                             ReDim Preserve strBlatt(nCount)

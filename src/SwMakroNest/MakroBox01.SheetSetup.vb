@@ -1,6 +1,6 @@
 Imports System.IO
 Imports SolidWorks.Interop.sldworks
-
+Imports SolidWorks.Interop.swconst
 Namespace SwMakroNest
 Partial Public Class MakroBox01
     Inherits Form
@@ -86,7 +86,7 @@ Partial Public Class MakroBox01
 
 
         ' 3 is the drawing document type; other documents only get a log entry.
-        If Not (ActDocTyp = 3) Then
+        If Not (ActDocTyp = swDocumentTypes_e.swDocDRAWING) Then
             lstNestSw.Items.Add("Nur für SLDDRW !!! -------------------------------   ")
             Exit Sub
         End If

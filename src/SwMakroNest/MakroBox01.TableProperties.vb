@@ -56,7 +56,7 @@ Partial Public Class MakroBox01
         Dim ArrEigSW() As String
 
         ' Drawings are rejected here, so only parts and assemblies get past this point.
-        If ActDocTyp = 3 Then
+        If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
             Exit Sub
         End If
@@ -203,7 +203,7 @@ Partial Public Class MakroBox01
             strTxt = "-x-"
             myValOut = "-x-"
 
-            If ActDocTyp = 1 Then 'Teil
+            If ActDocTyp = swDocumentTypes_e.swDocPART Then 'Teil
 
 
                 swFeat0 = IswModel.FirstFeature()

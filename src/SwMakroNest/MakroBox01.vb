@@ -1,5 +1,6 @@
 Option Strict Off
 Imports SolidWorks.Interop.sldworks
+Imports SolidWorks.Interop.swconst
 Imports Devart.Data.SQLite
 
 Namespace SwMakroNest
@@ -249,9 +250,9 @@ Namespace SwMakroNest
                     SolidWorksSetNothing()
                     ' ActDocTyp keeps its last value when no document is open. At startup it is 0,
                     ' so the "TsmMakro" chain loaded above stays.
-                    If ActDocTyp = 1 Then MakroKetteEin("TsmSldPrt")
-                    If ActDocTyp = 2 Then MakroKetteEin("TsmSldAsm")
-                    If ActDocTyp = 3 Then MakroKetteEin("TsmSldDrw")
+                    If ActDocTyp = swDocumentTypes_e.swDocPART Then MakroKetteEin("TsmSldPrt")
+                    If ActDocTyp = swDocumentTypes_e.swDocASSEMBLY Then MakroKetteEin("TsmSldAsm")
+                    If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then MakroKetteEin("TsmSldDrw")
 
                 Else
                     MakroKetteEin("TsmMakro")
