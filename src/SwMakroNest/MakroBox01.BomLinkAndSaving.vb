@@ -214,8 +214,6 @@ Partial Public Class MakroBox01
         Beep()
 
         Dim blhzeichnung As Boolean
-        Dim lngError1 As Integer
-        Dim lngWarnings As Integer
         ' The model is saved under the new path. A failed save stops here, before the drawing is
         ' touched.
         blhzeichnung = IswModel.SaveAs(strSaveInPath)

@@ -53,7 +53,6 @@ Partial Public Class MakroBox01
             Dim int1 As Integer = CInt(strPfeilpfeil1)
             Dim int2 As Integer = CInt(strPfeilpfeil2)
             Dim name() As String = Nothing
-            Dim objs As Object
             If strPfeilpfeil3 = "Bemassung" Then
                 Dim swSelMgr As ISelectionMgr
                 swSelMgr = CType(IswModel.SelectionManager, ISelectionMgr)
@@ -274,7 +273,6 @@ Partial Public Class MakroBox01
                 boolzentrieren = True
             End If
             Dim name() As String = Nothing
-            Dim objs As Object
             If strBereich = "Bemassung" Then
                 Dim swSelMgr As ISelectionMgr
                 swSelMgr = CType(IswModel.SelectionManager, ISelectionMgr)

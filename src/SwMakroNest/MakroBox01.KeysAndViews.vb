@@ -23,9 +23,8 @@ Partial Public Class MakroBox01
         Try
             'Set Properties
             Dim swConMgr As ConfigurationManager
-            Dim swConfig As IConfiguration
-            Dim swConfigName, vEigWert, vEigVal As String
-            Dim boolstatus, felder As Integer
+            Dim vEigWert, vEigVal As String
+            Dim felder As Integer
             Dim strErgebnis As String
 
             swConMgr = IswModel.ConfigurationManager
@@ -101,9 +100,7 @@ Partial Public Class MakroBox01
         ' 
         '****************************************************************************
         ActivatedDoc(lstNestSw)
-        Dim Bereich As String
         Dim dblBlechDicke As Double
-        Dim ModDocArt As String             'ModDocArt = "Teil", "Baugruppe", "Zeichnung", "fehlt"
         Dim ArrKettePar As Array
         Dim ArrEnumWert As Array
         Dim ArrEnumBool As Array
@@ -111,13 +108,11 @@ Partial Public Class MakroBox01
         Dim SubFeat As IFeature
         Dim swFeatBase As IBaseFlangeFeatureData
         Dim swFeatAr() As IFeature
-        Dim FeatCount As Integer
         Dim ConfCount As Integer
         Dim ArrConfNm() As String
         Dim CK As Integer
-        Dim CT, lngDickeL As Long
-        Dim strEigName, strEigValue, strBuff, strBuff01 As String
-        Dim SrcConf As String
+        Dim lngDickeL As Long
+        Dim strEigName, strBuff, strBuff01 As String
 
         If ActDocTyp = swDocumentTypes_e.swDocDRAWING Then
             MessageBox.Show("Nicht für SLDDRW !!!")
@@ -236,7 +231,7 @@ Partial Public Class MakroBox01
             Dim i As Integer
             Dim BomFeat As IBomFeature
             '
-            Dim SheetNum, J As Integer
+            Dim SheetNum As Integer
             Dim SheetName As String
             Dim ArrSheets As Object
 
