@@ -110,7 +110,6 @@ Partial Public Class FormNest01
                 Dim swSelMgr As ISelectionMgr
                 Dim lSt As Long
                 Dim i As Integer = -1
-                Dim em(0) As String
 
                 swSelMgr = IswModel.SelectionManager
 
@@ -286,7 +285,6 @@ Partial Public Class FormNest01
                 Dim swSelMgr As ISelectionMgr
                 Dim lSt As Long
                 Dim i As Integer = -1
-                Dim em(0) As String
 
                 swSelMgr = IswModel.SelectionManager
 
@@ -543,7 +541,6 @@ Partial Public Class FormNest01
                 Dim swSelMgr As ISelectionMgr
                 Dim lSt As Long
                 Dim i As Integer = -1
-                Dim em(0) As String
 
                 swSelMgr = IswModel.SelectionManager
 

@@ -288,12 +288,12 @@ Partial Public Class FormNest01
                         ' part.
                         If bolFastErzeugenUBg And Not swModeldoc Is Nothing Then
 
-                            Dim mathCustomPropMgrEX As ICustomPropertyManager
-                            mathCustomPropMgrEX = swModeldoc.Extension.CustomPropertyManager("")
+                            Dim compCustomPropMgr As ICustomPropertyManager
+                            compCustomPropMgr = swModeldoc.Extension.CustomPropertyManager("")
 
                             ' Only the resolved value is tested, and only an exact "1" marks the
                             ' component as a fastener.
-                            mathCustomPropMgrEX.Get4("IsFastener", False, IsFastenerValue, IsFastenerResolved)
+                            compCustomPropMgr.Get4("IsFastener", False, IsFastenerValue, IsFastenerResolved)
 
 
                             lstNestSw.Items.Add("bolIsKompFastener = " & bolIsKompFastener)

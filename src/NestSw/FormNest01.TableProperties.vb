@@ -147,7 +147,6 @@ Partial Public Class FormNest01
             Dim SMfirstFeat As IFeature
             Dim SMsubFeat As IFeature
             SMfirstFeat = IswModel.FirstFeature
-            Dim SMSubfirst(0) As IFeature
             Do Until IsNothing(SMfirstFeat)
                 ' Only the first base flange sets the thickness, because mDocSM stays non-zero
                 ' after that.
