@@ -19,7 +19,7 @@ Partial Public Class MakroBox01
         Dim ItmNodeTxt, SelBoxTxt, MaccCommText, EnumTxt As String
         Dim NodIndex, ID As Integer
         Dim SldPrt, SldAsm, SldDrw, MakroKetteText, Nutzung As String
-        Dim CommendName, ValCombo, EnumWertTxt, SelWert As String
+        Dim CommandName, ValCombo, EnumWertTxt, SelWert As String
         Dim FlpMakroKette As FlowLayoutPanel
         Dim lstBox01 As ListBox
         Dim arrMaccCommText(), arrEnumText() As String
@@ -149,7 +149,7 @@ Partial Public Class MakroBox01
                     ' and 7 value fields. Fields 2 to 4 are joined back with "÷" to rebuild the
                     ' command key.
                     MaccCommText = NodeTxt(2) & "÷" & NodeTxt(3) & "÷" & NodeTxt(4)
-                    CommendName = CStr(NodeTxt(3))
+                    CommandName = CStr(NodeTxt(3))
                     MakroKetteText = CStr(NodeTxt(5))
                     ValCombo = CStr(NodeTxt(6))
                     EnumWertTxt = CStr(NodeTxt(7))
@@ -157,7 +157,7 @@ Partial Public Class MakroBox01
                     'Add Lable and Text Box to MakroKette
                     AddTextBoxflpButt(FlpMakroKette, "ID", CStr(NodIndex), FlpMakroKette.Width - 10, 30, Color.LightGray, True, "-x-")  'DbNodeType
                     AddTextBoxflpButt(FlpMakroKette, "MaccCommId", MaccCommText, FlpMakroKette.Width - 10, 30, Color.LightGray, True, "-x-")
-                    AddTextBoxflpButt(FlpMakroKette, "CommendName", CommendName, FlpMakroKette.Width - 10, 30, Color.LightGray, True, "-x-")
+                    AddTextBoxflpButt(FlpMakroKette, "CommendName", CommandName, FlpMakroKette.Width - 10, 30, Color.LightGray, True, "-x-")
                     AddTextBoxflpButt(FlpMakroKette, "TxtBoxEnum", MakroKetteText, FlpMakroKette.Width - 10, 30, Color.LightGray, True, "-x-")
                     arrWert = Nothing
                     arrItem = Nothing
