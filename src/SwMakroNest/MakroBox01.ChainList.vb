@@ -519,7 +519,6 @@ Partial Public Class MakroBox01
             b.BackColor = frbBack
             b.Size = New Size(L, H)
 
-            Dim tltp As Button = b 'ToolTip 
 
             Dim con As New SQLiteConnection(ConnString)
             con.Open()

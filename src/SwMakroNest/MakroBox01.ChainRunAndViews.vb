@@ -518,7 +518,7 @@ Partial Public Class MakroBox01
                 End If
             Next i
             Dim kant As Integer = CInt(Status)
-            Dim kantLienie As Integer = CInt(LinieTyp)
+            Dim kantLinie As Integer = CInt(LinieTyp)
 
             For i = 0 To ArrViews.GetUpperBound(0)
                 IswDrawing.ActivateSheet(strBlatt(i))
@@ -527,7 +527,7 @@ Partial Public Class MakroBox01
                     Me.lstNestSw.Items.Add(" ActView.GetName2:   " & ActiveView.GetName2())
                     ' This document-level preference is set again for each activated view, with
                     ' the same value every time.
-                    booStatus = IswModel.Extension.SetUserPreferenceInteger(70, 0, kantLienie)
+                    booStatus = IswModel.Extension.SetUserPreferenceInteger(70, 0, kantLinie)
                     ActiveView.SetDisplayTangentEdges2(kant)
                 Else
                     Me.lstNestSw.Items.Add(ArrViews(i).GetName2() & "  ist nicht activieret!!!")
